@@ -1,0 +1,17 @@
+''' <summary>
+''' Class to expose the OLE IPictureDisp interface as a Visual Basic
+''' Image class.
+''' </summary>
+Public Class PictureDispConverter
+    Inherits AxHost
+    Public Sub New()
+        MyBase.New("56174C86-1546-4778-8EE6-B6AC606875E7")
+    End Sub
+
+    Public Shared Function Convert( _
+        ByVal objIDispImage As Object) As Image
+        ' GetPictureFromIPicture is a protected AxHost member, so this subclass is what reaches
+        ' it.
+        Convert = GetPictureFromIPicture(objIDispImage)
+    End Function
+End Class
