@@ -43,7 +43,7 @@ Partial Public Class AdvBOMToolsForSW
                     End If
                 End If
 
-                Err.Source = "ExcelApplication"
+                Err = "ExcelApplication"
                 Dim xlApp As New Excel.Application
                 Dim xlBook As Excel.Workbook = Nothing
                 Dim xlSheetDefault As Excel.Worksheet = Nothing
@@ -64,7 +64,7 @@ Partial Public Class AdvBOMToolsForSW
                     Exit Sub
                 End If
 
-                Err.Source = "Workbooks.Open"
+                Err = "Workbooks.Open"
                 xlBook = xlApp.Workbooks.Open(xlfile) '打开指定模板文件
 
                 If xlBook Is Nothing Then
@@ -72,7 +72,7 @@ Partial Public Class AdvBOMToolsForSW
                     Exit Sub
                 End If
 
-                Err.Source = "Worksheets"
+                Err = "Worksheets"
                 xlSheetDefault = xlBook.Worksheets(1) '指定写入信息到第1页中
 
                 If xlSheetDefault Is Nothing Then
@@ -109,10 +109,10 @@ Partial Public Class AdvBOMToolsForSW
                 Dim iBOMLevMax As Integer = 0 '所选配置中最大层数。
                 Dim tmp2 As String
                 Dim iLC As Integer
-                Err.Source = "写入文件"
+                Err = "写入文件"
                 For ij = 0 To iLastRow '逐行写入列表数据到excel中
                     ProgressBarTree.Value = ij + 1
-                    Err.Source = "写入1：i=" & ij
+                    Err = "写入1：i=" & ij
                     If g_BOM_Col_Level > 0 Then '计算最大层级。
                         tmp2 = CStr(g_BomOut(ij, g_BOM_SYSCol + g_BOM_Col_Level))
                         If tmp2 Is Nothing Or tmp2 = "" Then
@@ -126,7 +126,7 @@ Partial Public Class AdvBOMToolsForSW
                     End If
 
                     For ih = 0 To iLastCol '逐列写入列表数据到excel中
-                        Err.Source = "写入2：ij=" & ij & "," & ih
+                        Err = "写入2：ij=" & ij & "," & ih
                         iRowType = Val(GetLeftStr(g_BOM_Col_List(1, ih), "-", True))
                         ' A g_BOM_Col_Stop of 0 writes every column. A positive value skips any
                         ' column whose start column lies beyond it.
@@ -169,7 +169,7 @@ Partial Public Class AdvBOMToolsForSW
                 Next
 
                 If g_BOM_Type = "ERP" Then '特殊的ERP-BOM，增加其他分页。第2页为结构类，第3页为BOM类
-                    Err.Source = "ERP2"
+                    Err = "ERP2"
                     If Not (g_BOM_ERP2 Is Nothing) Then
                         ' ERP output needs the template to contain sheets 2 and 3. The arrays are
                         ' 0-based, so column ih lands in Excel column ih + 1.
@@ -182,7 +182,7 @@ Partial Public Class AdvBOMToolsForSW
                         xlSheetERP2.Range(xlSheetERP2.Cells(g_BOM_Line_Start, 1), xlSheetERP2.Cells(UBound(g_BOM_ERP2, 1) + g_BOM_Line_Start, UBound(g_BOM_ERP2, 2) + 1)).Borders.LineStyle = 1
                         xlSheetERP2.PageSetup.PrintArea = xlSheetERP2.Range(xlSheetERP2.Cells(1, 1), xlSheetERP2.Cells(UBound(g_BOM_ERP2, 1) + g_BOM_Line_Start, UBound(g_BOM_ERP2, 2) + 1)).Address '设置打印范围，使打印更方便
                     End If
-                    Err.Source = "ERP3"
+                    Err = "ERP3"
                     If Not (g_BOM_ERP3 Is Nothing) Then
                         xlSheetERP3 = xlBook.Worksheets(3) '指定写入3页（ERP输出的第3页的数据）
                         For ij = 0 To UBound(g_BOM_ERP3, 1)
@@ -197,7 +197,7 @@ Partial Public Class AdvBOMToolsForSW
 
                 If Not (g_BOM_Title Is Nothing) Then '写入表头信息
                     For ij = 0 To UBound(g_BOM_Title, 1)
-                        Err.Source = "表头信息-i=" & ij & "，单元格值=" & g_BOM_Title(ij, 2)
+                        Err = "表头信息-i=" & ij & "，单元格值=" & g_BOM_Title(ij, 2)
                         ' Column 1 holds a cell address and column 2 its value. Entries with no
                         ' address, or with "[" in the address, are not written.
                         If g_BOM_Title(ij, 1) <> "" And InStr(g_BOM_Title(ij, 1), "[") = 0 Then xlSheetDefault.Range(g_BOM_Title(ij, 1)).Value = g_BOM_Title(ij, 2) '指定单元格，访问单元格名称："A"(1,0)，指定单元格赋值
@@ -209,7 +209,7 @@ Partial Public Class AdvBOMToolsForSW
                 ' g_BOM_Col_Preview is a 1-based position in the column list. 0 means no preview
                 ' column.
                 If g_BOM_Col_Preview > 0 Then iPicCol = CInt(GetLeftStr(g_BOM_Col_List(1, g_BOM_Col_Preview - 1), "-", True))
-                Err.Source = "插入图片"
+                Err = "插入图片"
                 '插入生成的Excel文件中，首先确定图片位置和大小，再生成图片。
                 Dim xlPicAddrxy(1) As Integer '图片插入的单元格
                 Dim xlPicSizeWH(1) As Single '指定Excel单元格大小，与图片大小相同
@@ -248,7 +248,7 @@ Partial Public Class AdvBOMToolsForSW
                     Next
                 End If
 
-                Err.Source = "设置单元"
+                Err = "设置单元"
                 '设置边框
                 If g_BOM_Col_Stop > 0 And g_BOM_Col_Stop < iLastColExcel Then
                     iLastColExcel = g_BOM_Col_Stop
@@ -278,7 +278,7 @@ Partial Public Class AdvBOMToolsForSW
                 For Each xlSheetWZ In xlBook.Sheets
                     If xlSheetWZ.Name = "设置" Or xlSheetWZ.Name = "Settings" Then xlSheetWZ.Delete()
                 Next
-                Err.Source = "进行分组"
+                Err = "进行分组"
                 ' Grouping runs only for tree BOMs with a level column, and not when G_S_Lev
                 ' starts with "层级深度".
                 If g_BOM_Type = "Tree" And G_LevGroup And g_BOM_Col_Level > 0 And Strings.Left(G_S_Lev, 4) <> "层级深度" Then 'Excel按级别分组
@@ -327,9 +327,9 @@ Partial Public Class AdvBOMToolsForSW
                     Call ShellExecute(Me.Handle, "open", savepath2, savepath2, 1, 3)
                 End If
             Catch ex As Exception
-                ' Every stage sets Err.Source before it starts, so this message names the stage
+                ' Every stage sets Err before it starts, so this message names the stage
                 ' that failed, for example "写入2：ij=3,1" for row 3, column 1.
-                MsgBox(ex.Message & vbCrLf & "Err: WriteExcel-" & Err.Source)
+                MsgBox(ex.Message & vbCrLf & "Err: WriteExcel-" & Err)
             End Try
 
         End If

@@ -29,6 +29,7 @@ Partial Class AdvBOMToolsForSW
     Friend WithEvents LinkReg As System.Windows.Forms.LinkLabel
     Friend WithEvents LinkMore As System.Windows.Forms.LinkLabel
     Friend WithEvents PictureSKS As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureMELTENEX As System.Windows.Forms.PictureBox
     Friend WithEvents S_AutoWorksLic As System.Windows.Forms.CheckBox
     Friend WithEvents S_LevGroup As System.Windows.Forms.CheckBox
     Friend WithEvents CheckBoxSubFolder As System.Windows.Forms.CheckBox

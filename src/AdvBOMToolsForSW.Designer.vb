@@ -378,6 +378,7 @@ Partial Class AdvBOMToolsForSW
         Me.PictureBoxMain = New System.Windows.Forms.PictureBox()
         Me.TabPageAbout = New System.Windows.Forms.TabPage()
         Me.PictureSKS = New System.Windows.Forms.PictureBox()
+        Me.PictureMELTENEX = New System.Windows.Forms.PictureBox()
         Me.TextAbout = New System.Windows.Forms.TextBox()
         Me.FolderBrowserDialog = New System.Windows.Forms.FolderBrowserDialog()
         CType(Me.DataGridViewFiles, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -436,6 +437,7 @@ Partial Class AdvBOMToolsForSW
         CType(Me.PictureBoxMain, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.TabPageAbout.SuspendLayout()
         CType(Me.PictureSKS, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.PictureMELTENEX, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'DataGridViewFiles

@@ -5,7 +5,6 @@ Imports Microsoft.Office.Interop
 Partial Public Class AdvBOMToolsForSW
     Inherits System.Windows.Forms.Form
 
-    Private Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Long
 
 #Region "写入Excel文件 BOMtoExcel工具函数"
     ''' <summary>

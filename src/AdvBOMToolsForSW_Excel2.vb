@@ -9,7 +9,6 @@ Partial Public Class AdvBOMToolsForSW
     Inherits System.Windows.Forms.Form
 
     '表格输出
-    Private Declare Ansi Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Long
 
     '导出到XLS文件
     Private Sub EP_WriteExcel(Optional savepath As String = "")
