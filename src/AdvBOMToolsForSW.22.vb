@@ -559,7 +559,8 @@ footer:
     End Sub
     Private Sub DataGridViewFiles_Scroll(sender As Object, e As System.Windows.Forms.ScrollEventArgs) Handles DataGridViewFiles.Scroll
         Try
-            If DGVComboList.Visible = True Then
+            ' Mono raises Scroll while the form is being laid out, before any cell is current.
+            If DGVComboList.Visible = True And DataGridViewFiles.CurrentCell IsNot Nothing Then
                 Dim myColumnIndex As Integer = DataGridViewFiles.CurrentCell.ColumnIndex
 
                 If myColumnIndex = 1 Then

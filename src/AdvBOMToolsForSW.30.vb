@@ -211,7 +211,7 @@ Partial Public Class AdvBOMToolsForSW
             For Each f As String In g_FileList
                 If f <> "" Then DataGridViewFiles.Rows.Add(f, "", "1")
             Next
-            g_Excel_OK = True
+            g_Excel_OK = True : g_ListFile = path
         Else
             Dim cfg As String = ""
             Dim doc As SwDMDocument18 = g_dmDocMgr.GetDocument(path, GetDocType(path), True, Nothing)

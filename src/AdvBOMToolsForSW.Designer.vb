@@ -455,6 +455,7 @@ Partial Class AdvBOMToolsForSW
         DataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
         Me.DataGridViewFiles.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle1
         Me.DataGridViewFiles.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.DataGridViewFiles.AllowUserToAddRows = False
         Me.DataGridViewFiles.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.HeaderCodeColumn, Me.HeaderNameColumn, Me.HeaderQtyColumn})
         DataGridViewCellStyle2.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle2.BackColor = System.Drawing.SystemColors.Window
