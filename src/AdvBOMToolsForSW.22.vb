@@ -520,7 +520,8 @@ footer:
 
     Private Sub DataGridViewFiles_CellClickOrDoubleClickOrEnter(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridViewFiles.CellClick, DataGridViewFiles.CellDoubleClick, DataGridViewFiles.CellEnter
         Try
-            If DataGridViewFiles.Rows.Count = 0 Then Exit Sub
+            ' Mono raises CellEnter while a row is being added, before it has a current cell.
+            If DataGridViewFiles.Rows.Count = 0 Or DataGridViewFiles.CurrentCell Is Nothing Then Exit Sub
             Dim myRowIndex As Integer = DataGridViewFiles.CurrentCell.RowIndex
             Dim myColumnIndex As Integer = DataGridViewFiles.CurrentCell.ColumnIndex
             Dim extension As String = GetRightStr2(DataGridViewFiles.Rows(myRowIndex).Cells(0).Value, ".").ToUpper
