@@ -11,7 +11,8 @@ Public Class PictureDispConverter
     Public Shared Function Convert( _
         ByVal objIDispImage As Object) As Image
         ' GetPictureFromIPicture is a protected AxHost member, so this subclass is what reaches
-        ' it.
+        ' it. Mono does not implement it; a preview that already is an Image (or none) is handed on as it is.
+        If objIDispImage Is Nothing OrElse TypeOf objIDispImage Is Image Then Return objIDispImage
         Convert = GetPictureFromIPicture(objIDispImage)
     End Function
 End Class
