@@ -32,7 +32,6 @@ Partial Public Class AdvBOMToolsForSW
             G_ComName = GetOption("SK_Settings", "S_ComName", G_ComName & "")
             G_AutoWorksLic = CBool(GetOption("SK_Settings", "S_AutoWorksLic", G_AutoWorksLic.ToString))
             SettingsIO(TabControlSet, False)
-            SettingsIO(GroupBox2, False)
             SetSettingGlobals()
             G_ConfigFileOK = G_ConfigKeyOK
 
@@ -50,7 +49,7 @@ Partial Public Class AdvBOMToolsForSW
             ShowCheckListName()
             If Err = "NewReg" Then Err = "" : Exit Sub
             If ComboBoxTask.Text = "输出报表" Then BOMType1() Else ComboBoxTask.Text = "输出报表"
-            If GetCommandLine() Then RunCommandLine()
+            If sender Is Me AndAlso GetCommandLine() Then RunCommandLine()
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "错误位置：Main_Load")
         End Try
@@ -102,7 +101,6 @@ Partial Public Class AdvBOMToolsForSW
         Try
             If Not TestSQLiteTable(G_SKSQLName, "SK_Settings", "") Then CreateSQLSettings(G_SKSQLName, "SK_Settings")
             SettingsIO(TabControlSet, True)
-            SettingsIO(GroupBox2, True)
             SetSettingGlobals()
             If G_S_SaveSQL And Not TestSQLiteTable(G_SKSQLName, "SK_Options", "") Then CreateSQLOptions(G_SKSQLName, "SK_Options")
             G_ConfigKeyOK = True
@@ -131,10 +129,10 @@ Partial Public Class AdvBOMToolsForSW
     Private Sub BOMType1()
         ComboBoxBOMType2.Items.Clear()
         ComboBoxBOMName.Items.Clear()
+        '我的菜单：只列出选中的报表类型（本任务未选任何类型时全部列出）
         Dim types() As String = GetTaskTypes(ComboBoxTask.Text)
-        For Each t As String In types
-            If g_MyMenu2 Is Nothing OrElse g_MyMenu2.Length = 0 OrElse Array.IndexOf(g_MyMenu2, t) >= 0 Then ComboBoxBOMType2.Items.Add(t)
-        Next
+        Dim mine() As String = types.Where(Function(t) g_MyMenu2 IsNot Nothing AndAlso Array.IndexOf(g_MyMenu2, t) >= 0).ToArray
+        ComboBoxBOMType2.Items.AddRange(If(mine.Length > 0, mine, types))
         If ComboBoxBOMType2.Items.Count <> 0 Then ComboBoxBOMType2.Text = ComboBoxBOMType2.Items(0)
     End Sub
 
@@ -161,9 +159,9 @@ Partial Public Class AdvBOMToolsForSW
         End If
         Dim temp As New ComboBox
         GetBasicDataTemp(BOMType, temp)
-        For Each t As String In temp.Items
-            If g_MyMenu3 Is Nothing OrElse g_MyMenu3.Length = 0 OrElse Array.IndexOf(g_MyMenu3, t) >= 0 Then ComboBoxBOMName.Items.Add(t)
-        Next
+        Dim names() As String = temp.Items.Cast(Of String).ToArray
+        Dim mine() As String = names.Where(Function(t) g_MyMenu3 IsNot Nothing AndAlso Array.IndexOf(g_MyMenu3, t) >= 0).ToArray
+        ComboBoxBOMName.Items.AddRange(If(mine.Length > 0, mine, names))
         If ComboBoxBOMName.Items.Count <> 0 Then
             ComboBoxBOMName.Text = ComboBoxBOMName.Items(0)
         Else
