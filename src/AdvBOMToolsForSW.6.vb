@@ -194,8 +194,8 @@ Partial Public Class AdvBOMToolsForSW
                         ' OpenCompFile opens the selected component, and it then becomes the
                         ' active document.
                         CObj(swAssy).OpenCompFile()
-                        swAssy = swApp.ActiveDoc
-                        If swAssy Is Nothing Then
+                        swModel = swApp.ActiveDoc
+                        If swModel Is Nothing Then
                         Else
                             g_configName = swModel.GetConfigurationNames()   'BOM组件配置名称赋值
                             ' The checkbox picks between the per-configuration mark-and-save and a
@@ -207,6 +207,7 @@ Partial Public Class AdvBOMToolsForSW
                             End If
                             swApp.CloseDoc(ActCompPath)
                         End If
+                        swModel = swAssy
                     End If
                 End If
             Next

@@ -5,7 +5,7 @@ Imports System.Reflection
 ''' <summary>
 ''' Test helpers: starts the real main form (Main_Load runs on Show), calls its private members as the
 ''' program does, and answers every message box the code opens (recorded in Messages, answered with
-''' the box's default button) so that no test waits on a dialog.
+''' the box's default button, except "open the file?") so that no test waits on a dialog.
 ''' </summary>
 Public Module FormHarness
     Public Messages As New List(Of String)
@@ -30,8 +30,10 @@ Public Module FormHarness
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If f.GetType.Name.Contains("MessageBox") Then
                 Dim fld = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                Messages.Add(If(fld IsNot Nothing, CStr(fld.GetValue(f)), f.Text))
-                f.Close()
+                Dim text As String = If(fld IsNot Nothing, CStr(fld.GetValue(f)), f.Text)
+                Messages.Add(text)
+                ' "open the written file?" is declined: that would start an outside program.
+                If f.AcceptButton IsNot Nothing And Not text.Contains("是否打开") Then f.AcceptButton.PerformClick() Else f.Close()
             End If
         Next
     End Sub
