@@ -28,9 +28,10 @@ Partial Public Class AdvBOMToolsForSW
         ' Layout: 0 is the save root, 1 the reference folder, 2 the drawing folder, and 3 onward
         ' holds one entry per sort-folder column.
         ReDim g_PackGoFolders(2)
-        ' Clearing discards the template column list GetBOMTypeOption stored. From here, row 2
-        ' holds only the distinct column names used by the sort and rename rules.
-        g_BOM_Col_List = Nothing
+        ' Emptying discards the template column list GetBOMTypeOption stored. From here, row 2
+        ' holds only the distinct column names used by the sort and rename rules; column 0 stays
+        ' empty without a sort rule, so UBound works on the list everywhere.
+        ReDim g_BOM_Col_List(3, 0)
 
 
         g_PackGoFolders(0) = Path_BC
@@ -128,11 +129,11 @@ Partial Public Class AdvBOMToolsForSW
 
             ' Rename names are appended after the sort-folder names, so the indices already stored
             ' in g_SortFolders stay valid.
-            ReDim Preserve g_BOM_Col_List(3, UBound(g_BOM_Col_List, 2) + UBound(Data_Row))
+            ReDim Preserve g_BOM_Col_List(3, UBound(g_BOM_Col_List, 2) + UBound(Data_Row) + 1)
 
-            For i = 1 To UBound(Data_Row)
+            For i = 0 To UBound(Data_Row)
                 NewLine = True
-                For j As Integer = 0 To i - 1
+                For j As Integer = 0 To n
                     If GetLeftStr(Data_Row(i), ":", True) = g_BOM_Col_List(2, j) Then
                         NewLine = False
                         Exit For
