@@ -520,11 +520,11 @@ footer:
 
     Private Sub DataGridViewFiles_CellClickOrDoubleClickOrEnter(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridViewFiles.CellClick, DataGridViewFiles.CellDoubleClick, DataGridViewFiles.CellEnter
         Try
-            ' Mono raises CellEnter while a row is being added, before it has a current cell.
+            ' Mono raises CellEnter while a row is being added, before it has a current cell or values.
             If DataGridViewFiles.Rows.Count = 0 Or DataGridViewFiles.CurrentCell Is Nothing Then Exit Sub
             Dim myRowIndex As Integer = DataGridViewFiles.CurrentCell.RowIndex
             Dim myColumnIndex As Integer = DataGridViewFiles.CurrentCell.ColumnIndex
-            Dim extension As String = GetRightStr2(DataGridViewFiles.Rows(myRowIndex).Cells(0).Value, ".").ToUpper
+            Dim extension As String = GetRightStr2(DataGridViewFiles.Rows(myRowIndex).Cells(0).Value & "", ".").ToUpper
             ' Only assembly and part files have configurations. The extension is the text after
             ' the last "." in column 0.
             If extension <> "SLDASM" And extension <> "SLDPRT" Then Exit Sub
