@@ -29,14 +29,14 @@ Partial Public Class AdvBOMToolsForSW
 
                 ' The paged variants also need G_RegEdition(2). Without it they fall through to
                 ' the plain export.
-                If InStr(g_BOM_Col_Option(11).ToUpper, "[PAGEROWS=") And InStr(g_BOM_Col_Option(11).ToUpper, "[PAGECOPY=") Then
+                If InStr(g_BOM_Col_Option(11).ToUpper, "[PAGEROWS=") > 0 And InStr(g_BOM_Col_Option(11).ToUpper, "[PAGECOPY=") > 0 Then
                     If G_RegEdition(2) Then
                         WriteExcelRegBF()
                         Exit Sub
                     End If
                 End If
 
-                If InStr(g_BOM_Col_Option(11).ToUpper, "[PAGEROWS=") And (InStr(g_BOM_Col_Option(11).ToUpper, "[HEADER=") Or InStr(g_BOM_Col_Option(11).ToUpper, "[FOOTER=")) Then
+                If InStr(g_BOM_Col_Option(11).ToUpper, "[PAGEROWS=") > 0 And (InStr(g_BOM_Col_Option(11).ToUpper, "[HEADER=") Or InStr(g_BOM_Col_Option(11).ToUpper, "[FOOTER=")) > 0 Then
                     If G_RegEdition(2) Then
                         WriteExcelRegBF2()
                         Exit Sub

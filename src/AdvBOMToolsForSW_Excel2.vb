@@ -19,7 +19,7 @@ Partial Public Class AdvBOMToolsForSW
                 WriteExcelByResize(savepath)
                 Exit Sub
             End If
-            If InStr(g_BOM_Col_Option(11).ToUpper(), "[PAGEROWS=") And InStr(g_BOM_Col_Option(11).ToUpper(), "[PAGECOPY=") Then
+            If InStr(g_BOM_Col_Option(11).ToUpper(), "[PAGEROWS=") > 0 And InStr(g_BOM_Col_Option(11).ToUpper(), "[PAGECOPY=") > 0 Then
                 ' Paged output runs only when this edition flag is set; otherwise the plain write
                 ' below is used.
                 If PublicVariables.G_RegEdition(2) Then
@@ -27,7 +27,7 @@ Partial Public Class AdvBOMToolsForSW
                     Exit Sub
                 End If
             End If
-            If InStr(g_BOM_Col_Option(11).ToUpper(), "[PAGEROWS=") And (InStr(g_BOM_Col_Option(11).ToUpper(), "[HEADER=") Or InStr(g_BOM_Col_Option(11).ToUpper(), "[FOOTER=")) Then
+            If InStr(g_BOM_Col_Option(11).ToUpper(), "[PAGEROWS=") > 0 And (InStr(g_BOM_Col_Option(11).ToUpper(), "[HEADER=") Or InStr(g_BOM_Col_Option(11).ToUpper(), "[FOOTER=")) > 0 Then
                 If PublicVariables.G_RegEdition(2) Then
                     WriteExcelPages()
                     Exit Sub
