@@ -50,7 +50,7 @@ Partial Public Class AdvBOMToolsForSW
         End If
 
         If myOpenDialog.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-            myFileinput = myOpenDialog.FileName.ToString
+            myFileinput = Replace(myOpenDialog.FileName.ToString, "/", "\")
         End If
         myOpenDialog.Dispose()
         myOpenDialog = Nothing
@@ -65,7 +65,7 @@ Partial Public Class AdvBOMToolsForSW
             ' The dialog result is not checked, so the path returned is whatever SelectedPath
             ' holds after the dialog closes.
             FolderBrowserDialog.ShowDialog()
-            newfolder = FolderBrowserDialog.SelectedPath
+            newfolder = Replace(FolderBrowserDialog.SelectedPath, "/", "\")
             If newfolder = "" Then
                 Exit Function
             Else

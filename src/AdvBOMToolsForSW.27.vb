@@ -553,7 +553,7 @@ Partial Public Class AdvBOMToolsForSW
             Dim FolderBrowseDialog As FolderBrowserDialog = New FolderBrowserDialog
             FolderBrowseDialog.SelectedPath = strSelectedFolder
             FolderBrowseDialog.ShowDialog()
-            strSelectedFolder = FolderBrowseDialog.SelectedPath
+            strSelectedFolder = Replace(FolderBrowseDialog.SelectedPath, "/", "\")
 
             ' SelectedPath starts empty, so an empty result means the dialog was cancelled.
             If strSelectedFolder = "" Then

@@ -371,8 +371,10 @@ Partial Public Class AdvBOMToolsForSW
                     SheetSum(2, SheetSumRow + skyJ + 1) = strCfgName(skyJ)
                     SheetSum(3, SheetSumRow + skyJ + 1) = SheetSum(3, SheetSumRow)
 
+                    ' The kept row already shows the row's own configuration, so its duplicate
+                    ' becomes the file-level row (configuration "").
                     If strCfgName(skyJ).ToUpper = g_BOM_Sum(i, 2).ToUpper Then
-                        SheetSum(2, SheetSumRow + 1) = ""
+                        SheetSum(2, SheetSumRow + skyJ + 1) = ""
                     End If
 
 

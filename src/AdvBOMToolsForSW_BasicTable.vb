@@ -602,7 +602,7 @@ NEXTi:
             .InitialDirectory = defaultpath
         End With
         If [Of].ShowDialog() = Windows.Forms.DialogResult.OK Then
-            filepath = [Of].FileName.ToString
+            filepath = Replace([Of].FileName.ToString, "/", "\")
         End If
         [Of].Dispose()
         [Of] = Nothing
