@@ -430,6 +430,7 @@ Partial Public Class AdvBOMToolsForSW
 
     Private Sub ComBoxBOMDel_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComBoxBOMDel.SelectedIndexChanged
         Try
+            If Me.DataGridViewBOMOpt.Rows.Count = 0 Then INIT_BOMInfo() '选项行由INIT_BOMInfo建立，主页尚未读取过模板时先建立
             Me.DataGridViewBOMList.Rows.Clear()
             Me.DataGridViewBOMList.Columns.Clear()
             Dim ArrBomDefine(,) As String = Nothing

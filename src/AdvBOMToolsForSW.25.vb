@@ -290,7 +290,7 @@ Partial Public Class AdvBOMToolsForSW
                 .Title = "选择数据文件（Excel格式）"
             End With
             If openFileDialog1.ShowDialog() = DialogResult.OK Then
-                TextCheckList.Text = openFileDialog1.FileName
+                TextCheckList.Text = openFileDialog1.FileName.Replace("/", "\")
             End If
             openFileDialog1.Dispose()
             openFileDialog1 = Nothing
@@ -528,10 +528,10 @@ Partial Public Class AdvBOMToolsForSW
                 If MatchCount <> 0 Then
                     For i = 0 To MatchCount - 1
                         DataGridViewCheckList.Rows.Add()
-                        DataGridViewCheckList.Rows(i).Cells(0).Value = MatchTest.Rows(i).Item(0)
-                        DataGridViewCheckList.Rows(i).Cells(1).Value = MatchTest.Rows(i).Item(1)
-                        DataGridViewCheckList.Rows(i).Cells(2).Value = MatchTest.Rows(i).Item(2)
-                        DataGridViewCheckList.Rows(i).Cells(3).Value = MatchTest.Rows(i).Item(3)
+                        DataGridViewCheckList.Rows(i).Cells(0).Value = MatchTest.Rows(i).Item(0).ToString
+                        DataGridViewCheckList.Rows(i).Cells(1).Value = MatchTest.Rows(i).Item(1).ToString
+                        DataGridViewCheckList.Rows(i).Cells(2).Value = MatchTest.Rows(i).Item(2).ToString
+                        DataGridViewCheckList.Rows(i).Cells(3).Value = MatchTest.Rows(i).Item(3).ToString
                     Next
                 End If
                 ' Stops the blank new-row line from showing after the data rows.

@@ -589,10 +589,12 @@ Module PublicVariables
                                   ByVal ErrPlace As String,
                                   Optional sqlFile As String = "") As Integer     '''0-->error
         ' Returns the affected row count, which is 0 both on error and when nothing matched.
-        ' Unlike QuerySQLite, sqlFile is used as given and the password is always G_Password.
+        ' sqlFile is found as in QuerySQLite (a bare name sits beside the program); the password
+        ' is always G_Password.
         Dim datat As Integer = 0
         Dim dbFile As String = Application.StartupPath & "\" & G_Config
         If sqlFile <> "" Then dbFile = sqlFile
+        If InStr(dbFile, "\") = 0 Then dbFile = Application.StartupPath & "\" & sqlFile
 
         sqlStr = Replace(sqlStr, "(N'", "('")
         sqlStr = Replace(sqlStr, "=N'", "='")
