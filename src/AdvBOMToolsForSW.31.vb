@@ -83,9 +83,31 @@ Partial Public Class AdvBOMToolsForSW
                 Next
             End If
 
-            If g_PreView Then PreViewTable(g_BomOut) Else If g_BOM_Type = "ERP" Then ERPOut(ComboBoxBOMType2.Text = "到中间表") Else WriteExcel()
+            If g_PreView Then PreViewTable(g_BomOut) Else If g_BOM_Type = "ERP" Then ERPOut(ComboBoxBOMType2.Text = "到中间表") Else If G_S_Sql Then WriteCustomSQL() Else WriteExcel()
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "错误位置：CreateReport")
+        End Try
+    End Sub
+
+    '写入SQL数据表（S_Sql，不写入Excel文件）：模板表名g_BOM_Col_Option(5)，列为模板列头，即CreateCustomSQLTable所建；
+    '与Update_SQL的"CustomSQL"相同，只写MSSQL数据库
+    Private Sub WriteCustomSQL()
+        If G_S_SaveSQL = False Then Exit Sub
+        Try
+            Dim names As String = "", pars As String = ""
+            For k As Integer = 0 To UBound(g_BOM_Col_List, 2)
+                names &= ", [" & g_BOM_Col_List(0, k) & "]" : pars &= ", @p" & (k + 2)
+            Next
+            For i As Integer = 0 To UBound(g_BomOut, 1)
+                Dim values As New List(Of Object) From {g_BOM_Col_Option(12), G_ComName}
+                For k As Integer = 0 To UBound(g_BOM_Col_List, 2)
+                    values.Add(If(g_BomOut(i, g_BOM_SYSCol + k + 1), ""))
+                Next
+                ExecuteParamSQL("INSERT INTO " & g_BOM_Col_Option(5) & " (TMName, DBName" & names & ") VALUES (@p0, @p1" & pars & ")", "", values.ToArray)
+            Next
+            MsgBox("数据写入完成！")
+        Catch ex As Exception
+            MsgBox(ex.Message & vbCrLf & "错误位置：WriteCustomSQL")
         End Try
     End Sub
 

@@ -55,6 +55,24 @@ Public Class ReportTests
         ExecuteSQLite(text, "ReportTests")
     End Sub
 
+    <Fact>
+    Public Sub SqlOptionSendsTheRowsToTheServerTableInsteadOfExcel()
+        Dim form = Start("结构BOM模板.xlsx", "结构BOM")
+        Try
+            Run(form, "AddFileRow", data & "TOP.SLDASM")
+            form.txtServer.Text = "127.0.0.1" : form.txtDatabase.Text = "SKSoftware" : form.txtUser.Text = "sa" : form.txtPassword.Text = "x"
+            form.S_Sql.Checked = True : form.CheckUdb.Checked = True : form.RadioSqlDb.Checked = True
+            Run(form, "SetSettingGlobals")
+            Messages.Clear()
+            Run(form, "btnCreateReport_Click", Nothing, EventArgs.Empty)
+            Assert.Contains(Messages, Function(m) m.Contains("错误位置：WriteCustomSQL"))
+            Assert.False(File.Exists(data & "TOP.xlsx"))
+        Finally
+            G_S_SaveSQL = False
+            form.Close()
+        End Try
+    End Sub
+
     <Theory>
     <InlineData(True)>
     <InlineData(False)>
