@@ -55,11 +55,12 @@ Partial Public Class AdvBOMToolsForSW
                 n = n + 1
                 ReDim Preserve g_SortFolders(2, n)
 
-                g_SortFolders(0, i) = GetLeftStr(Data_Row(i), ":", True)
-                g_SortFolders(1, i) = GetRightStr(Data_Row(i), ":", True)
-                g_SortFolders(2, i) = g_SortFolders(1, i)
-                If InStr(g_SortFolders(1, i), "[") <> 0 Then
-                    GetSortFolderName(i)
+                g_SortFolders(0, n) = GetLeftStr(Data_Row(i), ":", True)
+                g_SortFolders(1, n) = GetRightStr(Data_Row(i), ":", True)
+                g_SortFolders(2, n) = g_SortFolders(1, n)
+                If InStr(g_SortFolders(1, n), "[") <> 0 Then
+                    GetSortFolderName(n)
+                    n = UBound(g_SortFolders, 2)
                 End If
             Next
 

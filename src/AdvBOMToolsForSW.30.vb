@@ -49,6 +49,7 @@ Partial Public Class AdvBOMToolsForSW
             ShowCheckListName()
             If Err = "NewReg" Then Err = "" : Exit Sub
             If ComboBoxTask.Text = "输出报表" Then BOMType1() Else ComboBoxTask.Text = "输出报表"
+            txtBorwse.Text = GetOption("SK_Settings", txtBorwse.Name, txtBorwse.Text)
             If sender Is Me AndAlso GetCommandLine() Then RunCommandLine()
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "错误位置：Main_Load")
@@ -121,7 +122,9 @@ Partial Public Class AdvBOMToolsForSW
             CutCheckBox.Enabled = G_RegEdition(2)
             PrintCheckBox.Enabled = G_RegEdition(3)
             S_Sql.Enabled = G_RegEdition(3)
+            CheckUdb.Enabled = G_RegEdition(3)
         End If
+        Test.Enabled = True : CreateDB.Enabled = True
         btnCreateReport.Enabled = (G_Trial <> -1)
     End Sub
 
@@ -175,6 +178,7 @@ Partial Public Class AdvBOMToolsForSW
         g_BOM_Name = ComboBoxBOMName.Text
         If ComboBoxBOMType2.Text = "单位修改" Then Exit Sub
         GetBOMTypeOption()
+        If ComBoxBOMDel.Text <> "" Then ComBoxBOMDel_SelectedIndexChanged(ComBoxBOMDel, EventArgs.Empty) '模板设置仍显示其所选模板
     End Sub
 
     '模板设置：按报表类型列出模板（含扩展名）

@@ -24,6 +24,7 @@ Partial Public Class AdvBOMToolsForSW
             Exit Sub
         End If
 
+        SetOption("SK_Settings", txtBorwse.Name, txtBorwse.Text)
         g_Now = Now : g_NowStr = GetDateStr(g_Now, "-")
         g_BOM_OK = True
         ReDim g_ErrPath(1, 0)
@@ -116,6 +117,7 @@ Partial Public Class AdvBOMToolsForSW
         g_BomOut = Nothing
         If g_BOM_OK = False Or g_BOM_Tree Is Nothing Then Exit Sub
         INIT_BOMInfo() '按当前选项重新解析过滤、汇总条件
+        If ComBoxBOMDel.Text <> "" Then ComBoxBOMDel_SelectedIndexChanged(ComBoxBOMDel, EventArgs.Empty)
         GetExcludeBOM()
         Dim bom(,) As String
         If g_BOM_Type = "Sum" Then

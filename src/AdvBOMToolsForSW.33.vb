@@ -202,6 +202,7 @@ Partial Public Class AdvBOMToolsForSW
                 If UBound(g_cmd_list) >= 3 Then TMName = g_cmd_list(3)
             End If
             file = Replace(file, "/", "\")
+            If IO.File.Exists(TMName) Then txtBorwse.Text = TMName : TMName = GetLeftStr2(GetRightStr2(TMName, "\", True), ".", True)
             If BOMType = "" And GetDocType(file) = SwDmDocumentType.swDmDocumentDrawing Then BOMType = "图纸明细"
             If BOMType = "图纸明细" And TMName = "" Then TMName = S_DrwBOMTMName.Text
             For Each task As String In ComboBoxTask.Items

@@ -56,8 +56,10 @@ Partial Public Class AdvBOMToolsForSW
         If g_BOM_OK = False Or G_S_Cfg Then Exit Sub
         For i = 0 To UBound(g_BOM_Sum, 1)
             If G_S_Prp Then g_BOM_Sum(i, 2) = If(G_S_CfgName = "自定义", "", G_S_CfgName)
+            '文件无该配置时属性留空（工程图按文件读取）
+            Dim noCfg As Boolean = G_S_Prp AndAlso g_BOM_Sum(i, 2) <> "" AndAlso GetDocType(g_BOM_Sum(i, 0)) <> SwDmDocumentType.swDmDocumentDrawing AndAlso Array.IndexOf(GetFileConfigNames(g_BOM_Sum(i, 0)), g_BOM_Sum(i, 2)) < 0
             For j = 0 To UBound(g_BOM_Col_List, 2)
-                If IsPrpCol(j) Then g_BOM_Sum(i, g_BOM_SYSCol + j + 1) = GetFileProp(g_BOM_Sum(i, 0), g_BOM_Col_List(2, j), g_BOM_Sum(i, 2), False)
+                If IsPrpCol(j) Then g_BOM_Sum(i, g_BOM_SYSCol + j + 1) = If(noCfg, "", GetFileProp(g_BOM_Sum(i, 0), g_BOM_Col_List(2, j), g_BOM_Sum(i, 2), False))
             Next
             If g_BOM_Col_Config <> 0 Then g_BOM_Sum(i, g_BOM_SYSCol + g_BOM_Col_Config) = g_BOM_Sum(i, 2)
         Next

@@ -112,6 +112,28 @@ Public Class ImportTests
     End Sub
 
     <Fact>
+    Public Sub ExportWithANamedConfigurationLeavesTheCellsOfAFileWithoutItEmpty()
+        Dim dir = CopyData("import")
+        Dim form = ImportForm("属性导入", "", Sub(f)
+                                                f.S_Prp.Checked = True
+                                                f.S_CfgName.Text = "默认"
+                                            End Sub)
+        Try
+            form.btnAddFiles.Enabled = False
+            form.DataGridViewFiles.Rows.Add(dir & "parts\")
+            form.txtBorwse.Text = dir & "template.xlsx"
+            form.txtSave.Text = dir & "parts.xlsx"
+            Start(form)
+            Assert.DoesNotContain(Messages, Function(m) m.Contains("错误位置"))
+            Dim rows = ReadTable(dir & "parts.xlsx").OrderBy(Function(r) r(0)).ToList()
+            Assert.Equal({dir & "parts\P1.SLDPRT", "默认", "B-001", "", ""}, rows(0))
+            Assert.Equal({dir & "parts\P2.SLDPRT", "默认", "", "", ""}, rows(1))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub WithoutConfigurationOptionsEveryConfigurationHasItsRowAndOnlyEditedCellsAreWrittenThroughOfficeOpenXml()
         Dim dir = CopyData("import")
         Dim form = ImportForm("属性导入", "", Sub(f)

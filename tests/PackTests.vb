@@ -60,6 +60,24 @@ Public Class PackTests
     End Sub
 
     <Fact>
+    Public Sub SortRuleWithCheckListFollowedByAnotherEntryKeepsEveryListFolder()
+        Dim dir = CopyData("pack")
+        Dim form = PackForm(dir, Sub(f)
+                                     For Each row In {"钣金件', '01-钣金", "机加件', '02-机加"}
+                                         ExecuteSQLite("INSERT INTO SK_BOM_CheckList (MatchedRule, MatchedValue, CorrespondingValue, TBName) VALUES ('0', '" & row & "', '分类.xlsx')", "PackTests")
+                                     Next
+                                     f.S_Sort.Checked = True : f.S_SortFolder.Text = "类型:[分类.xlsx]/类型:标准件"
+                                     f.S_Rename.Checked = False
+                                 End Sub)
+        Try
+            Pack(form)
+            Assert.Equal({"01-钣金\PLATE.SLDPRT", "02-机加\SHAFT.SLDPRT", "TOP.SLDASM", "参考文件\SUB.SLDASM", "图纸文件\PLATE.SLDDRW", "标准件\BOLT.SLDPRT"}, PackedFiles(dir))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub WithoutSortAndRenameRulesEverythingButTheAssemblyGoesToTheReferenceFolder()
         Dim dir = CopyData("pack")
         Dim form = PackForm(dir, Sub(f)

@@ -138,6 +138,69 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub RegisteredStartEnablesTheSqlServerControlsAndTheTestReachesTheServer()
+        Dim form = StartForm()
+        Try
+            G_RegOK = True
+            G_RegEdition = {True, True, True, True, True}
+            Run(form, "FunctionalModule")
+            Assert.True(form.CheckUdb.Enabled And form.Test.Enabled And form.CreateDB.Enabled)
+            form.CheckUdb.Checked = True
+            form.txtServer.Text = "127.0.0.1" : form.txtUser.Text = "sa" : form.txtPassword.Text = "x"
+            Messages.Clear()
+            Run(form, "Test_Click", form.Test, EventArgs.Empty)
+            Assert.Single(Messages)
+            Assert.StartsWith("连接SQL数据库【127.0.0.1\", Messages(0))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    ''' <summary>The template workbook chosen on 主页 in one start is known to a later start from the command line (the
+    ''' program itself, run with the drawing's path as the drawing add-in does), which writes the drawing list unattended.</summary>
+    <Fact>
+    Public Sub CommandLineStartWritesTheDrawingListWithTheTemplateChosenInAnEarlierStart()
+        Dim data = CopyData("report"), exeDir = Path.GetDirectoryName(GetType(AdvBOMToolsForSW).Assembly.Location)
+        Dim form = StartForm(), output As String
+        Try
+            G_RegOK = True
+            G_RegEdition = {True, True, True, True, True}
+            form.TextExcel.Text = data & "图纸明细模板.xlsx"
+            form.ComBoxBOMSet.Text = "图纸明细"
+            Run(form, "UpdateBOMtoSQL_Click", Nothing, EventArgs.Empty)
+            form.S_DrwBOMTMName.Text = "图纸明细模板"
+            Run(form, "Save_Click", Nothing, EventArgs.Empty)
+            form.ComboBoxBOMType2.Text = "图纸明细"
+            form.txtBorwse.Text = data & "图纸明细模板.xlsx"
+            Run(form, "AddFileRow", data & "TOP.SLDDRW")
+            Run(form, "btnCreateReport_Click", Nothing, EventArgs.Empty)
+            output = Replace(form.txtSave.Text, "\", "/")
+        Finally
+            form.Close()
+        End Try
+        File.Delete(output)
+        File.Copy(Path.Combine(Application.StartupPath, G_Config), Path.Combine(exeDir, G_Config), True)
+
+        Dim program = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mono", """" & Path.Combine(exeDir, "AdvBOMToolsForSW.exe") & """ """ & data & "TOP.SLDDRW""") With {.UseShellExecute = False})
+        Dim rows As String() = Nothing
+        Try
+            For wait = 1 To 240
+                Threading.Thread.Sleep(500)
+                Try
+                    Using p As New OfficeOpenXml.ExcelPackage(New FileInfo(output))
+                        rows = Enumerable.Range(4, 2).Select(Function(r) p.Workbook.Worksheets(1).Cells(r, 3).Text).ToArray
+                    End Using
+                    If rows(0) <> "" Then Exit For
+                Catch ex As Exception When wait < 240
+                End Try
+            Next
+        Finally
+            If Not program.HasExited Then program.Kill()
+        End Try
+        Assert.Equal({"总图", "明细"}, rows)
+    End Sub
+
+    <Fact>
     Public Sub CommandLineFromADrawingAddInListsTheDrawingForTheDrawingList()
         Dim form = StartForm()
         Try

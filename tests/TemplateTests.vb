@@ -100,6 +100,33 @@ Public Class TemplateTests
     End Sub
 
     <Fact>
+    Public Sub ChoosingAnotherTemplateOnMainPageLeavesTheShownTemplateWholeForSaving()
+        Dim form = Start()
+        Try
+            Import(form, "结构BOM模板.xlsx", "结构BOM")
+            Import(form, "汇总BOM模板.xlsx", "汇总BOM")
+            Assert.Equal("汇总BOM模板.xlsx", form.ComBoxBOMDel.Text)
+            form.ComboBoxTask.Text = "输出报表"
+            form.ComboBoxBOMType2.Text = "结构BOM"
+            form.ComboBoxBOMName.Text = "结构BOM模板"
+            Run(form, "BOMName")
+            Assert.Equal(6, form.DataGridViewBOMList.ColumnCount)
+            Run(form, "保存模板设置ToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(5, Rows("SELECT * FROM SK_BOM_List WHERE TMName = '汇总BOM模板.xlsx'"))
+            Assert.Equal("结构BOM模板.xlsx", CType(Field(form, "g_BOM_Col_Option"), String())(12))
+
+            Messages.Clear()
+            form.ComboBoxBOMType2.Text = "汇总BOM"
+            form.ComboBoxBOMName.Text = "汇总BOM模板"
+            Run(form, "BOMName")
+            Assert.Empty(Messages)
+            Assert.Equal(5, CType(Field(form, "g_BOM_Col_List"), String(,)).GetLength(1))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub EditedColumnsAreSavedAndReadBack()
         Dim form = Start()
         Try
