@@ -317,15 +317,17 @@ Partial Public Class AdvBOMToolsForSW
             End If
             Me.DataGridViewTable.Rows.Clear()
             If Rowcount <> 0 Then
-                For i As Integer = 0 To Rowcount - 1
+                ' The grid shows the rows kept in g_DataGridViewTable (one per code with "--"),
+                ' at most the 100 the message mentions.
+                For i As Integer = 0 To Math.Min(Me.g_DataGridViewTable.Rows.Count, 100) - 1
                     Me.DataGridViewTable.Rows.Add()
-                    Me.DataGridViewTable.Rows(i).Cells(1).Value = dt.Rows(i)(0).ToString
+                    Me.DataGridViewTable.Rows(i).Cells(1).Value = Me.g_DataGridViewTable.Rows(i)(1).ToString
                     For j As Integer = 1 To Colcount - 1
                         If InStr(g_BasicDataTable(1, j - 1), "$日期") Then
-                            Me.DataGridViewTable.Rows(i).Cells(j + 1).Value = GetFormatDate(dt.Rows(i)(j).ToString, "/")
+                            Me.DataGridViewTable.Rows(i).Cells(j + 1).Value = GetFormatDate(Me.g_DataGridViewTable.Rows(i)(j + 1).ToString, "/")
                         Else
 
-                            Me.DataGridViewTable.Rows(i).Cells(j + 1).Value = dt.Rows(i)(j).ToString
+                            Me.DataGridViewTable.Rows(i).Cells(j + 1).Value = Me.g_DataGridViewTable.Rows(i)(j + 1).ToString
                         End If
                     Next
                 Next
@@ -542,6 +544,8 @@ NEXTi:
 
         Try
             g_cmd_str = Command()
+            ' A single path comes quoted when it holds spaces; the quotes are no part of the path.
+            If InStr(g_cmd_str, "|") = 0 Then g_cmd_str = Replace(g_cmd_str, """", "")
             '判断字符串内有没有"|"，有的话分解条目
             If InStr(g_cmd_str, "|") Then
                 '字符串为 "方法|路径|文件名|其他内容"

@@ -261,4 +261,24 @@ Public Class TemplateTests
             form.Close()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub SearchWithDefaultVersionCellShowsOneRowPerCode()
+        Dim form = Start()
+        Try
+            Import(form, "物料模板.xlsx", "物料信息")
+            form.TabControlMain.SelectedTab = form.TabPageTable
+            form.TabControlData.SelectedTab = form.TabPageMat
+            form.InputExcel.Text = dir & "物料表.xlsx"
+            Run(form, "btnBrowseExcel_Click", Nothing, EventArgs.Empty)
+            ' a second version C of MT-100 next to version B
+            ExecuteSQLite("INSERT INTO MatData SELECT * FROM MatData WHERE rowid = 3", "t", G_MatDb)
+            ExecuteSQLite("UPDATE MatData SET 版本 = 'C' WHERE rowid = 4", "t", G_MatDb)
+            Assert.Equal("--", form.DataGridViewTitle.Rows(0).Cells(3).Value)
+            Run(form, "SearchBasicData", 1)
+            Assert.Equal({"GB-001", "GB-002", "MT-100"}, form.DataGridViewTable.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(2).Value)))
+        Finally
+            form.Close()
+        End Try
+    End Sub
 End Class
