@@ -157,9 +157,12 @@ Public Class SettingsTests
     End Sub
 
     ''' <summary>The template workbook chosen on 主页 in one start is known to a later start from the command line (the
-    ''' program itself, run with the drawing's path as the drawing add-in does), which writes the drawing list unattended.</summary>
-    <Fact>
-    Public Sub CommandLineStartWritesTheDrawingListWithTheTemplateChosenInAnEarlierStart()
+    ''' program itself, run with the drawing's path as the drawing add-in does, or quoted as Windows passes it), which
+    ''' writes the drawing list unattended.</summary>
+    <Theory>
+    <InlineData("")>
+    <InlineData("\""")>
+    Public Sub CommandLineStartWritesTheDrawingListWithTheTemplateChosenInAnEarlierStart(quote As String)
         Dim data = CopyData("report"), exeDir = Path.GetDirectoryName(GetType(AdvBOMToolsForSW).Assembly.Location)
         Dim form = StartForm(), output As String
         Try
@@ -181,7 +184,7 @@ Public Class SettingsTests
         File.Delete(output)
         File.Copy(Path.Combine(Application.StartupPath, G_Config), Path.Combine(exeDir, G_Config), True)
 
-        Dim program = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mono", """" & Path.Combine(exeDir, "AdvBOMToolsForSW.exe") & """ """ & data & "TOP.SLDDRW""") With {.UseShellExecute = False})
+        Dim program = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mono", """" & Path.Combine(exeDir, "AdvBOMToolsForSW.exe") & """ """ & quote & data & "TOP.SLDDRW" & quote & """") With {.UseShellExecute = False})
         Dim rows As String() = Nothing
         Try
             For wait = 1 To 240
