@@ -177,6 +177,7 @@ Partial Public Class AdvBOMToolsForSW
         End If
         If OpenSW = True Then
             If swApp Is Nothing Then
+                MsgBox("SolidWorks启动失败。" & vbNewLine & "错误位置：ConnectSldWorks-" & AutoStartStatus)
             End If
         End If
     End Sub
@@ -338,16 +339,17 @@ Partial Public Class AdvBOMToolsForSW
                 Next
             Else
                 ' In this mode X is shown transposed: its first dimension becomes grid columns and
-                ' its second becomes rows. No hidden key column is added.
+                ' its second becomes rows. No hidden key column is added. Columns are headed by
+                ' the source row number, and each row carries its column name in column 1.
                 Err = 2.2
                 For j As Integer = 0 To UBound(X, 1)   '--------将excel的列(第一行表头)-------- 
                     DataGridViewPreView1.Columns.Add(New DataGridViewTextBoxColumn())
-                    DataGridViewPreView1.Columns(j + 2).HeaderText = g_BOM_Col_List(0, j)  '在grid中添加项目标题
+                    DataGridViewPreView1.Columns(j + 2).HeaderText = j  '在grid中添加项目标题
                 Next
                 For i As Integer = 0 To UBound(X, 2)   '--------将excel内容的二维数组里行数排个循环--------
                     DataGridViewPreView1.Rows.Add()        '在最末元素后添加空行
                     DataGridViewPreView1.Rows(i).Cells(0).Value = True
-                    DataGridViewPreView1.Rows(i).Cells(1).Value = i
+                    DataGridViewPreView1.Rows(i).Cells(1).Value = g_BOM_Col_List(0, i)
                     For j As Integer = 0 To UBound(X, 1)   '--------将excel内容的二维数组里列数排个循环--------
                         DataGridViewPreView1.Rows(i).Cells(j + 2).Value = X(j, i)
                     Next
