@@ -191,6 +191,8 @@ Partial Public Class AdvBOMToolsForSW
                 ' prefix to recover the table name.
                 tmpERPITEM = Split(ExportDB_Name, "/") '切割中间表名
                 ERPITEM.Text = "基础物料-" & tmpERPITEM(0)
+                ' A table the template does not list gets its label back without a table name.
+                ERPBOM.Text = "层级BOM" : ERPBOM2.Text = "BOM主表"
                 If UBound(tmpERPITEM, 1) > 0 Then
                     ERPBOM.Text = "层级BOM-" & tmpERPITEM(1)
                     If UBound(tmpERPITEM, 1) > 1 Then
