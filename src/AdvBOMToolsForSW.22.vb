@@ -62,9 +62,8 @@ Partial Public Class AdvBOMToolsForSW
         Dim newfolder As String = ""
 
         Try
-            ' The dialog result is not checked, so the path returned is whatever SelectedPath
-            ' holds after the dialog closes.
-            FolderBrowserDialog.ShowDialog()
+            ' A cancelled dialog returns "", even though SelectedPath still holds the last choice.
+            If FolderBrowserDialog.ShowDialog() <> DialogResult.OK Then Exit Function
             newfolder = Replace(FolderBrowserDialog.SelectedPath, "/", "\")
             If newfolder = "" Then
                 Exit Function
@@ -610,7 +609,7 @@ footer:
             ' The focus moves to the combo, so the next CellLeave commits its text.
             vlist.Focus()
         Catch ex As Exception
-            MessageBox.Show(Err.ToString())
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 

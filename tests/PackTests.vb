@@ -128,4 +128,20 @@ Public Class PackTests
             form.Close()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub CancelledFolderDialogLeavesThePackFolder()
+        Dim dir = CopyData("pack")
+        Dim form = PackForm(dir, Sub(f) f.FolderBrowserDialog.SelectedPath = Replace(dir, "\", "/") & "sub")
+        Dim cancel As New Timer With {.Interval = 300}
+        AddHandler cancel.Tick, Sub() Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType.Name = "DialogForm").ToList.ForEach(Sub(f) f.Close())
+        Try
+            cancel.Start()
+            Run(form, "btnPackgo_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(dir & "out\", form.txtPackSave.Text)
+        Finally
+            cancel.Dispose()
+            form.Close()
+        End Try
+    End Sub
 End Class
