@@ -31,8 +31,10 @@ Partial Public Class AdvBOMToolsForSW
                     " WHERE (TBName = N'" & Replace(ComboBoxCheckList.Text, "'", "''") & "') "
                 Update_SQL("", StrSQL, Err)
                 ' Rows.Count includes the blank new-row placeholder while AllowUserToAddRows is
-                ' True. CStr of an empty cell gives "", so such rows are stored as empty strings.
+                ' True; it is skipped. CStr of an empty cell gives "", so rows with empty cells
+                ' are stored as empty strings.
                 For i = 0 To DataGridViewCheckList.Rows.Count - 1
+                    If DataGridViewCheckList.Rows.Item(i).IsNewRow Then Continue For
                     StrSQL = "INSERT INTO SK_BOM_CheckList " & _
                         " (MatchedRule, MatchedValue, CorrespondingValue, ActualValue, TBName, DBName) " & _
                         " VALUES (N'" & Replace(CStr(DataGridViewCheckList.Rows.Item(i).Cells(0).Value), "'", "''") & "', N'" & _
@@ -217,7 +219,7 @@ Partial Public Class AdvBOMToolsForSW
                     TestSQLiteTable = True
                 End If
             Else
-                Call TestSQLTable(DBName, TableName, strConn)
+                TestSQLiteTable = TestSQLTable(DBName, TableName, strConn)
             End If
         Catch ex As Exception
             TestSQLiteTable = False
@@ -469,6 +471,7 @@ Partial Public Class AdvBOMToolsForSW
                 sqlConn = New SqlClient.SqlConnection(If(strPara, ""))
                 sqlConn.Open()
                 TestSQLDB = True
+                sqlConn.Close()
             Catch ex As Exception
                 If sqlConn IsNot Nothing Then sqlConn.Close()
                 TestSQLDB = False
