@@ -198,6 +198,7 @@ Partial Public Class AdvBOMToolsForSW
             conn = New SqlConnection(If(str_conn, ""))
             conn.Open()
             bSucess = True
+            conn.Close()
 
             If bSucess Then
                 g_SQL_TEST = True
@@ -567,7 +568,7 @@ Partial Public Class AdvBOMToolsForSW
             If DataGridViewFiles.Rows.Count <> 0 Then
                 For J = 0 To DataGridViewFiles.Rows.Count - 1
                     If (strSelectedFolder = DataGridViewFiles.Rows(J).Cells(0).Value) Then
-                        Exit For
+                        Exit Sub
                     End If
                 Next
             End If
