@@ -175,6 +175,7 @@ Partial Public Class AdvBOMToolsForSW
         '打开注册界面
         Dim RegDialog As New RegPage
         RegDialog.ShowDialog()
+        RegDialog.Dispose()
     End Sub
 
     Private Sub PictureBoxMain_Click(sender As Object, e As EventArgs) Handles PictureBoxMain.Click

@@ -19,6 +19,7 @@ Public Class MelvoViaSoft
     Private Sub LinkReg_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkReg.LinkClicked
         Dim myRegpage As New RegPage
         myRegpage.ShowDialog()
+        myRegpage.Dispose()
     End Sub
 
 End Class
