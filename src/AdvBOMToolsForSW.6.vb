@@ -120,12 +120,13 @@ Partial Public Class AdvBOMToolsForSW
                 End If
             Next
             ' The save and close run even when no row applied. After an exception the document
-            ' stays open and g_Batch stays False.
+            ' is closed unsaved and g_Batch stays False.
             RetBool = swModel.Save3(1, swErrors, swWarnings)
             swApp.CloseDoc(filepath)
             g_Batch = True
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "错误位置：ConfigModifyForFile")
+            swApp.CloseDoc(filepath)
         End Try
     End Sub
 
