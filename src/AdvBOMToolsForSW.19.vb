@@ -292,6 +292,7 @@ Partial Public Class AdvBOMToolsForSW
                                 ' before "-". It is replaced by the 1-based column index.
                                 If g_BOM_SumSort(j_mc) = g_BOM_Col_List(1, k) Or g_BOM_SumSort(j_mc) = GetLeftStr(g_BOM_Col_List(1, k), "-", True) Then
                                     g_BOM_SumSort(j_mc) = k + 1
+                                    Exit For
                                 End If
                             Next
                         Next
@@ -309,7 +310,7 @@ Partial Public Class AdvBOMToolsForSW
                     'BOM分组汇总后的SumRows
                     For k = 0 To UBound(g_BOM_TreeSort)
                         For i_mc = 0 To UBound(g_BOM_Col_List, 2)
-                            If g_BOM_TreeSort(k) = g_BOM_Col_List(1, i_mc) Or g_BOM_TreeSort(k) = GetLeftStr(g_BOM_Col_List(1, i_mc), "-", True) Then g_BOM_TreeSort(k) = i_mc + 1
+                            If g_BOM_TreeSort(k) = g_BOM_Col_List(1, i_mc) Or g_BOM_TreeSort(k) = GetLeftStr(g_BOM_Col_List(1, i_mc), "-", True) Then g_BOM_TreeSort(k) = i_mc + 1 : Exit For
                         Next
                     Next
 

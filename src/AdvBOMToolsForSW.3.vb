@@ -368,8 +368,8 @@ Partial Public Class AdvBOMToolsForSW
                     For j As Integer = 0 To UBound(g_BOM_Col_List, 2)
                         ' Sort keys become 1-based rows of g_BOM_Col_List. A key matches on
                         ' ColumnNo or on the part GetLeftStr returns before "-", so key "3"
-                        ' matches ColumnNo "3-1". Unmatched keys stay as text.
-                        If g_BOM_SumSort(i) = g_BOM_Col_List(1, j) Or g_BOM_SumSort(i) = GetLeftStr(g_BOM_Col_List(1, j), "-", True) Then g_BOM_SumSort(i) = j + 1
+                        ' matches ColumnNo "3-1"; the first match wins. Unmatched keys stay as text.
+                        If g_BOM_SumSort(i) = g_BOM_Col_List(1, j) Or g_BOM_SumSort(i) = GetLeftStr(g_BOM_Col_List(1, j), "-", True) Then g_BOM_SumSort(i) = j + 1 : Exit For
                     Next
                 Next
             End If
@@ -381,7 +381,7 @@ Partial Public Class AdvBOMToolsForSW
             If Microsoft.VisualBasic.Right(g_BOM_TreeSort(0), 1) = "/" Then g_BOM_TreeSort(0) = Microsoft.VisualBasic.Left(g_BOM_TreeSort(0), Len(g_BOM_TreeSort(0)) - 1)
             For i As Integer = 0 To UBound(g_BOM_TreeSort)
                 For j As Integer = 0 To UBound(g_BOM_Col_List, 2)
-                    If g_BOM_TreeSort(i) = g_BOM_Col_List(1, j) Or g_BOM_TreeSort(i) = GetLeftStr(g_BOM_Col_List(1, j), "-", True) Then g_BOM_TreeSort(i) = j + 1
+                    If g_BOM_TreeSort(i) = g_BOM_Col_List(1, j) Or g_BOM_TreeSort(i) = GetLeftStr(g_BOM_Col_List(1, j), "-", True) Then g_BOM_TreeSort(i) = j + 1 : Exit For
                 Next
             Next
             g_BOM_Title = Nothing

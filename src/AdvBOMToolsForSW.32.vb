@@ -109,7 +109,7 @@ Partial Public Class AdvBOMToolsForSW
                     g_BOM_SumSort = Split(g_BOM_Col_Option(7), ";")
                     For j_mc As Integer = 0 To UBound(g_BOM_SumSort)
                         For k As Integer = 0 To UBound(g_BOM_Col_List, 2)
-                            If g_BOM_SumSort(j_mc) = g_BOM_Col_List(1, k) Or g_BOM_SumSort(j_mc) = GetLeftStr(g_BOM_Col_List(1, k), "-", True) Then g_BOM_SumSort(j_mc) = k + 1
+                            If g_BOM_SumSort(j_mc) = g_BOM_Col_List(1, k) Or g_BOM_SumSort(j_mc) = GetLeftStr(g_BOM_Col_List(1, k), "-", True) Then g_BOM_SumSort(j_mc) = k + 1 : Exit For
                         Next
                     Next
                     g_BOM_Col_Option(8) = Replace(g_BOM_Col_Option(8), "；", ";")
@@ -118,7 +118,7 @@ Partial Public Class AdvBOMToolsForSW
                     If Strings.Right(g_BOM_TreeSort(0), 1) = "/" Then g_BOM_TreeSort(0) = Strings.Left(g_BOM_TreeSort(0), Len(g_BOM_TreeSort(0)) - 1)
                     For k As Integer = 0 To UBound(g_BOM_TreeSort)
                         For i_mc As Integer = 0 To UBound(g_BOM_Col_List, 2)
-                            If g_BOM_TreeSort(k) = g_BOM_Col_List(1, i_mc) Or g_BOM_TreeSort(k) = GetLeftStr(g_BOM_Col_List(1, i_mc), "-", True) Then g_BOM_TreeSort(k) = i_mc + 1
+                            If g_BOM_TreeSort(k) = g_BOM_Col_List(1, i_mc) Or g_BOM_TreeSort(k) = GetLeftStr(g_BOM_Col_List(1, i_mc), "-", True) Then g_BOM_TreeSort(k) = i_mc + 1 : Exit For
                         Next
                     Next
 
