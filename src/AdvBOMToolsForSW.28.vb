@@ -389,6 +389,10 @@ Partial Public Class AdvBOMToolsForSW
         Dim lTableType As Long
 
         varResult = bvConfig.GetComponents
+        If varResult Is Nothing Then
+            Exit Sub
+        End If
+        bvConfig.GetReferencesInformation2(varRefPaths, varConfigNames, Nothing, Nothing)
         lCount = UBound(varResult)
         lng = UBound(varRefPaths)
         ReDim sTablePath(lCount)
@@ -402,10 +406,6 @@ Partial Public Class AdvBOMToolsForSW
             vInst = swCompInfo7.ExcludeFromBOM
 
         Next
-
-        If varResult Is Nothing Then
-            Exit Sub
-        End If
 
         For Each swCompInfo7 In varResult
         Next
