@@ -435,8 +435,6 @@ Partial Public Class AdvBOMToolsForSW
             varConfigCustomName, varConfigCustomValues, varConfigResolvedValues,
             varConfigCustomTypes)
 
-            Documents.CloseDoc()
-
             ' ReDim Preserve can only resize the last dimension, so each component is a new record
             ' along dimension 2 and the fields stay on dimension 1. g_AllList_t must already be
             ' allocated here, because UBound on an unallocated array throws.
@@ -465,6 +463,9 @@ Partial Public Class AdvBOMToolsForSW
                 ' the assembly's own record, so the record order follows the assembly tree.
                 GetReferencesInfo1(dmConfiguration)
             End If
+            ' dmConfiguration was taken from this document, so the document is closed only after
+            ' the recursion has read it.
+            Documents.CloseDoc()
 
 
         Next
