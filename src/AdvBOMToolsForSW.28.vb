@@ -533,14 +533,14 @@ Partial Public Class AdvBOMToolsForSW
         ' here.
         dmTable = swDMDoc.GetTable(varReferencedTables(0))
 
-        swDMDoc.CloseDoc()
-
         Dim lRow As Integer
         Dim lCol As Integer
         Dim sValue As String = ""
         lRow = dmTable.GetRowCount
         lCol = dmTable.GetColumnCount
         dmTable.GetCellText(lRow - 4, 2, sValue)
+
+        swDMDoc.CloseDoc()
 
     End Sub
     Private Sub S_Sdb_CheckedChanged(sender As Object, e As EventArgs) Handles RadioSqlDb.CheckedChanged
