@@ -479,7 +479,7 @@ Partial Public Class AdvBOMToolsForSW
         Dim sPath As String           'SW file path
         Dim lTableType As Long         'the SW file type
         ' --- add more refer file
-        For nERow As Integer = 0 To UBound(g_FilesList, 2)
+        For nERow As Integer = 0 To UBound(g_FilesList, 1)
             sPath = g_FilesList(nERow, 0)
             lTableType = GetDocType(sPath)
 
