@@ -390,6 +390,10 @@ Partial Public Class AdvBOMToolsForSW
         Dim lTableType As Long
 
         varResult = bvConfig.GetComponents
+        If varResult Is Nothing Then
+            Exit Sub
+        End If
+        bvConfig.GetReferencesInformation2(varRefPaths, varConfigNames, Nothing, Nothing)
         lCount = UBound(varResult)
         lng = UBound(varRefPaths)
         ReDim sTablePath(lCount)
@@ -403,10 +407,6 @@ Partial Public Class AdvBOMToolsForSW
             vInst = swCompInfo7.ExcludeFromBOM
 
         Next
-
-        If varResult Is Nothing Then
-            Exit Sub
-        End If
 
         For Each swCompInfo7 In varResult
         Next
@@ -436,8 +436,6 @@ Partial Public Class AdvBOMToolsForSW
             varConfigCustomName, varConfigCustomValues, varConfigResolvedValues,
             varConfigCustomTypes)
 
-            Documents.CloseDoc()
-
             ' ReDim Preserve can only resize the last dimension, so each component is a new record
             ' along dimension 2 and the fields stay on dimension 1. g_AllList_t must already be
             ' allocated here, because UBound on an unallocated array throws.
@@ -466,6 +464,9 @@ Partial Public Class AdvBOMToolsForSW
                 ' the assembly's own record, so the record order follows the assembly tree.
                 GetReferencesInfo1(dmConfiguration)
             End If
+            ' dmConfiguration was taken from this document, so the document is closed only after
+            ' the recursion has read it.
+            Documents.CloseDoc()
 
 
         Next
@@ -479,7 +480,7 @@ Partial Public Class AdvBOMToolsForSW
         Dim sPath As String           'SW file path
         Dim lTableType As Long         'the SW file type
         ' --- add more refer file
-        For nERow As Integer = 0 To UBound(g_FilesList, 2)
+        For nERow As Integer = 0 To UBound(g_FilesList, 1)
             sPath = g_FilesList(nERow, 0)
             lTableType = GetDocType(sPath)
 
@@ -533,14 +534,14 @@ Partial Public Class AdvBOMToolsForSW
         ' here.
         dmTable = swDMDoc.GetTable(varReferencedTables(0))
 
-        swDMDoc.CloseDoc()
-
         Dim lRow As Integer
         Dim lCol As Integer
         Dim sValue As String = ""
         lRow = dmTable.GetRowCount
         lCol = dmTable.GetColumnCount
         dmTable.GetCellText(lRow - 4, 2, sValue)
+
+        swDMDoc.CloseDoc()
 
     End Sub
     Private Sub S_Sdb_CheckedChanged(sender As Object, e As EventArgs) Handles RadioSqlDb.CheckedChanged
