@@ -155,14 +155,14 @@ Partial Public Class AdvBOMToolsForSW
                 g_BOM_Tree(i, g_BOM_SYSCol + g_BOM_Col_Qty) = g_BOM_Tree(i, 3)
 
 
-                ' Needs both columns configured. Val turns non-numeric text into 0; column 6 "3"
+                ' Needs both columns configured. Val turns non-numeric text into 0; column 3 "3"
                 ' and weight "1.5" give 4.5.
                 If g_BOM_Col_GrossWeight > 0 And g_BOM_Col_Weight > 0 Then
-                    g_BOM_Tree(i, g_BOM_SYSCol + g_BOM_Col_GrossWeight) = Val(g_BOM_Tree(i, 6)) * Val(g_BOM_Tree(i, g_BOM_SYSCol + g_BOM_Col_Weight))
+                    g_BOM_Tree(i, g_BOM_SYSCol + g_BOM_Col_GrossWeight) = Val(g_BOM_Tree(i, 3)) * Val(g_BOM_Tree(i, g_BOM_SYSCol + g_BOM_Col_Weight))
                 End If
 
                 If g_BOM_Col_Config <> 0 Then
-                    g_BOM_Tree(i, g_BOM_SYSCol + g_BOM_Col_Config) = g_BOM_Tree(i, 3)
+                    g_BOM_Tree(i, g_BOM_SYSCol + g_BOM_Col_Config) = g_BOM_Tree(i, 2)
                 End If
 
                 If g_BOM_Col_Path <> 0 Then
