@@ -300,10 +300,8 @@ Partial Public Class AdvBOMToolsForSW
         Try
             If t_BOM_Col_List Is Nothing Then t_BOM_Col_List = g_BOM_Col_List
             Dim strParameter As String = t_BOM_Col_List(2, jValue)
-            ' QuoteAddress is Integer, so each bracketed name is converted to a number when
-            ' stored, and a name that does not convert throws. Row 0 holds the name, row 1 the
-            ' index of the matching column.
-            Dim QuoteAddress(,) As Integer = New Integer(1, 0) {}
+            ' Row 0 holds the bracketed name as written, row 1 the index of the matching column.
+            Dim QuoteAddress(,) As String = New String(1, 0) {}
             Dim j As Integer = 0 '对引用[XX]计数
             Dim i_Complete As Boolean, j_q As Integer  '跳出While循环标志符
 
@@ -384,7 +382,7 @@ Partial Public Class AdvBOMToolsForSW
     Private Function GetSolveValue(BOM_Col_List(,) As String, inBOM(,) As String, jValue As Integer, i_start As Integer, SYSCol As Integer, Optional ByVal sign As Boolean = False) As String(,)
         Try
             Dim strParameter As String = BOM_Col_List(2, jValue)
-            Dim QuoteAddress(,) As Integer = New Integer(1, 0) {}
+            Dim QuoteAddress(,) As String = New String(1, 0) {}
             Dim j As Integer = 0 '对引用[XX]计数
 
             While InStr(strParameter, "[") > 0
@@ -438,11 +436,13 @@ Partial Public Class AdvBOMToolsForSW
                     SigleValue(1) = GetStrIn2Sign(SigleStr, "《", "》")
 
                     ' Only multiplication is evaluated: operands 0.5 and 100mg give Val("0.5") *
-                    ' Val("100mg") = 0.5 * 100 = 50, since Val reads the leading number.
+                    ' Val("100mg") = 0.5 * 100 = 50, since Val reads the leading number. Anything
+                    ' else leaves the cell as it is.
                     Select Case SigleMath(0)
                         Case "*"
                             inBOM(i, SYSCol + jValue + 1) = Val(SigleValue(0)) * Val(SigleValue(1))
                         Case Else
+                            Exit While
                     End Select
 
                     j += 1

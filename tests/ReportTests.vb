@@ -194,4 +194,20 @@ Public Class ReportTests
             form.Close()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub QuoteRuleWithANonNumericNameInBracketsStillWritesTheReport()
+        Dim form = Start("结构BOM模板.xlsx", "结构BOM")
+        Try
+            Sql("INSERT INTO SK_BOM_List (Title, ColumnNo, ValueName, Type, BOM, TMName, DBName) VALUES ('规格', '7', '[4]/[名称]', '[引用]', '结构BOM', '结构BOM模板.xlsx', '')")
+            Run(form, "BOMName")
+            Create(form, True, "TOP.SLDASM")
+            Assert.DoesNotContain(Messages, Function(m) m.Contains("错误位置"))
+            Dim rows = Sheet(form.txtSave.Text, 4, 7)
+            Assert.Equal(5, rows.Count)
+            Assert.StartsWith("机架总装/", rows(0)(6))
+        Finally
+            form.Close()
+        End Try
+    End Sub
 End Class
