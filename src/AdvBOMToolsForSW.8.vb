@@ -277,8 +277,8 @@ Partial Public Class AdvBOMToolsForSW
                                 If Dir(strFile) <> "" Then
                                     g_ActiveCfg = ""
                                     g_BOM_Sum(BOM_Row, i) = GetFileProp(strFile, g_BOM_Col_List(2, i), FileList(1, BOM_Row), True)
-                                    If g_BOM_Sum(BOM_Row, 2) = "" Then
-                                        g_BOM_Sum(BOM_Row, 2) = g_ActiveCfg
+                                    If FileList(1, BOM_Row) = "" Then
+                                        FileList(1, BOM_Row) = g_ActiveCfg
                                     End If
 
                                 End If

@@ -210,4 +210,17 @@ Public Class ReportTests
             form.Close()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub DrawingListLeavesAnEmptyPropertyInTheThirdColumnEmpty()
+        Dim form = Start("图纸明细模板.xlsx", "图纸明细")
+        Try
+            Sql("UPDATE SK_BOM_List SET ValueName = '材料', Type = '属性' WHERE TMName = '图纸明细模板.xlsx' AND ColumnNo = '3'")
+            Run(form, "BOMName")
+            Create(form, True, "TOP.SLDDRW")
+            Assert.Equal({"1", data & "TOP.SLDDRW", "", "A2-横向.slddrt", "1:5", "1", "R-100", "机架总装"}, Sheet(form.txtSave.Text, 4, 8)(0))
+        Finally
+            form.Close()
+        End Try
+    End Sub
 End Class
