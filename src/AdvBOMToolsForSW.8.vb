@@ -458,10 +458,13 @@ Partial Public Class AdvBOMToolsForSW
                 ' True allows the Document Manager to open the file read-only.
                 document = g_dmDocMgr.GetDocument(g_BOM_Sum(i, 0), fileType, True, result)
 
-                Dim config As SwDMConfigurationMgr = document.ConfigurationManager
-                g_BOM_Sum(i, 2) = config.GetActiveConfigurationName
-                ' Closed before the property loop; GetFileProp is given the path, not this handle.
-                document.CloseDoc()
+                ' A file that does not open keeps an empty configuration and empty properties.
+                If document IsNot Nothing Then
+                    Dim config As SwDMConfigurationMgr = document.ConfigurationManager
+                    g_BOM_Sum(i, 2) = config.GetActiveConfigurationName
+                    ' Closed before the property loop; GetFileProp is given the path, not this handle.
+                    document.CloseDoc()
+                End If
 
 
                 For j = 0 To UBound(g_BOM_Col_List, 2)

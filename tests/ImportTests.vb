@@ -218,4 +218,24 @@ Public Class ImportTests
             form.Close()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub FolderExportGoesOnPastAFileThatCannotBeOpened()
+        Dim dir = CopyData("import")
+        File.WriteAllText(Unix(dir & "parts\BAD.SLDPRT"), "")
+        Dim form = ImportForm("属性导入", "", Sub(f) f.S_Cfg.Checked = True)
+        Try
+            form.btnAddFiles.Enabled = False
+            form.DataGridViewFiles.Rows.Add(dir & "parts\")
+            form.txtBorwse.Text = dir & "template.xlsx"
+            form.txtSave.Text = dir & "parts.xlsx"
+            Start(form)
+            Assert.DoesNotContain(Messages, Function(m) m.Contains("Err:"))
+            Dim rows = ReadTable(dir & "parts.xlsx").OrderBy(Function(r) r(0)).ToList()
+            Assert.Equal({dir & "parts\BAD.SLDPRT", "", "", "", ""}, rows(0))
+            Assert.Equal({dir & "parts\P2.SLDPRT", "B", "B-002-B", "支座", "HT200"}, rows(2))
+        Finally
+            form.Close()
+        End Try
+    End Sub
 End Class
