@@ -77,7 +77,8 @@ Partial Public Class AdvBOMToolsForSW
             End If
 
             '判断是否有自定义属性[图纸]
-            For CustomProp = 0 To UBound(g_BOM_Col_List, 2)
+            For CustomProp = 0 To g_SortCount
+                If g_BOM_Col_List Is Nothing Then Exit For
                 If InStr(g_BOM_Col_List(3, CustomProp), "[图纸]") Then
                     g_drwPrp = True
                     Exit For
@@ -214,7 +215,8 @@ Partial Public Class AdvBOMToolsForSW
                     Dim i As Integer
                     i = UBound(g_AllList_t, 2)
                     swCfgMgr = swDMDoc.ConfigurationManager
-                    Conf_Name = swCfgMgr.GetActiveConfigurationName
+                    Conf_Name = g_FilesList(A_List_i, 1)
+                    If g_FilesList(A_List_i, 1) = "" Then Conf_Name = swCfgMgr.GetActiveConfigurationName
                     swSubCfg1 = swCfgMgr.GetConfigurationByName(Conf_Name)
 
                     swSubCfg1.GetAllCustomPropertyNamesAndValues(Values, propertyValues, valueTypeList, nameList)
