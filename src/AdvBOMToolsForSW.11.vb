@@ -70,7 +70,7 @@ Partial Public Class AdvBOMToolsForSW
                 Next
             Next
             '读取层级编码，内部编码无小数
-            If g_BOM_Col_Level = 0 Or Strings.Left(G_S_Lev, 4) <> "层级深度" Then
+            If g_BOM_Col_Level <> 0 And Strings.Left(G_S_Lev, 4) <> "层级深度" Then
                 For m As Integer = 0 To UBound(g_BOM_TreeExclude, 1) '复制目录树零部件数据
                     bomitems(m, j + 1) = g_BOM_TreeExclude(m, g_BOM_SYSCol + g_BOM_Col_Level)
                 Next
