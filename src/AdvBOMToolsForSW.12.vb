@@ -334,14 +334,13 @@ Partial Public Class AdvBOMToolsForSW
                             End If
 
                             If g_BOM_Col_Diff <> 0 Then
-                                If Not (bom(t_i2, 0) = "#" Or Not Strings.Right(bom(t_i2, 1), 7).ToUpper = ".SLDPRT") Then
+                                If Not (bom(t_i2, 0) = "#" Or Not Strings.Right(bom(t_i2, 0), 7).ToUpper = ".SLDPRT") Then
                                     If bom(t_i, g_BOM_SYSCol + g_BOM_Col_Code) = bom(t_i2, g_BOM_SYSCol + g_BOM_Col_Code) And
                                         bom(t_i, 5) = bom(t_i2, 5) And
                                         bom(t_i2, g_BOM_SYSCol + g_BOM_Col_Diff) = bom(t_i, g_BOM_SYSCol + g_BOM_Col_Diff) Then
                                         'one part in manyrows
+                                        bom(t_i, 3) = CDbl(Val(bom(t_i, 3)) + Val(bom(t_i2, 3)))
                                         bom(t_i, 4) = CDbl(Val(bom(t_i, 4)) + Val(bom(t_i2, 4)))
-                                        ' Here column 3 is kept and only column 4 is summed. Gross
-                                        ' weight still uses column 3.
                                         bom(t_i, g_BOM_SYSCol + g_BOM_Col_Qty) = bom(t_i, 3)
                                         If g_BOM_Col_SumQty <> 0 Then bom(t_i, g_BOM_SYSCol + g_BOM_Col_SumQty) = bom(t_i, 4)
                                         If g_BOM_Col_GrossWeight > 0 And g_BOM_Col_Weight > 0 Then
