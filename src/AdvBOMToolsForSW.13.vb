@@ -263,10 +263,10 @@ Partial Public Class AdvBOMToolsForSW
 
                 If allRefID <= UBound(g_AllList_t, 2) Then
                     For checki = allRefID To UBound(g_AllList_t, 2)
-                        ' The key concatenates path, config, level, status, parent path and parent
-                        ' config. BaseInfo must join columns 0, 2, 5, 10, 6 and 8 in the same
-                        ' order, or repeats turn into separate rows.
-                        allRefs_Srch = ActualName & allRefs_Cfg & Val(parLevel + 1) & RefStatus & parPath & parCfg
+                        ' The key concatenates path, config, level, status with the parent status, parent
+                        ' path and parent config. BaseInfo must join columns 0, 2, 5, 10, 6 and 8 in the
+                        ' same order, or repeats turn into separate rows.
+                        allRefs_Srch = ActualName & allRefs_Cfg & Val(parLevel + 1) & RefStatus & parSta & parPath & parCfg
                         BaseInfo = g_AllList_t(0, checki) & g_AllList_t(2, checki) & g_AllList_t(5, checki) & g_AllList_t(10, checki) & g_AllList_t(6, checki) & g_AllList_t(8, checki)
                         If allRefs_Srch = BaseInfo Then
                             ' A repeat under the same parent only raises the count in column 3. No
