@@ -343,6 +343,7 @@ Partial Public Class AdvBOMToolsForSW
                     If docChk = True Then
                         g_BOM_OK = True
                         DrwDoc = Nothing
+                        SwCfg = Nothing : p_prtCusValNames = Nothing : c_prtCusValNames = Nothing '未打开的文档不沿用上一引用的配置和属性
 
                         If InStr(RefStatus, "虚") = 0 Or G_S_Vir = False Then
                             ' DrwDoc stays Nothing for a missing file, or for a virtual part when
@@ -430,10 +431,10 @@ SKIPPROP:
                         End If
 
                         Err = "递归：" & ActualName.ToString
-                        ' Only assemblies are walked further. The child's level, path, code
+                        ' Only assemblies that opened are walked further. The child's level, path, code
                         ' column, config and accumulated status become the parent values of the
                         ' next level.
-                        If Strings.Right(ActualName, 7).ToUpper = ".SLDASM" Then
+                        If Strings.Right(ActualName, 7).ToUpper = ".SLDASM" And SwCfg IsNot Nothing Then
                             GetReferencesInfo(SwCfg, g_AllList_t(5, NewRow), ActualName, g_AllList_t(g_BOM_SYSCol + g_BOM_Col_Code, NewRow), g_AllList_t(2, NewRow), g_AllList_t(10, NewRow))
                             ' A stop raised anywhere below ends every level above it.
                             If g_BOM_OK = False Then Exit Sub
