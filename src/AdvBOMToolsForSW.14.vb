@@ -139,6 +139,7 @@ Partial Public Class AdvBOMToolsForSW
                     If cfgname = "[ActCfg]" Then cfgname = g_ActiveCfg
 
                     pConfig = pConfigMgr.GetConfigurationByName(cfgname)
+                    If pConfig Is Nothing Then documentSpec.CloseDoc() '无此配置：先关闭文档，下一行的错误仍由Catch提示
                     pConfig.GetAllCustomPropertyNamesAndValues(vPrpNames0, vPrpValues0, vLinkValue, vPrpTypes0)
 
                     If customPrp Then  '不考虑配置属性
