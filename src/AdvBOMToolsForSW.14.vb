@@ -330,7 +330,7 @@ Partial Public Class AdvBOMToolsForSW
         GetBOMSum2 = bom_input
         Dim bom_t(,) As String
         ' Arrays are reference types, so bom_t is the same array as bom_input, and merging changes
-        ' the caller's array in place. On error the caller keeps a partly merged array.
+        ' the caller's array in place. On error the caller keeps a partly merged array and g_BOM_OK is cleared.
         bom_t = bom_input
         Try
             Dim C1, C2 As Integer
@@ -425,6 +425,7 @@ Partial Public Class AdvBOMToolsForSW
             Next
             GetBOMSum2 = bom_t
         Catch ex As Exception
+            g_BOM_OK = False
             MsgBox(ex.Message & vbNewLine & "Err: GetBOMSum2")
         End Try
 
