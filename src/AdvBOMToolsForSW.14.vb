@@ -581,6 +581,7 @@ Partial Public Class AdvBOMToolsForSW
         Dim documentSpec As SwDMDocument18
         Dim RetVal As SwDmDocumentOpenError
         documentSpec = (g_dmDocMgr.GetDocument(docPath, GetDocType(docPath), True, RetVal))
+        If documentSpec Is Nothing Then Exit Function '打不开的文档没有引用图纸
         Dim fileList As Array
         Dim UsedPath As SwDMSearchOption
         UsedPath = g_dmDocMgr.GetSearchOptionObject

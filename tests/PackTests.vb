@@ -128,4 +128,24 @@ Public Class PackTests
             form.Close()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub DrawingSearchPassesOverAPartThatFailsToOpen()
+        Dim dir = CopyData("pack")
+        Dim top = Replace(dir, "\", "/") & "TOP.SLDASM"
+        File.WriteAllText(Replace(dir, "\", "/") & "BAD.SLDPRT", "no document")
+        File.WriteAllText(top, File.ReadAllText(top).Replace("</configuration>", "<component path=""BAD.SLDPRT"" config=""默认""/></configuration>"))
+        Dim form = PackForm(dir, Sub(f)
+                                     f.S_Sort.Checked = False
+                                     f.S_Rename.Checked = False
+                                     f.S_SearchDrwAdv.Checked = True
+                                 End Sub)
+        Try
+            form.txtSearch.Text = dir
+            Pack(form)
+            Assert.Contains("图纸文件\PLATE.SLDDRW", PackedFiles(dir))
+        Finally
+            form.Close()
+        End Try
+    End Sub
 End Class
