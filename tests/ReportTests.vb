@@ -194,4 +194,47 @@ Public Class ReportTests
             form.Close()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub TreeSortWithoutLevelColumnPutsChildrenAfterTheirParent()
+        Dim form = Start("结构BOM模板.xlsx", "结构BOM")
+        Try
+            Sql("UPDATE SK_BOM_List SET Type = '' WHERE Title = '层级' AND TMName = '结构BOM模板.xlsx'")
+            Sql("UPDATE SK_BOM_List SET Type = '类别' WHERE Title = '材料' AND TMName = '结构BOM模板.xlsx'")
+            Sql("UPDATE SK_BOM_Option SET TreeSort = 'Q235/*' WHERE TMName = '结构BOM模板.xlsx'")
+            Run(form, "BOMName")
+            Create(form, True, "TOP.SLDASM")
+            Assert.Equal({"1|R-100|1", "2|GB-5783|2", "3|R-110|1", "4|GB-5783|3", "5|R-111|1"},
+                         Sheet(form.txtSave.Text, 4, 5).Select(Function(r) r(0) & "|" & r(2) & "|" & r(4)))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RepeatedPartUnderAHiddenSubAssemblyIsOneRow()
+        Dim form = Start("结构BOM模板.xlsx", "结构BOM")
+        Try
+            File.WriteAllText(Replace(data & "HID.SLDASM", "\", "/"), File.ReadAllText(Replace(data & "TOP.SLDASM", "\", "/")).Replace("""SUB.SLDASM"" config=""默认""", """SUB.SLDASM"" config=""默认"" hidden=""true"""))
+            form.S_Hid.Checked = False : form.S_Sum.Checked = False
+            Create(form, True, "HID.SLDASM")
+            Assert.Equal({"R-100|1", "R-110|1", "R-111|1", "GB-5783|3", "GB-5783|2"},
+                         Sheet(form.txtSave.Text, 4, 5).Select(Function(r) r(2) & "|" & r(4)))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ComponentThatFailsToOpenGetsNoPropertiesOfThePreviousOne()
+        Dim form = Start("结构BOM模板.xlsx", "结构BOM")
+        Try
+            File.WriteAllText(Replace(data & "BAD.SLDPRT", "\", "/"), "no document")
+            File.WriteAllText(Replace(data & "BAD.SLDASM", "\", "/"), "<document><configuration name=""默认"" active=""true""><component path=""BOLT.SLDPRT"" config=""默认""/><component path=""BAD.SLDPRT"" config=""默认""/></configuration></document>")
+            Create(form, True, "BAD.SLDASM")
+            Assert.Equal({"<BAD.SLDASM>", "GB-5783", "<BAD.SLDPRT>"}, Sheet(form.txtSave.Text, 4, 3).Select(Function(r) r(2)))
+        Finally
+            form.Close()
+        End Try
+    End Sub
 End Class
