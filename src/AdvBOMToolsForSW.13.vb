@@ -263,10 +263,10 @@ Partial Public Class AdvBOMToolsForSW
 
                 If allRefID <= UBound(g_AllList_t, 2) Then
                     For checki = allRefID To UBound(g_AllList_t, 2)
-                        ' The key concatenates path, config, level, status, parent path and parent
-                        ' config. BaseInfo must join columns 0, 2, 5, 10, 6 and 8 in the same
-                        ' order, or repeats turn into separate rows.
-                        allRefs_Srch = ActualName & allRefs_Cfg & Val(parLevel + 1) & RefStatus & parPath & parCfg
+                        ' The key concatenates path, config, level, status with the parent status, parent
+                        ' path and parent config. BaseInfo must join columns 0, 2, 5, 10, 6 and 8 in the
+                        ' same order, or repeats turn into separate rows.
+                        allRefs_Srch = ActualName & allRefs_Cfg & Val(parLevel + 1) & RefStatus & parSta & parPath & parCfg
                         BaseInfo = g_AllList_t(0, checki) & g_AllList_t(2, checki) & g_AllList_t(5, checki) & g_AllList_t(10, checki) & g_AllList_t(6, checki) & g_AllList_t(8, checki)
                         If allRefs_Srch = BaseInfo Then
                             ' A repeat under the same parent only raises the count in column 3. No
@@ -343,6 +343,7 @@ Partial Public Class AdvBOMToolsForSW
                     If docChk = True Then
                         g_BOM_OK = True
                         DrwDoc = Nothing
+                        SwCfg = Nothing : p_prtCusValNames = Nothing : c_prtCusValNames = Nothing '未打开的文档不沿用上一引用的配置和属性
 
                         If InStr(RefStatus, "虚") = 0 Or G_S_Vir = False Then
                             ' DrwDoc stays Nothing for a missing file, or for a virtual part when
@@ -430,10 +431,10 @@ SKIPPROP:
                         End If
 
                         Err = "递归：" & ActualName.ToString
-                        ' Only assemblies are walked further. The child's level, path, code
+                        ' Only assemblies that opened are walked further. The child's level, path, code
                         ' column, config and accumulated status become the parent values of the
                         ' next level.
-                        If Strings.Right(ActualName, 7).ToUpper = ".SLDASM" Then
+                        If Strings.Right(ActualName, 7).ToUpper = ".SLDASM" And SwCfg IsNot Nothing Then
                             GetReferencesInfo(SwCfg, g_AllList_t(5, NewRow), ActualName, g_AllList_t(g_BOM_SYSCol + g_BOM_Col_Code, NewRow), g_AllList_t(2, NewRow), g_AllList_t(10, NewRow))
                             ' A stop raised anywhere below ends every level above it.
                             If g_BOM_OK = False Then Exit Sub

@@ -139,6 +139,7 @@ Partial Public Class AdvBOMToolsForSW
                     If cfgname = "[ActCfg]" Then cfgname = g_ActiveCfg
 
                     pConfig = pConfigMgr.GetConfigurationByName(cfgname)
+                    If pConfig Is Nothing Then documentSpec.CloseDoc() '无此配置：先关闭文档，下一行的错误仍由Catch提示
                     pConfig.GetAllCustomPropertyNamesAndValues(vPrpNames0, vPrpValues0, vLinkValue, vPrpTypes0)
 
                     If customPrp Then  '不考虑配置属性
@@ -329,7 +330,7 @@ Partial Public Class AdvBOMToolsForSW
         GetBOMSum2 = bom_input
         Dim bom_t(,) As String
         ' Arrays are reference types, so bom_t is the same array as bom_input, and merging changes
-        ' the caller's array in place. On error the caller keeps a partly merged array.
+        ' the caller's array in place. On error the caller keeps a partly merged array and g_BOM_OK is cleared.
         bom_t = bom_input
         Try
             Dim C1, C2 As Integer
@@ -424,6 +425,7 @@ Partial Public Class AdvBOMToolsForSW
             Next
             GetBOMSum2 = bom_t
         Catch ex As Exception
+            g_BOM_OK = False
             MsgBox(ex.Message & vbNewLine & "Err: GetBOMSum2")
         End Try
 
@@ -579,6 +581,7 @@ Partial Public Class AdvBOMToolsForSW
         Dim documentSpec As SwDMDocument18
         Dim RetVal As SwDmDocumentOpenError
         documentSpec = (g_dmDocMgr.GetDocument(docPath, GetDocType(docPath), True, RetVal))
+        If documentSpec Is Nothing Then Exit Function '打不开的文档没有引用图纸
         Dim fileList As Array
         Dim UsedPath As SwDMSearchOption
         UsedPath = g_dmDocMgr.GetSearchOptionObject
