@@ -361,7 +361,7 @@ Partial Public Class AdvBOMToolsForSW
                             '获取属性.
                             SwCfg.GetAllCustomPropertyNamesAndValues(p_prtCusValNames, p_prtCusValValues, p_prtCusValResolves, p_prtCusValTypes)
                             DrwDoc.GetAllCustomPropertyNamesAndValues(c_prtCusValNames, c_prtCusValValues, c_prtCusValTypes, c_prtCusValResolves)
-                            DrwDoc.CloseDoc()
+                            If Strings.Right(ActualName, 7).ToUpper <> ".SLDASM" Then DrwDoc.CloseDoc() '装配体在递归读取其配置之后关闭
                         End If
                         'Array = (0Path,1FileName,2Config,3Qty,4Count,5Level,6parentPath,7ParentCode,8ParentCfg,9Zip,10Sta,11code)
                         ReDim Preserve g_AllList_t(UBound(g_AllList_t, 1), UBound(g_AllList_t, 2) + 1)
@@ -436,6 +436,7 @@ SKIPPROP:
                         ' next level.
                         If Strings.Right(ActualName, 7).ToUpper = ".SLDASM" And SwCfg IsNot Nothing Then
                             GetReferencesInfo(SwCfg, g_AllList_t(5, NewRow), ActualName, g_AllList_t(g_BOM_SYSCol + g_BOM_Col_Code, NewRow), g_AllList_t(2, NewRow), g_AllList_t(10, NewRow))
+                            DrwDoc.CloseDoc()
                             ' A stop raised anywhere below ends every level above it.
                             If g_BOM_OK = False Then Exit Sub
                         End If
