@@ -306,14 +306,17 @@ Partial Public Class AdvBOMToolsForSW
             Exit Function
         End If
 
-        Dim xlApp As New Excel.Application
-        Dim xlBook As Excel.Workbook
+        Dim xlApp As Excel.Application = Nothing
+        Dim xlBook As Excel.Workbook = Nothing
         Dim xlSheet As Excel.Worksheet
+        Dim xlStarted As Boolean = False
         Try
-            ' Reuses a running Excel instance and starts a new one only when none is found.
+            ' Reuses a running Excel instance and starts a new one only when none is found; only
+            ' an instance started here is quit, a running one keeps the user's workbooks.
             xlApp = GetObject(, "Excel.Application")
         Catch ex As Exception
             xlApp = CreateObject("Excel.Application")
+            xlStarted = True
         End Try
         Try
             If xlApp Is Nothing Then
@@ -335,29 +338,30 @@ Partial Public Class AdvBOMToolsForSW
             ReDim g_CheckList(1, rcount)
             ' Reading starts at row 2 and stops at the first empty cell in column A. An empty
             ' column B cell on a used row throws, and the read then fails.
-            Do While Not xlSheet.Cells(2 + rcount, 1).Value = Nothing
+            Do While Not xlSheet.Cells(2 + rcount, 1).Value Is Nothing
                 ReDim Preserve g_CheckList(1, rcount)
                 g_CheckList(0, rcount) = xlSheet.Cells(2 + rcount, 1).Value.ToString
                 g_CheckList(1, rcount) = xlSheet.Cells(2 + rcount, 2).Value.ToString
                 rcount += 1
             Loop
             xlSheet = Nothing
-            xlBook.Close()
-            xlBook = Nothing
-            xlApp.Quit()
-            xlApp = Nothing
             ReadCheckList = True
         Catch ex As Exception
             MsgBox(ex.Message + vbCrLf + "Err: ReadCheckList")
+        Finally
+            ' The workbook is closed on every way out, also after an empty A2 or an error.
+            If xlBook IsNot Nothing Then xlBook.Close()
+            If xlStarted Then xlApp.Quit() Else If xlApp IsNot Nothing Then xlApp.DisplayAlerts = True
         End Try
     End Function
 
     Private Function EP_ReadCheckList() As Boolean
         EP_ReadCheckList = False
+        Dim ExcelPack As OfficeOpenXml.ExcelPackage = Nothing
         Try
             Dim strPath As String = TextCheckList.Text
             Dim fi As New IO.FileInfo(strPath)
-            Dim ExcelPack As New OfficeOpenXml.ExcelPackage(fi)
+            ExcelPack = New OfficeOpenXml.ExcelPackage(fi)
             Dim xlSheet As OfficeOpenXml.ExcelWorksheet = ExcelPack.Workbook.Worksheets(1)
 
             If ExcelPack Is Nothing Then
@@ -379,9 +383,10 @@ Partial Public Class AdvBOMToolsForSW
                 rcount += 1
             Loop
             EP_ReadCheckList = True
-            ExcelPack.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message + vbCrLf + "Err: EP_ReadCheckList")
+        Finally
+            If ExcelPack IsNot Nothing Then ExcelPack.Dispose()
         End Try
     End Function
 
