@@ -231,11 +231,10 @@ Partial Public Class AdvBOMToolsForSW
             EP_ReadFileList(path)
             Exit Sub
         End If
+        Dim newExcel As Excel.ApplicationClass = Nothing
+        Dim exlBooks As Excel.Workbook = Nothing
+        Dim exlSheet As Excel.Worksheet = Nothing
         Try
-            Dim newExcel As New Excel.ApplicationClass
-            Dim exlBooks As Excel.Workbook = Nothing
-            Dim exlSheet As Excel.Worksheet = Nothing
-
             newExcel = CreateObject("Excel.Application")
             newExcel.DisplayAlerts = False '去除警告
             exlBooks = newExcel.Workbooks.Open(path)
@@ -274,24 +273,27 @@ Partial Public Class AdvBOMToolsForSW
             End If
 
 
-            ' Excel is released in order: the sheet, then the workbook, and Quit last so no Excel
-            ' process is left running.
-            exlSheet = Nothing
-            exlBooks.Close()
-            exlBooks = Nothing
-            newExcel.Quit()
-            newExcel = Nothing
         Catch ex As Exception
+            g_FileList = Nothing
             MsgBox(ex.Message + vbCrLf + "Err: ReadFileList")
+        Finally
+            ' Excel is released in order: the sheet, then the workbook, and Quit last so no Excel
+            ' process is left running, also when the read fails.
+            exlSheet = Nothing
+            If exlBooks IsNot Nothing Then exlBooks.Close()
+            exlBooks = Nothing
+            If newExcel IsNot Nothing Then newExcel.Quit()
+            newExcel = Nothing
         End Try
 
     End Sub
 
     Private Sub EP_ReadFileList(path As String)
+        Dim newExcelPackage As ExcelPackage = Nothing
         Try
             Dim newFljxb As New FileInfo(path)
 
-            Dim newExcelPackage As New ExcelPackage(newFljxb)
+            newExcelPackage = New ExcelPackage(newFljxb)
 
             Dim exlSheet As ExcelWorksheet = Nothing
 
@@ -321,11 +323,12 @@ Partial Public Class AdvBOMToolsForSW
                 End While
             End If
 
-            ' Disposing the package releases the workbook file.
-            newExcelPackage.Dispose()
-
         Catch ex As Exception
+            g_FileList = Nothing
             MsgBox(ex.Message + vbCrLf + "Err: EP_ReadFileList")
+        Finally
+            ' Disposing the package releases the workbook file, also when the read fails.
+            If newExcelPackage IsNot Nothing Then newExcelPackage.Dispose()
         End Try
     End Sub
     Private Sub ActiveConfigFromFiles(filepath As String)

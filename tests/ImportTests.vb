@@ -218,4 +218,22 @@ Public Class ImportTests
             form.Close()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub AListThatCannotBeReadAddsNoFilesOfTheListBefore()
+        Dim dir = CopyData("import")
+        Dim form = StartForm()
+        Try
+            File.Copy(Unix(dir & "template.xlsx"), Unix(dir & "list.xlsx"))
+            EditTable(dir & "list.xlsx", {3, 2, dir & "parts\P1.SLDPRT"})
+            Run(form, "AddFileRow", dir & "list.xlsx")
+            Dim rows = form.DataGridViewFiles.Rows.Count
+            File.WriteAllText(Unix(dir & "bad.xlsx"), "no workbook")
+            Run(form, "AddFileRow", dir & "bad.xlsx")
+            Assert.Contains("ReadFileList", Messages.Single())
+            Assert.Equal(rows, form.DataGridViewFiles.Rows.Count)
+        Finally
+            form.Close()
+        End Try
+    End Sub
 End Class
