@@ -101,7 +101,6 @@ Partial Public Class AdvBOMToolsForSW
 
     '新增：将构建好的图片按指定宽度、高度、位置Left,Top加到excel的指定sheet中    
     Private Sub AddPicToExcel(ByVal xlApp As Excel.Application, ByVal xlSheet As Excel.Worksheet, ByVal picPath As String, ByVal Width_Height As Single(), ByVal row_col As Integer())
-        ' Any failure is swallowed silently, so the picture may be missing with no message.
         Try
             '调整行高、应该 与绘制的图片高度相同
             xlSheet.Rows(row_col(0)).RowHeight = Width_Height(1)
@@ -123,21 +122,22 @@ Partial Public Class AdvBOMToolsForSW
                 .Transparency = 0
             End With
         Catch ex As Exception
+            MsgBox(ex.Message & vbCrLf & "AddPicToExcel")
         End Try
     End Sub
 
     Public Shared Sub EP_AddPicToExcel(ByVal picPath As String, ByVal worksheet As OfficeOpenXml.ExcelWorksheet,
                     ByVal row_col As Integer(), ByVal Width_Height As Single(), ByVal autofit As Boolean)
+        Dim img As Image = Nothing
         Try
             '绘制单元格相对于工作表的左边距和上边距位置
             Dim cell As ExcelRange = worksheet.Cells(row_col(0), row_col(1))
             Dim imgWidth As Single = Width_Height(0)
             Dim imgHeight As Single = Width_Height(1)
             worksheet.Row(row_col(0)).Height = Width_Height(1)
-            Dim img As Image
             img = System.Drawing.Image.FromFile(picPath)
-            ' Using ticks in the name keeps repeated calls from reusing a drawing name.
-            Dim pic As OfficeOpenXml.Drawing.ExcelPicture = worksheet.Drawings.AddPicture($"image_{DateTime.Now.Ticks}", img)
+            ' A new GUID in the name keeps repeated calls, however quick, from reusing a drawing name.
+            Dim pic As OfficeOpenXml.Drawing.ExcelPicture = worksheet.Drawings.AddPicture($"image_{Guid.NewGuid():N}", img)
             Dim colOffsetPixels As Integer
             Dim rowOffsetPixels As Integer
             ' Without autofit the picture fills the full given size and both offsets are 0.
@@ -154,9 +154,10 @@ Partial Public Class AdvBOMToolsForSW
             ' SetPosition takes zero-based row and column numbers, hence the -1. The row offset
             ' gets 2 extra pixels.
             pic.SetPosition(row_col(0) - 1, rowOffsetPixels + 2, row_col(1) - 1, colOffsetPixels)
-            img.Dispose()
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "EP_AddPicToExcel")
+        Finally
+            If img IsNot Nothing Then img.Dispose()
         End Try
     End Sub
     '自动调整图片大小以适应单元格
@@ -197,7 +198,7 @@ Partial Public Class AdvBOMToolsForSW
 
         Using g As Graphics = Graphics.FromHwnd(IntPtr.Zero)
             Dim yDpi As Single = g.DpiY
-            Return CInt(Math.Truncate(heightInPoints * (1.0 / 96) * yDpi))
+            Return CInt(Math.Truncate(heightInPoints * (1.0 / 72) * yDpi))
         End Using
     End Function
 
