@@ -395,6 +395,7 @@ Partial Public Class AdvBOMToolsForSW
     Private Sub GetConvertUnit(ByVal convertStr As String, ByVal diam() As String, ByVal Unit() As String, ByRef str1 As String, ByRef str2 As String)
         Try
             str1 = ""
+            str2 = ""
             convertStr = Regex.Replace(convertStr, "\s", "")
             Dim tmpStr As String
             Dim tmpStr2 As String
@@ -412,7 +413,6 @@ Partial Public Class AdvBOMToolsForSW
             End If
 
             tmpStr2 = ""
-            str2 = ""
             ' Takes the last digit and everything after it, e.g. "5mm" for "Φ10±0.5mm".
             tmpStr = Regex.Matches(convertStr, "\d\D*$")(0).Value
             If Len(tmpStr) > 1 Then
@@ -434,7 +434,8 @@ Partial Public Class AdvBOMToolsForSW
             End If
         Catch ex As Exception
             ' If the text has no digit, or starts with a non-digit but no non-digit is followed by
-            ' a digit, the lookup throws. The message is shown and the caller carries on.
+            ' a digit, the lookup throws. The message is shown and the caller carries on, with str2
+            ' left "" rather than the previous cell's unit.
             MsgBox(ex.Message & vbCrLf & "错误位置：GetConvertUnit")
         End Try
     End Sub
