@@ -324,7 +324,7 @@ Partial Public Class AdvBOMToolsForSW
 
                 ProgressBarTree.Visible = False
                 If MsgBox("数据写入完成！是否打开该文件？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                    Call ShellExecute(Me.Handle, "open", savepath2, savepath2, 1, 3)
+                    Call ShellExecute(Me.Handle, "open", savepath2, vbNullString, vbNullString, 3)
                 End If
             Catch ex As Exception
                 ' Every stage sets Err before it starts, so this message names the stage

@@ -525,7 +525,7 @@ Partial Public Class AdvBOMToolsForSW
 
 
             If MsgBox("数据写入完成！是否打开该文件？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                Call ShellExecute(Me.Handle, "open", path, path, 1, 3)
+                Call ShellExecute(Me.Handle, "open", path, vbNullString, vbNullString, 3)
             End If
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "Err: WriteExcelPagesPrj-" & Err)

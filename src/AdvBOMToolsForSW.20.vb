@@ -322,7 +322,7 @@ Partial Public Class AdvBOMToolsForSW
             ProgressBarTree.Visible = False
             If MsgBox("数据写入完成！是否打开该文件？", MsgBoxStyle.YesNo) = vbYes Then
                 ' Show mode 3 opens the window maximized.
-                Call ShellExecute(Handle, "open", strSave, strSave, 1, 3)
+                Call ShellExecute(Handle, "open", strSave, vbNullString, vbNullString, 3)
             End If
 
         Catch ex As Exception

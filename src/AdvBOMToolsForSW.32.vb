@@ -176,7 +176,7 @@ Partial Public Class AdvBOMToolsForSW
             Next
             xlApp.SaveAs(New FileInfo(path))
             xlApp.Dispose()
-            If MsgBox("数据写入完成！是否打开该文件？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then ShellExecute(Handle, "open", path, path, 1, 3)
+            If MsgBox("数据写入完成！是否打开该文件？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then ShellExecute(Handle, "open", path, vbNullString, vbNullString, 3)
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "Err: EP_WriteExcelPagesPrj-" & Err)
         End Try
@@ -279,7 +279,7 @@ Partial Public Class AdvBOMToolsForSW
             Next
             xlApp.SaveAs(New FileInfo(strSave))
             xlApp.Dispose()
-            If MsgBox("数据写入完成！是否打开该文件？", MsgBoxStyle.YesNo) = vbYes Then ShellExecute(Handle, "open", strSave, strSave, 1, 3)
+            If MsgBox("数据写入完成！是否打开该文件？", MsgBoxStyle.YesNo) = vbYes Then ShellExecute(Handle, "open", strSave, vbNullString, vbNullString, 3)
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "Err: EP_WriteExcelPages-" & Err)
         End Try

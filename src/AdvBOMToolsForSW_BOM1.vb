@@ -306,7 +306,7 @@ Partial Public Class AdvBOMToolsForSW
             ProgressBarTree.Visible = False
 
             If MsgBox("数据写入完成！是否打开该文件？", vbYesNo) = vbYes Then
-                ShellExecute(Me.Handle, "open", savepath2, savepath2, 1&, 3&)
+                ShellExecute(Me.Handle, "open", savepath2, vbNullString, vbNullString, 3&)
             End If
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "Err: WriteExcel-" & Err)

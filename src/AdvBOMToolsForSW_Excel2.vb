@@ -313,7 +313,7 @@ Partial Public Class AdvBOMToolsForSW
             xlApp.SaveAs(_Excel)
             xlApp.Dispose()
             ProgressBarTree.Visible = False
-            If MsgBox("数据写入完成！是否打开该文件？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then ShellExecute(Handle, "open", excelpath, excelpath, 1, 3)
+            If MsgBox("数据写入完成！是否打开该文件？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then ShellExecute(Handle, "open", excelpath, vbNullString, vbNullString, 3)
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "Err: EP_WriteExcel-" & Err)
         End Try
