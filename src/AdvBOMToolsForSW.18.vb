@@ -97,10 +97,10 @@ Partial Public Class AdvBOMToolsForSW
                 If (ComboBoxBOMType2.Text = "图纸明细") AndAlso InStr(g_BOM_Col_Option(11), "[GENERALTABLE=1]") Then
                     For ij = 0 To UBound(g_BOM_Col_List, 2)
                         If InStr(g_BOM_Col_List(3, ij), "MAX") Then
-                            iPMaxCol = ij + 1
+                            iPMaxCol = Val(GetLeftStr(g_BOM_Col_List(1, ij), "-", True))
                         End If
                         If InStr(g_BOM_Col_List(3, ij), "MIN") Then
-                            iPMinCol = ij + 1
+                            iPMinCol = Val(GetLeftStr(g_BOM_Col_List(1, ij), "-", True))
                         End If
                     Next
                 End If

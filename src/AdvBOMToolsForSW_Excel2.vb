@@ -73,8 +73,8 @@ Partial Public Class AdvBOMToolsForSW
                 ' This tag is matched without upper-casing, so it must be written in capitals.
                 If InStr(g_BOM_Col_Option(11), "[GENERALTABLE=1]") Then
                     For j = 0 To i_X1
-                        If InStr(g_BOM_Col_List(3, j), "MAX") Then c_maxIndex = j + 1
-                        If InStr(g_BOM_Col_List(3, j), "MIN") Then c_minIndex = j + 1
+                        If InStr(g_BOM_Col_List(3, j), "MAX") Then c_maxIndex = Val(GetLeftStr(g_BOM_Col_List(1, j), "-", True))
+                        If InStr(g_BOM_Col_List(3, j), "MIN") Then c_minIndex = Val(GetLeftStr(g_BOM_Col_List(1, j), "-", True))
                     Next
                 End If
             End If
@@ -111,9 +111,8 @@ Partial Public Class AdvBOMToolsForSW
                             Else
                                 xlsheet.Cells(i + g_BOM_Line_Start, lim).Style.Border.BorderAround(ExcelBorderStyle.Thin)
                             End If
-                            ' The MAX and MIN indices hold the list position plus one but are
-                            ' compared with the sheet column lim, so they line up only when list
-                            ' entry j writes to column j+1.
+                            ' The MAX and MIN indices hold the first sheet column of their specs,
+                            ' as lim does.
                             If lim = c_minIndex And c_maxIndex > -1 And c_minIndex > -1 Then
                                 ' This test runs as the MIN cell is written, so the MAX cell
                                 ' already has a value only if its column comes earlier in the

@@ -194,4 +194,73 @@ Public Class ReportTests
             form.Close()
         End Try
     End Sub
+
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub PagedOutputWithOnlyAFooterFillsTheFirstPage(epplus As Boolean)
+        Dim form = Start("汇总BOM模板.xlsx", "汇总BOM")
+        Try
+            Sql("UPDATE SK_BOM_Option SET BomOpts = '[PAGEROWS=6]/[FOOTER=6:6]' WHERE TMName = '汇总BOM模板.xlsx'")
+            Run(form, "BOMName")
+            Create(form, epplus, "TOP.SLDASM")
+            'page 1: rows 4-5 and the footer row 6; page 2: rows 7-8
+            Assert.Equal({"1|GB-5783", "2|R-100", "3|R-110", "4|R-111"},
+                         Sheet(form.txtSave.Text, 4, 2).Concat(Sheet(form.txtSave.Text, 7, 2)).Select(Function(r) String.Join("|", r)))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub PageCopyOutputWritesThePageTotalWithoutExtraTables(epplus As Boolean)
+        Dim form = Start("汇总BOM模板.xlsx", "汇总BOM")
+        Try
+            Sql("UPDATE SK_BOM_Option SET Header = '代号:B2/[PAGES]:H2', BomOpts = '[PAGEROWS=6]/[PAGECOPY=7,5]/[BOMROWS=2,3,2]' WHERE TMName = '汇总BOM模板.xlsx'")
+            Run(form, "BOMName")
+            Create(form, epplus, "TOP.SLDASM")
+            Assert.Equal("2", Sheet(form.txtSave.Text, 1, 1, "H2")(0)(0))
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub GeneralTableMergesEqualMaxAndMinByTheirExcelColumns(epplus As Boolean)
+        Dim form = Start("图纸明细模板.xlsx", "图纸明细")
+        Try
+            Sql("UPDATE SK_BOM_Option SET BomOpts = '[GENERALTABLE=1]' WHERE TMName = '图纸明细模板.xlsx'")
+            Sql("INSERT INTO SK_BOM_List (Title, ColumnNo, ValueName, Type, BOM, TMName, DBName) VALUES ('最大', '10', '', 'MAX', '图纸明细', '图纸明细模板.xlsx', '')")
+            Sql("INSERT INTO SK_BOM_List (Title, ColumnNo, ValueName, Type, BOM, TMName, DBName) VALUES ('最小', '11', '', 'MIN', '图纸明细', '图纸明细模板.xlsx', '')")
+            Run(form, "BOMName")
+            Create(form, epplus, "TOP.SLDDRW")
+            Using p As New ExcelPackage(New FileInfo(form.txtSave.Text.Replace("\", "/")))
+                Assert.Contains("J4:K4", p.Workbook.Worksheets(1).MergedCells.ToList)
+            End Using
+        Finally
+            form.Close()
+        End Try
+    End Sub
+
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub AnEmptyExtraTableStillLeavesTheSettingsSheetOut(epplus As Boolean)
+        Dim form = Start("汇总BOM模板.xlsx", "汇总BOM")
+        Try
+            Sql("UPDATE SK_BOM_Option SET Exclude = '/GB-5783:2;R-100:2;R-110:2;R-111:2', BomOpts = '[PAGEROWS=6]/[PAGECOPY=7,5]/[BOMROWS=2,3,2]/[MULTIBOM=2]' WHERE TMName = '汇总BOM模板.xlsx'")
+            Run(form, "BOMName")
+            Create(form, epplus, "TOP.SLDASM")
+            Using p As New ExcelPackage(New FileInfo(form.txtSave.Text.Replace("\", "/")))
+                Assert.Equal(1, p.Workbook.Worksheets.Count)
+            End Using
+            Assert.Contains("数据写入完成！是否打开该文件？", Messages)
+        Finally
+            form.Close()
+        End Try
+    End Sub
 End Class
