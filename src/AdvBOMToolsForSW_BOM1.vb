@@ -332,7 +332,7 @@ Partial Public Class AdvBOMToolsForSW
 
             ' The last row is never taken as a parent because no row follows it to be a child.
             For row_i = i_Start To UBound(bomOut, 1) - 1
-                If Regex.Matches(bomOut(row_i, Col_Level), "\.").Count = spot_Count Then
+                If Regex.Matches(bomOut(row_i, Col_Level) & "", "\.").Count = spot_Count Then
 
                     row1 = Line_Start + row_i + 1
                     ''获取起始行
