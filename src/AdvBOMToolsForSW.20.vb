@@ -91,17 +91,15 @@ Partial Public Class AdvBOMToolsForSW
             Next
             rowsHeader(0) = 0
             rowsFooter(0) = 0
+            ' The first page holds items from g_BOM_Line_Start to the page end, less the footer:
+            ' with PAGEROWS=40, data from row 4 and a 3-row footer, 40-4+1-3 = 34 items.
+            row_BOM = Page_Rows - g_BOM_Line_Start + 1
             For row_n = 0 To UBound(PageOpts)
                 '取头行，行数，始止行，返回始止行的左右值，用[]分隔
                 If GetLeftStr(PageOpts(row_n), "=", True) = "[HEADER" Then
                     rowsHeader(1) = Val(GetLeftStr(GetRightStr(PageOpts(row_n), "=", True), ":", True))
                     rowsHeader(2) = Val(GetRightStr(GetRightStr(PageOpts(row_n), "=", True), ":", True))
                     rowsHeader(0) = rowsHeader(2) - rowsHeader(1) + 1
-                    ' HEADER has to come before FOOTER in the option text, because this assignment
-                    ' replaces any footer deduction already made. The first page holds items from
-                    ' g_BOM_Line_Start to the page end, less the footer: with PAGEROWS=40, data
-                    ' from row 4 and a 3-row footer, 40-4+1-3 = 34 items.
-                    row_BOM = Page_Rows - g_BOM_Line_Start + 1
                     ' Later pages lose both header and footer rows: 40-3-3 = 34 item rows.
                     row_Stop = row_Stop - rowsHeader(0)
                 End If

@@ -209,6 +209,7 @@ Partial Public Class AdvBOMToolsForSW
             Dim Page_Rows, row_Stop, row_BOM As Integer   '每页行数，续页数据行数，首页数据行数
             Dim PageOpts() As String = Split(Replace(g_BOM_Col_Option(11).ToUpper, "]", ""), "/")
             For Each o As String In PageOpts
+            row_BOM = Page_Rows - g_BOM_Line_Start + 1
                 If GetLeftStr(o, "=", True) = "[PAGEROWS" Then Page_Rows = GetRightStr(o, "=", True) : row_Stop = Page_Rows : Exit For
             Next
             For Each o As String In PageOpts
@@ -216,7 +217,6 @@ Partial Public Class AdvBOMToolsForSW
                     rowsHeader(1) = Val(GetLeftStr(GetRightStr(o, "=", True), ":", True))
                     rowsHeader(2) = Val(GetRightStr(GetRightStr(o, "=", True), ":", True))
                     rowsHeader(0) = rowsHeader(2) - rowsHeader(1) + 1
-                    row_BOM = Page_Rows - g_BOM_Line_Start + 1
                     row_Stop = row_Stop - rowsHeader(0)
                 End If
                 If GetLeftStr(o, "=", True) = "[FOOTER" Then
