@@ -21,6 +21,8 @@ Partial Public Class AdvBOMToolsForSW
         If G_EPPlusExcel Then
             EP_WriteExcel(savepath)
         Else
+            Dim xlApp As Excel.Application = Nothing
+            Dim xlBook As Excel.Workbook = Nothing
             Try
                 If InStr(g_BOM_Col_Option(11).ToUpper, "[EXCELFASTWRITE=1]") Then
                     WriteExcelByResize(savepath) '快速写入方式，减少控件调节大小的时间。
@@ -44,8 +46,6 @@ Partial Public Class AdvBOMToolsForSW
                 End If
 
                 Err = "ExcelApplication"
-                Dim xlApp As New Excel.Application
-                Dim xlBook As Excel.Workbook = Nothing
                 Dim xlSheetDefault As Excel.Worksheet = Nothing
                 Dim xlSheetERP2 As Excel.Worksheet = Nothing '第2页面(仅ERP类型输出)
                 Dim xlSheetERP3 As Excel.Worksheet = Nothing '第3页面(仅ERP类型输出)
@@ -330,6 +330,10 @@ Partial Public Class AdvBOMToolsForSW
                 ' Every stage sets Err before it starts, so this message names the stage
                 ' that failed, for example "写入2：ij=3,1" for row 3, column 1.
                 MsgBox(ex.Message & vbCrLf & "Err: WriteExcel-" & Err)
+            Finally
+                ' An error or an early exit leaves the workbook open: close it and quit Excel here.
+                If xlBook IsNot Nothing Then xlBook.Close()
+                If xlApp IsNot Nothing Then xlApp.Quit()
             End Try
 
         End If

@@ -51,7 +51,7 @@ Partial Public Class AdvBOMToolsForSW
 
             ' Err records the current step and is appended to the error message in the Catch.
             Err = "ExcelApplication"
-            xlApp = New Excel.Application
+            xlApp = Nothing
             xlBook = Nothing
             xlSheet = Nothing
             xlSheetSrc = Nothing
@@ -518,6 +518,10 @@ Partial Public Class AdvBOMToolsForSW
             xlTempSheet = Nothing
 
             xlBook.Close()
+        Finally
+            ' An error or an early exit leaves the workbook open: close it and quit Excel here.
+            If xlBook IsNot Nothing Then xlBook.Close()
+            If xlApp IsNot Nothing Then xlApp.Quit()
             xlBook = Nothing
             xlApp.DisplayAlerts = True
             xlApp.Quit()

@@ -22,7 +22,8 @@ Partial Public Class AdvBOMToolsForSW
             EP_WriteExcelPages()
             Exit Sub
         End If
-        Dim xlApp As Excel.Application
+        Dim xlApp As Excel.Application = Nothing
+        Dim xlBook As Excel.Workbook = Nothing
         Try
             If G_RegEdition(2) = False Then
                 MsgBox("专业版以上才支持Excel分页功能。", MsgBoxStyle.OkOnly)
@@ -31,8 +32,6 @@ Partial Public Class AdvBOMToolsForSW
 
             ' Err holds the step reached, and the Catch adds it to the message.
             Err = "ExcelApplication"
-            xlApp = New Excel.Application
-            Dim xlBook As Excel.Workbook = Nothing
             Dim xlSheet As Excel.Worksheet = Nothing
             Dim xlRange As Excel.Worksheet = Nothing
 
@@ -325,6 +324,10 @@ Partial Public Class AdvBOMToolsForSW
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "Err: WriteExcelPages-" & Err)
+        Finally
+            ' An error or an early exit leaves the workbook open: close it and quit Excel here.
+            If xlBook IsNot Nothing Then xlBook.Close()
+            If xlApp IsNot Nothing Then xlApp.Quit()
         End Try
 
     End Sub

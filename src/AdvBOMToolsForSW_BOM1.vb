@@ -12,6 +12,8 @@ Partial Public Class AdvBOMToolsForSW
     ''' empty.
     ''' </summary>
     Private Sub WriteExcelByResize(Optional ByVal savepath As String = "")
+        Dim xlApp As Excel.Application = Nothing
+        Dim xlBook As Excel.Workbook = Nothing
         Try
             ' PAGECOPY is checked before HEADER/FOOTER, so it wins when both are present. Without
             ' G_RegEdition(2), both cases fall through to the plain write below.
@@ -29,8 +31,6 @@ Partial Public Class AdvBOMToolsForSW
                 End If
             End If
 
-            Dim xlApp As Excel.Application
-            Dim xlBook As Excel.Workbook
             Dim xlSheet As Excel.Worksheet
             Dim xlSheetERP2 As Excel.Worksheet
             Dim xlSheetERP3 As Excel.Worksheet
@@ -45,7 +45,7 @@ Partial Public Class AdvBOMToolsForSW
             ' Err holds the current step label, which the Catch block appends to the error
             ' message.
             Err = "ExcelApplication"
-            xlApp = New Excel.Application
+            xlApp = Nothing
             xlBook = Nothing
             xlSheet = Nothing
             xlSheetERP2 = Nothing
@@ -310,6 +310,10 @@ Partial Public Class AdvBOMToolsForSW
             End If
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "Err: WriteExcel-" & Err)
+        Finally
+            ' An error or an early exit leaves the workbook open: close it and quit Excel here.
+            If xlBook IsNot Nothing Then xlBook.Close()
+            If xlApp IsNot Nothing Then xlApp.Quit()
         End Try
     End Sub
 
