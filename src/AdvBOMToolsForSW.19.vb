@@ -320,19 +320,8 @@ Partial Public Class AdvBOMToolsForSW
 
                     'BOM分组汇总
                     If g_BomOut Is Nothing Then
-                        ' With no rows, the file is saved and Excel closed here. The page total,
-                        ' page numbers and settings-sheet removal further down are then not
-                        ' applied.
-                        xlBook.SaveAs(path)
-                        xlSheet = Nothing
-                        xlSheetSrc = Nothing
-
-                        xlBook.Close()
-                        xlBook = Nothing
-                        xlApp.DisplayAlerts = True
-                        xlApp.Quit()
-                        xlApp = Nothing
-                        Exit Sub
+                        ' An extra table with no rows adds no pages; the next table follows.
+                        Continue For
                     End If
 
                     Length = UBound(g_BomOut, 1)
@@ -475,26 +464,26 @@ Partial Public Class AdvBOMToolsForSW
                     Next
 
                 Next
+            End If
 
-                '写表头中的多页页码等页面设置
+            '写表头中的多页页码等页面设置
+            If Not g_BOM_Title Is Nothing Then
                 For i_mc = 0 To UBound(g_BOM_Title)
-                    ' Only the first title entry containing "[PAGES" receives the total. This and
-                    ' the page numbers are written only when extra tables are configured.
+                    ' Only the first title entry containing "[PAGES" receives the total.
                     If InStr(g_BOM_Title(i_mc, 0), "[PAGES") <> 0 Then
                         g_BOM_Title(i_mc, 2) = CStr(PageCount)
                         xlSheet.Range(g_BOM_Title(i_mc, 1)).Value = g_BOM_Title(i_mc, 2)
                         Exit For
                     End If
                 Next
+            End If
 
-                If Not PageNum Is Nothing Then
-                    For i = Val(PageNum(2)) To PageCount
-                        ' PageNum is column, row within a page, and first numbered page. With
-                        ' "H,48,2" and 50 rows per page, page 3 is written to H148.
-                        xlSheet.Range(PageNum(0) & CStr(Line_row_mc * i + CDbl(PageNum(1)) - Line_row_mc)).Value = i
-                    Next
-                End If
-
+            If Not PageNum Is Nothing Then
+                For i = Val(PageNum(2)) To PageCount
+                    ' PageNum is column, row within a page, and first numbered page. With
+                    ' "H,48,2" and 50 rows per page, page 3 is written to H148.
+                    xlSheet.Range(PageNum(0) & CStr(Line_row_mc * i + CDbl(PageNum(1)) - Line_row_mc)).Value = i
+                Next
             End If
 
             ' Selecting A1 leaves the saved file opening at the top-left.
@@ -518,10 +507,6 @@ Partial Public Class AdvBOMToolsForSW
             xlTempSheet = Nothing
 
             xlBook.Close()
-        Finally
-            ' An error or an early exit leaves the workbook open: close it and quit Excel here.
-            If xlBook IsNot Nothing Then xlBook.Close()
-            If xlApp IsNot Nothing Then xlApp.Quit()
             xlBook = Nothing
             xlApp.DisplayAlerts = True
             xlApp.Quit()
@@ -533,6 +518,10 @@ Partial Public Class AdvBOMToolsForSW
             End If
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "Err: WriteExcelPagesPrj-" & Err)
+        Finally
+            ' An error or an early exit leaves the workbook open: close it and quit Excel here.
+            If xlBook IsNot Nothing Then xlBook.Close()
+            If xlApp IsNot Nothing Then xlApp.Quit()
         End Try
 
     End Sub

@@ -123,11 +123,7 @@ Partial Public Class AdvBOMToolsForSW
                     Next
 
                     GetBomOut()
-                    If g_BomOut Is Nothing Then
-                        xlApp.SaveAs(New FileInfo(path))
-                        xlApp.Dispose()
-                        Exit Sub
-                    End If
+                    If g_BomOut Is Nothing Then Continue For '无数据的附表不占页，接着写下一表
                     Length = UBound(g_BomOut, 1)
                     Dim PageCount_mc As Integer
                     If Length + 1 <= BomRows(0) Then PageCount_mc = SumPage - 2 Else PageCount_mc = Math.Ceiling((Length + 1 - BomRows(0)) / BomRows(1)) + SumPage - 2
@@ -154,8 +150,10 @@ Partial Public Class AdvBOMToolsForSW
                         WriteRows(Line_row_mc * (k - 1) + Val(BomRows(2)), Val(BomRows(1)))
                     Next
                 Next
+            End If
 
-                '写表头中的多页页码等页面设置
+            '写表头中的多页页码等页面设置
+            If g_BOM_Title IsNot Nothing Then
                 For i_mc As Integer = 0 To UBound(g_BOM_Title)
                     If InStr(g_BOM_Title(i_mc, 0), "[PAGES") <> 0 Then
                         g_BOM_Title(i_mc, 2) = CStr(PageCount)
@@ -163,11 +161,11 @@ Partial Public Class AdvBOMToolsForSW
                         Exit For
                     End If
                 Next
-                If PageNum IsNot Nothing Then
-                    For i As Integer = Val(PageNum(2)) To PageCount
-                        xlSheet.Cells(PageNum(0) & CStr(Line_row_mc * i + CDbl(PageNum(1)) - Line_row_mc)).Value = i
-                    Next
-                End If
+            End If
+            If PageNum IsNot Nothing Then
+                For i As Integer = Val(PageNum(2)) To PageCount
+                    xlSheet.Cells(PageNum(0) & CStr(Line_row_mc * i + CDbl(PageNum(1)) - Line_row_mc)).Value = i
+                Next
             End If
 
             Err = "3"
@@ -209,9 +207,9 @@ Partial Public Class AdvBOMToolsForSW
             Dim Page_Rows, row_Stop, row_BOM As Integer   '每页行数，续页数据行数，首页数据行数
             Dim PageOpts() As String = Split(Replace(g_BOM_Col_Option(11).ToUpper, "]", ""), "/")
             For Each o As String In PageOpts
-            row_BOM = Page_Rows - g_BOM_Line_Start + 1
                 If GetLeftStr(o, "=", True) = "[PAGEROWS" Then Page_Rows = GetRightStr(o, "=", True) : row_Stop = Page_Rows : Exit For
             Next
+            row_BOM = Page_Rows - g_BOM_Line_Start + 1
             For Each o As String In PageOpts
                 If GetLeftStr(o, "=", True) = "[HEADER" Then
                     rowsHeader(1) = Val(GetLeftStr(GetRightStr(o, "=", True), ":", True))
