@@ -21,6 +21,8 @@ Partial Public Class AdvBOMToolsForSW
         If G_EPPlusExcel Then
             EP_WriteExcel(savepath)
         Else
+            Dim xlApp As Excel.Application = Nothing
+            Dim xlBook As Excel.Workbook = Nothing
             Try
                 If InStr(g_BOM_Col_Option(11).ToUpper, "[EXCELFASTWRITE=1]") Then
                     WriteExcelByResize(savepath) '快速写入方式，减少控件调节大小的时间。
@@ -44,8 +46,6 @@ Partial Public Class AdvBOMToolsForSW
                 End If
 
                 Err = "ExcelApplication"
-                Dim xlApp As New Excel.Application
-                Dim xlBook As Excel.Workbook = Nothing
                 Dim xlSheetDefault As Excel.Worksheet = Nothing
                 Dim xlSheetERP2 As Excel.Worksheet = Nothing '第2页面(仅ERP类型输出)
                 Dim xlSheetERP3 As Excel.Worksheet = Nothing '第3页面(仅ERP类型输出)
@@ -97,10 +97,10 @@ Partial Public Class AdvBOMToolsForSW
                 If (ComboBoxBOMType2.Text = "图纸明细") AndAlso InStr(g_BOM_Col_Option(11), "[GENERALTABLE=1]") Then
                     For ij = 0 To UBound(g_BOM_Col_List, 2)
                         If InStr(g_BOM_Col_List(3, ij), "MAX") Then
-                            iPMaxCol = ij + 1
+                            iPMaxCol = Val(GetLeftStr(g_BOM_Col_List(1, ij), "-", True))
                         End If
                         If InStr(g_BOM_Col_List(3, ij), "MIN") Then
-                            iPMinCol = ij + 1
+                            iPMinCol = Val(GetLeftStr(g_BOM_Col_List(1, ij), "-", True))
                         End If
                     Next
                 End If
@@ -324,12 +324,16 @@ Partial Public Class AdvBOMToolsForSW
 
                 ProgressBarTree.Visible = False
                 If MsgBox("数据写入完成！是否打开该文件？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-                    Call ShellExecute(Me.Handle, "open", savepath2, savepath2, 1, 3)
+                    Call ShellExecute(Me.Handle, "open", savepath2, vbNullString, vbNullString, 3)
                 End If
             Catch ex As Exception
                 ' Every stage sets Err before it starts, so this message names the stage
                 ' that failed, for example "写入2：ij=3,1" for row 3, column 1.
                 MsgBox(ex.Message & vbCrLf & "Err: WriteExcel-" & Err)
+            Finally
+                ' An error or an early exit leaves the workbook open: close it and quit Excel here.
+                If xlBook IsNot Nothing Then xlBook.Close()
+                If xlApp IsNot Nothing Then xlApp.Quit()
             End Try
 
         End If

@@ -22,7 +22,8 @@ Partial Public Class AdvBOMToolsForSW
             EP_WriteExcelPages()
             Exit Sub
         End If
-        Dim xlApp As Excel.Application
+        Dim xlApp As Excel.Application = Nothing
+        Dim xlBook As Excel.Workbook = Nothing
         Try
             If G_RegEdition(2) = False Then
                 MsgBox("专业版以上才支持Excel分页功能。", MsgBoxStyle.OkOnly)
@@ -31,8 +32,6 @@ Partial Public Class AdvBOMToolsForSW
 
             ' Err holds the step reached, and the Catch adds it to the message.
             Err = "ExcelApplication"
-            xlApp = New Excel.Application
-            Dim xlBook As Excel.Workbook = Nothing
             Dim xlSheet As Excel.Worksheet = Nothing
             Dim xlRange As Excel.Worksheet = Nothing
 
@@ -91,17 +90,15 @@ Partial Public Class AdvBOMToolsForSW
             Next
             rowsHeader(0) = 0
             rowsFooter(0) = 0
+            ' The first page holds items from g_BOM_Line_Start to the page end, less the footer:
+            ' with PAGEROWS=40, data from row 4 and a 3-row footer, 40-4+1-3 = 34 items.
+            row_BOM = Page_Rows - g_BOM_Line_Start + 1
             For row_n = 0 To UBound(PageOpts)
                 '取头行，行数，始止行，返回始止行的左右值，用[]分隔
                 If GetLeftStr(PageOpts(row_n), "=", True) = "[HEADER" Then
                     rowsHeader(1) = Val(GetLeftStr(GetRightStr(PageOpts(row_n), "=", True), ":", True))
                     rowsHeader(2) = Val(GetRightStr(GetRightStr(PageOpts(row_n), "=", True), ":", True))
                     rowsHeader(0) = rowsHeader(2) - rowsHeader(1) + 1
-                    ' HEADER has to come before FOOTER in the option text, because this assignment
-                    ' replaces any footer deduction already made. The first page holds items from
-                    ' g_BOM_Line_Start to the page end, less the footer: with PAGEROWS=40, data
-                    ' from row 4 and a 3-row footer, 40-4+1-3 = 34 items.
-                    row_BOM = Page_Rows - g_BOM_Line_Start + 1
                     ' Later pages lose both header and footer rows: 40-3-3 = 34 item rows.
                     row_Stop = row_Stop - rowsHeader(0)
                 End If
@@ -322,11 +319,15 @@ Partial Public Class AdvBOMToolsForSW
             ProgressBarTree.Visible = False
             If MsgBox("数据写入完成！是否打开该文件？", MsgBoxStyle.YesNo) = vbYes Then
                 ' Show mode 3 opens the window maximized.
-                Call ShellExecute(Handle, "open", strSave, strSave, 1, 3)
+                Call ShellExecute(Handle, "open", strSave, vbNullString, vbNullString, 3)
             End If
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "Err: WriteExcelPages-" & Err)
+        Finally
+            ' An error or an early exit leaves the workbook open: close it and quit Excel here.
+            If xlBook IsNot Nothing Then xlBook.Close()
+            If xlApp IsNot Nothing Then xlApp.Quit()
         End Try
 
     End Sub

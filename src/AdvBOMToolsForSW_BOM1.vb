@@ -12,6 +12,8 @@ Partial Public Class AdvBOMToolsForSW
     ''' empty.
     ''' </summary>
     Private Sub WriteExcelByResize(Optional ByVal savepath As String = "")
+        Dim xlApp As Excel.Application = Nothing
+        Dim xlBook As Excel.Workbook = Nothing
         Try
             ' PAGECOPY is checked before HEADER/FOOTER, so it wins when both are present. Without
             ' G_RegEdition(2), both cases fall through to the plain write below.
@@ -29,8 +31,6 @@ Partial Public Class AdvBOMToolsForSW
                 End If
             End If
 
-            Dim xlApp As Excel.Application
-            Dim xlBook As Excel.Workbook
             Dim xlSheet As Excel.Worksheet
             Dim xlSheetERP2 As Excel.Worksheet
             Dim xlSheetERP3 As Excel.Worksheet
@@ -45,7 +45,7 @@ Partial Public Class AdvBOMToolsForSW
             ' Err holds the current step label, which the Catch block appends to the error
             ' message.
             Err = "ExcelApplication"
-            xlApp = New Excel.Application
+            xlApp = Nothing
             xlBook = Nothing
             xlSheet = Nothing
             xlSheetERP2 = Nothing
@@ -306,10 +306,14 @@ Partial Public Class AdvBOMToolsForSW
             ProgressBarTree.Visible = False
 
             If MsgBox("数据写入完成！是否打开该文件？", vbYesNo) = vbYes Then
-                ShellExecute(Me.Handle, "open", savepath2, savepath2, 1&, 3&)
+                ShellExecute(Me.Handle, "open", savepath2, vbNullString, vbNullString, 3&)
             End If
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "Err: WriteExcel-" & Err)
+        Finally
+            ' An error or an early exit leaves the workbook open: close it and quit Excel here.
+            If xlBook IsNot Nothing Then xlBook.Close()
+            If xlApp IsNot Nothing Then xlApp.Quit()
         End Try
     End Sub
 
@@ -332,7 +336,7 @@ Partial Public Class AdvBOMToolsForSW
 
             ' The last row is never taken as a parent because no row follows it to be a child.
             For row_i = i_Start To UBound(bomOut, 1) - 1
-                If Regex.Matches(bomOut(row_i, Col_Level), "\.").Count = spot_Count Then
+                If Regex.Matches(bomOut(row_i, Col_Level) & "", "\.").Count = spot_Count Then
 
                     row1 = Line_Start + row_i + 1
                     ''获取起始行
