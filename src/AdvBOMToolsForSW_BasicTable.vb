@@ -545,7 +545,7 @@ NEXTi:
         Try
             g_cmd_str = Command()
             ' A single path comes quoted when it holds spaces; the quotes are no part of the path.
-            If InStr(g_cmd_str, "|") = 0 Then g_cmd_str = Replace(g_cmd_str, """", "")
+            If InStr(g_cmd_str, "|") = 0 Then g_cmd_str = g_cmd_str.Replace("""", "")
             '判断字符串内有没有"|"，有的话分解条目
             If InStr(g_cmd_str, "|") Then
                 '字符串为 "方法|路径|文件名|其他内容"
