@@ -1,7 +1,7 @@
 Imports System.Xml.Linq
 
 ''' <summary>
-''' 批量操作 (issue 10) on the stand-in SolidWorks: tests/data/batch holds PART-B.SLDPRT (configurations 长 (active) and 短;
+''' 批量操作 on the stand-in SolidWorks: tests/data/batch holds PART-B.SLDPRT (configurations 长 (active) and 短;
 ''' 材料 45 on the file, 不锈钢304 on 短; units 263=5, 256=2, 258=1), TOP-B.SLDASM (CGS 263=1, 256=4, 52=3; components
 ''' PART-B and twice sub\BOLT.SLDPRT), PART-B.SLDDRW (sheets 图纸1 A3.slddrt, 图纸2 A4.slddrt), formats\A3-新.slddrt and
 ''' 材料库.sldmat (45, Q235). Templates are put into the settings file as 导入模板 leaves them.

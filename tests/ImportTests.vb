@@ -1,7 +1,7 @@
 Imports OfficeOpenXml
 
 ''' <summary>
-''' 数据导入 (issue 9): tests/data/import/parts holds P1.SLDPRT (文件属性 名称 垫片, 材料 Q235; 配置 默认 with 代号 B-001) and
+''' 数据导入: tests/data/import/parts holds P1.SLDPRT (文件属性 名称 垫片, 材料 Q235; 配置 默认 with 代号 B-001) and
 ''' P2.SLDPRT (文件属性 名称 支座; 配置 A with 代号 B-002-A, active 配置 B with 代号 B-002-B and 材料 HT200);
 ''' template.xlsx is the table workbook (headers in row 2). The templates are put into the settings file as 导入模板 leaves them.
 ''' </summary>

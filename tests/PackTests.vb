@@ -1,5 +1,5 @@
 ''' <summary>
-''' 打包文件 (issue 8): tests/data/pack holds TOP.SLDASM (sub\SUB.SLDASM, PLATE.SLDPRT, BOLT.SLDPRT), SUB uses
+''' 打包文件: tests/data/pack holds TOP.SLDASM (sub\SUB.SLDASM, PLATE.SLDPRT, BOLT.SLDPRT), SUB uses
 ''' sub\SHAFT.SLDPRT and ..\BOLT.SLDPRT, PLATE.SLDDRW is the drawing of PLATE. 类型: PLATE 钣金件, SHAFT 机加件,
 ''' BOLT 标准件.
 ''' </summary>

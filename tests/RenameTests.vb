@@ -1,5 +1,5 @@
 ''' <summary>
-''' 批量改名 (issue 11) on tests/data/pack: PLATE.SLDPRT (代号 A-201, 名称 底板) is used by TOP.SLDASM and by its
+''' 批量改名 on tests/data/pack: PLATE.SLDPRT (代号 A-201, 名称 底板) is used by TOP.SLDASM and by its
 ''' drawing PLATE.SLDDRW.
 ''' </summary>
 Public Class RenameTests
