@@ -1047,9 +1047,9 @@ Partial Class AdvBOMToolsForSW
         Me.TabControlPreTable.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        InitializeComponentPart2()
-        InitializeComponentPart3()
-        InitializeComponentPart4()
-        InitializeComponentPart5()
+        InitializePreviewAndDataTabs()
+        InitializeMyMenuAndSettingsTabs()
+        InitializePackAndERPTabs()
+        InitializeRegistrationAndAboutTabs()
     End Sub
 End Class

@@ -2,7 +2,7 @@ Partial Class AdvBOMToolsForSW
     Inherits System.Windows.Forms.Form
 
     <System.Diagnostics.DebuggerStepThrough()> _
-    Private Sub InitializeComponentPart4()
+    Private Sub InitializePackAndERPTabs()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(AdvBOMToolsForSW))
         Me.TAB002003.Controls.Add(Me.S_SearchDrwAdv)
         Me.TAB002003.Controls.Add(Me.LabelSettingsAdvancedHint)

@@ -2,7 +2,7 @@ Partial Class AdvBOMToolsForSW
     Inherits System.Windows.Forms.Form
 
     <System.Diagnostics.DebuggerStepThrough()> _
-    Private Sub InitializeComponentPart5()
+    Private Sub InitializeRegistrationAndAboutTabs()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(AdvBOMToolsForSW))
         '
         'LabelSoftwareSerial
