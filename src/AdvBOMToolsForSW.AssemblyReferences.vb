@@ -391,17 +391,17 @@ Partial Public Class AdvBOMToolsForSW
                             ' The configuration-level value wins. The document-level value is used
                             ' only when the configuration value is blank or missing.
                             If p_prtCusValNames IsNot Nothing Then
-                                g_AllList_t(g_BOM_SYSCol + PrpMaxcardcount + 1, NewRow) = GetPropValueFormPropName(g_BOM_Col_List(2, PrpMaxcardcount), p_prtCusValNames, p_prtCusValResolves).Trim
+                                g_AllList_t(g_BOM_SYSCol + PrpMaxcardcount + 1, NewRow) = GetPropValueFromPropName(g_BOM_Col_List(2, PrpMaxcardcount), p_prtCusValNames, p_prtCusValResolves).Trim
 
                                 If c_prtCusValNames IsNot Nothing Then
                                     If g_AllList_t(g_BOM_SYSCol + PrpMaxcardcount + 1, NewRow) = "" Then
-                                        g_AllList_t(g_BOM_SYSCol + PrpMaxcardcount + 1, NewRow) = GetPropValueFormPropName(g_BOM_Col_List(2, PrpMaxcardcount), c_prtCusValNames, c_prtCusValResolves).Trim
+                                        g_AllList_t(g_BOM_SYSCol + PrpMaxcardcount + 1, NewRow) = GetPropValueFromPropName(g_BOM_Col_List(2, PrpMaxcardcount), c_prtCusValNames, c_prtCusValResolves).Trim
                                     End If
 
                                 End If
                             Else
                                 If c_prtCusValNames IsNot Nothing Then
-                                    g_AllList_t(g_BOM_SYSCol + PrpMaxcardcount + 1, NewRow) = GetPropValueFormPropName(g_BOM_Col_List(2, PrpMaxcardcount), c_prtCusValNames, c_prtCusValResolves).Trim
+                                    g_AllList_t(g_BOM_SYSCol + PrpMaxcardcount + 1, NewRow) = GetPropValueFromPropName(g_BOM_Col_List(2, PrpMaxcardcount), c_prtCusValNames, c_prtCusValResolves).Trim
                                 End If
                             End If
 SKIPPROP:

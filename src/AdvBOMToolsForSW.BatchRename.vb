@@ -22,9 +22,9 @@ Partial Public Class AdvBOMToolsForSW
                 Dim Users As Object = Nothing
                 If ComboBoxBOMType2.Text = "关联改名" Then
                     Dim swDoc As SwDMDocument18 = g_dmDocMgr.GetDocument(OldPath, GetDocType(OldPath), True, nRetVal)
-                    Dim UsedPath As SwDMSearchOption = g_dmDocMgr.GetSearchOptionObject
-                    UsedPath.AddSearchPath(txtSearch.Text)
-                    Users = swDoc.WhereUsed(UsedPath)
+                    Dim dmSearchOpt As SwDMSearchOption = g_dmDocMgr.GetSearchOptionObject
+                    dmSearchOpt.AddSearchPath(txtSearch.Text)
+                    Users = swDoc.WhereUsed(dmSearchOpt)
                     swDoc.CloseDoc()
                 End If
                 Rename(OldPath, NewPath)

@@ -6,8 +6,8 @@ Partial Public Class AdvBOMToolsForSW
     ''' Returns "" when the dialog is cancelled. A filetype other than the listed keys opens the
     ''' dialog with no filter.
     ''' </summary>
-    Private Function BrowseExcel(filetype As String) As String
-        BrowseExcel = ""
+    Private Function BrowseFile(filetype As String) As String
+        BrowseFile = ""
         Dim myOpenDialog As New OpenFileDialog
         Dim myFileName As String = ""
         Dim myFileinput As String = ""
@@ -54,7 +54,7 @@ Partial Public Class AdvBOMToolsForSW
         End If
         myOpenDialog.Dispose()
         myOpenDialog = Nothing
-        If myFileinput <> "" Then BrowseExcel = myFileinput
+        If myFileinput <> "" Then BrowseFile = myFileinput
     End Function
 
     Private Function BrowseFolder() As String

@@ -21,9 +21,9 @@ Partial Public Class AdvBOMToolsForSW
                 MsgBox("未发现模板文件，请检查模板路径是否正确。")
                 Exit Sub
             End If
-            Dim xlApp As New ExcelPackage(New FileInfo(filename))
+            Dim xlPackage As New ExcelPackage(New FileInfo(filename))
             Err = "Worksheets"
-            Dim xlSheet As ExcelWorksheet = xlApp.Workbook.Worksheets(1)
+            Dim xlSheet As ExcelWorksheet = xlPackage.Workbook.Worksheets(1)
 
             Err = "PageSet"
             Dim Lastcol As Integer = UBound(g_BOM_Col_List, 2)
@@ -46,8 +46,8 @@ Partial Public Class AdvBOMToolsForSW
                 End Select
             Next
 
-            Dim Line_col_Priview As Integer = 0
-            If g_BOM_Col_Preview > 0 Then Line_col_Priview = GetLeftStr(g_BOM_Col_List(1, g_BOM_Col_Preview - 1), "-", True)
+            Dim Line_col_Preview As Integer = 0
+            If g_BOM_Col_Preview > 0 Then Line_col_Preview = GetLeftStr(g_BOM_Col_List(1, g_BOM_Col_Preview - 1), "-", True)
 
             Dim SumPage As Integer = 1
             If g_BOM_Line_Start > Line_row_mc Then SumPage += 1
@@ -83,10 +83,10 @@ Partial Public Class AdvBOMToolsForSW
                                     Try
                                         Err = "插入图片"
                                         If g_BOM_Col_Preview > 0 Then
-                                            Dim PicSize() As Single = {GetWidthInPixels(xlSheet.Cells(Line_row, Line_col_Priview)), xlSheet.Row(Line_row).Height}
+                                            Dim PicSize() As Single = {GetWidthInPixels(xlSheet.Cells(Line_row, Line_col_Preview)), xlSheet.Row(Line_row).Height}
                                             Err = "提取图片-i=" & i & ",path=" & g_BomOut(i, 0)
                                             GetPreviewPng(g_BomOut(i, 0), PreviewPng, "")
-                                            EP_AddPicToExcel(PreviewPng, xlSheet, {Line_row, Line_col_Priview}, PicSize, True)
+                                            EP_AddPicToExcel(PreviewPng, xlSheet, {Line_row, Line_col_Preview}, PicSize, True)
                                         End If
                                     Catch ex As Exception
                                     End Try
@@ -169,11 +169,11 @@ Partial Public Class AdvBOMToolsForSW
             End If
 
             Err = "3"
-            For Each n As String In xlApp.Workbook.Worksheets.Select(Function(w) w.Name).Where(Function(w) w = "设置" Or w = "Settings").ToList
-                xlApp.Workbook.Worksheets.Delete(n)
+            For Each n As String In xlPackage.Workbook.Worksheets.Select(Function(w) w.Name).Where(Function(w) w = "设置" Or w = "Settings").ToList
+                xlPackage.Workbook.Worksheets.Delete(n)
             Next
-            xlApp.SaveAs(New FileInfo(path))
-            xlApp.Dispose()
+            xlPackage.SaveAs(New FileInfo(path))
+            xlPackage.Dispose()
             If MsgBox("数据写入完成！是否打开该文件？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then ShellExecute(Handle, "open", path, vbNullString, vbNullString, 3)
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "Err: EP_WriteExcelPagesPrj-" & Err)
@@ -195,14 +195,14 @@ Partial Public Class AdvBOMToolsForSW
                 MsgBox("未发现模板文件，请检查模板路径是否正确。", MsgBoxStyle.OkOnly)
                 Exit Sub
             End If
-            Dim xlApp As New ExcelPackage(New FileInfo(strBrowse))
+            Dim xlPackage As New ExcelPackage(New FileInfo(strBrowse))
             Err = "Worksheets"
-            Dim xlSheet As ExcelWorksheet = xlApp.Workbook.Worksheets(1)
+            Dim xlSheet As ExcelWorksheet = xlPackage.Workbook.Worksheets(1)
 
             Err = "PageSet"
             Dim uboundCol As Integer = UBound(g_BOM_Col_List, 2)
             Dim uboundRow As Integer = UBound(g_BomOut, 1)
-            Dim BOM_Code_Col As Integer = GetRightStr(g_BOM_Col_List(1, uboundCol), "-", True)    '写入数据的最后一列
+            Dim LastDataCol As Integer = GetRightStr(g_BOM_Col_List(1, uboundCol), "-", True)    '写入数据的最后一列
             Dim rowsHeader(2), rowsFooter(2) As Integer   '表头、表尾：0-总行数，1-起始行，2-结束行
             Dim Page_Rows, row_Stop, row_BOM As Integer   '每页行数，续页数据行数，首页数据行数
             Dim PageOpts() As String = Split(Replace(g_BOM_Col_Option(11).ToUpper, "]", ""), "/")
@@ -231,8 +231,8 @@ Partial Public Class AdvBOMToolsForSW
             Dim PageNUM As Integer = Math.Ceiling((uboundRow + 1 - row_BOM) / row_Stop) + 1
             Dim RowH As Single = xlSheet.Row(g_BOM_Line_Start).Height
             Dim PicPath As String = GetLeftStr2(strSave, "\", True) & "\SKs_PreviewPic.png"
-            Dim Rate() As Single = Nothing
-            If g_BOM_Col_Preview > 0 Then Rate = {GetWidthInPixels(xlSheet.Cells(g_BOM_Line_Start, ColPreview)), RowH}
+            Dim PicSize() As Single = Nothing
+            If g_BOM_Col_Preview > 0 Then PicSize = {GetWidthInPixels(xlSheet.Cells(g_BOM_Line_Start, ColPreview)), RowH}
 
             '首页自g_BOM_Line_Start写row_BOM行；第p页自表头之后写row_Stop行
             For p As Integer = 0 To PageNUM - 1
@@ -246,24 +246,24 @@ Partial Public Class AdvBOMToolsForSW
                             If InStr(g_BOM_Col_List(1, n_Col), "-") Then xlSheet.Cells(i_row, Col_List, i_row, Val(GetRightStr(g_BOM_Col_List(1, n_Col), "-", True))).Merge = True
                         End If
                     Next
-                    If g_BOM_Type = "Sum" And S_Pasm.Checked AndAlso g_BomOut(i, g_BOM_SYSCol + g_BOM_Col_Code) = "" Then xlSheet.Cells(i_row, 1, i_row, BOM_Code_Col).Style.Font.Italic = True
+                    If g_BOM_Type = "Sum" And S_Pasm.Checked AndAlso g_BomOut(i, g_BOM_SYSCol + g_BOM_Col_Code) = "" Then xlSheet.Cells(i_row, 1, i_row, LastDataCol).Style.Font.Italic = True
                     If p > 0 Then xlSheet.Row(i_row).Height = RowH
                     If g_BOM_Col_Preview > 0 Then
                         Err = "提取图片-i=" & i & ",path=" & g_BomOut(i, 0)
                         GetPreviewPng(g_BomOut(i, 0), PicPath, "")
-                        EP_AddPicToExcel(PicPath, xlSheet, {i_row, ColPreview}, Rate, True)
+                        EP_AddPicToExcel(PicPath, xlSheet, {i_row, ColPreview}, PicSize, True)
                     End If
                     i_row += 1
                 Next
             Next
 
             Err = "设置单元"
-            If g_BOM_Col_Stop > 0 And g_BOM_Col_Stop < BOM_Code_Col Then BOM_Code_Col = g_BOM_Col_Stop
-            With xlSheet.Cells(g_BOM_Line_Start, 1, PageNUM * Page_Rows, BOM_Code_Col).Style.Border
+            If g_BOM_Col_Stop > 0 And g_BOM_Col_Stop < LastDataCol Then LastDataCol = g_BOM_Col_Stop
+            With xlSheet.Cells(g_BOM_Line_Start, 1, PageNUM * Page_Rows, LastDataCol).Style.Border
                 .Top.Style = ExcelBorderStyle.Thin : .Bottom.Style = ExcelBorderStyle.Thin
                 .Left.Style = ExcelBorderStyle.Thin : .Right.Style = ExcelBorderStyle.Thin
             End With
-            xlSheet.PrinterSettings.PrintArea = xlSheet.Cells(1, 1, PageNUM * Page_Rows, BOM_Code_Col)
+            xlSheet.PrinterSettings.PrintArea = xlSheet.Cells(1, 1, PageNUM * Page_Rows, LastDataCol)
 
             '复制标题行、表尾行到后续各页
             For p As Integer = 1 To PageNUM - 1
@@ -272,11 +272,11 @@ Partial Public Class AdvBOMToolsForSW
             Next
 
             Err = "3"
-            For Each n As String In xlApp.Workbook.Worksheets.Select(Function(w) w.Name).Where(Function(w) w = "设置" Or w = "Settings").ToList
-                xlApp.Workbook.Worksheets.Delete(n)
+            For Each n As String In xlPackage.Workbook.Worksheets.Select(Function(w) w.Name).Where(Function(w) w = "设置" Or w = "Settings").ToList
+                xlPackage.Workbook.Worksheets.Delete(n)
             Next
-            xlApp.SaveAs(New FileInfo(strSave))
-            xlApp.Dispose()
+            xlPackage.SaveAs(New FileInfo(strSave))
+            xlPackage.Dispose()
             If MsgBox("数据写入完成！是否打开该文件？", MsgBoxStyle.YesNo) = vbYes Then ShellExecute(Handle, "open", strSave, vbNullString, vbNullString, 3)
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "Err: EP_WriteExcelPages-" & Err)

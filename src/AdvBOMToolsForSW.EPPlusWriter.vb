@@ -43,16 +43,16 @@ Partial Public Class AdvBOMToolsForSW
             End If
             Err = "ExcelApplication"
             Dim _Excel As New System.IO.FileInfo(wbpath)
-            Dim xlApp As ExcelPackage = New ExcelPackage(_Excel)
+            Dim xlPackage As ExcelPackage = New ExcelPackage(_Excel)
             Dim xlsheet, xlRSheet, xlERPsheet As ExcelWorksheet
             xlsheet = Nothing : xlRSheet = Nothing : xlERPsheet = Nothing
-            If xlApp Is Nothing Then
+            If xlPackage Is Nothing Then
                 MsgBox("xlApp Is Nothing", vbOKOnly)
                 Exit Sub
             End If
             Err = "Worksheets"
 
-            xlsheet = xlApp.Workbook.Worksheets(1)
+            xlsheet = xlPackage.Workbook.Worksheets(1)
             If xlsheet Is Nothing Then
                 MsgBox("xlSheet Is Nothing", vbOKOnly)
                 Exit Sub
@@ -153,7 +153,7 @@ Partial Public Class AdvBOMToolsForSW
                 If Not g_BOM_ERP2 Is Nothing Then
                     ' ERP2 goes to the second worksheet and ERP3 to the third, so the template
                     ' must contain both.
-                    xlRSheet = xlApp.Workbook.Worksheets(2)
+                    xlRSheet = xlPackage.Workbook.Worksheets(2)
                     For i = 0 To UBound(g_BOM_ERP2, 1)
                         For j = 0 To UBound(g_BOM_ERP2, 2)
                             xlRSheet.Cells(i + g_BOM_Line_Start, j + 1).Value = g_BOM_ERP2(i, j)
@@ -168,7 +168,7 @@ Partial Public Class AdvBOMToolsForSW
 
                 Err = "ERP3"
                 If Not g_BOM_ERP3 Is Nothing Then
-                    xlERPsheet = xlApp.Workbook.Worksheets(3)
+                    xlERPsheet = xlPackage.Workbook.Worksheets(3)
                     For i = 0 To UBound(g_BOM_ERP3, 1)
                         For j = 0 To UBound(g_BOM_ERP3, 2)
                             xlERPsheet.Cells(i + g_BOM_Line_Start, j + 1).Value = g_BOM_ERP3(i, j)
@@ -262,12 +262,12 @@ Partial Public Class AdvBOMToolsForSW
                 End If
             End If
 
-            If xlApp.Workbook.Worksheets.Count > 1 Then
+            If xlPackage.Workbook.Worksheets.Count > 1 Then
                 Dim ws As ExcelWorksheet = Nothing
                 Dim oksheet(0) As String, k As Integer = 0
                 ' Names are collected first and deleted after the loop, because the collection is
                 ' being enumerated. A workbook with a single sheet keeps it.
-                For Each ws In xlApp.Workbook.Worksheets
+                For Each ws In xlPackage.Workbook.Worksheets
                     If ws.Name = "设置" Or ws.Name = "Settings" Then
                         ReDim Preserve oksheet(k)
                         oksheet(k) = ws.Name
@@ -277,7 +277,7 @@ Partial Public Class AdvBOMToolsForSW
                 For i = 0 To UBound(oksheet, 1)
                     ' Slot 0 stays Nothing when no sheet matched; that compares equal to "" and is
                     ' skipped.
-                    If oksheet(i) <> "" Then xlApp.Workbook.Worksheets.Delete(oksheet(i))
+                    If oksheet(i) <> "" Then xlPackage.Workbook.Worksheets.Delete(oksheet(i))
                 Next
             End If
 
@@ -309,8 +309,8 @@ Partial Public Class AdvBOMToolsForSW
 
             _Excel = New System.IO.FileInfo(excelpath)
             ' Saving under the output path leaves the template file unchanged.
-            xlApp.SaveAs(_Excel)
-            xlApp.Dispose()
+            xlPackage.SaveAs(_Excel)
+            xlPackage.Dispose()
             ProgressBarTree.Visible = False
             If MsgBox("数据写入完成！是否打开该文件？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then ShellExecute(Handle, "open", excelpath, vbNullString, vbNullString, 3)
         Catch ex As Exception

@@ -26,7 +26,7 @@ Partial Public Class AdvBOMToolsForSW
 
         Dim i As Double, j As Integer, k As Integer
         Dim filename, path, rg As String
-        Dim Line_row, Line_col, Line_col_Priview, Line_CodePriview As Integer
+        Dim Line_row, Line_col, Line_col_Preview As Integer
         Dim BomRows() As String, PicInfo() As String
         Dim SumRow As Integer, SumRowIni As Integer, SumRows As String
         Dim PicPath, SumSortArr() As String, TreeSortArr() As String, PageNum() As String
@@ -121,9 +121,9 @@ Partial Public Class AdvBOMToolsForSW
                 If GetLeftStr(PicInfo(i_mc), "=", True) = "[RANGECOPY" Then CopyRange = Split(GetRightStr(PicInfo(i_mc), "=", True), ",")
             Next
 
-            Line_col_Priview = 0
+            Line_col_Preview = 0
             If g_BOM_Col_Preview > 0 Then
-                Line_col_Priview = GetLeftStr(g_BOM_Col_List(1, g_BOM_Col_Preview - 1), "-", True)
+                Line_col_Preview = GetLeftStr(g_BOM_Col_List(1, g_BOM_Col_Preview - 1), "-", True)
             End If
 
             ' SumPage is the first page that takes the continuation layout. It goes up by one when
@@ -207,7 +207,7 @@ Partial Public Class AdvBOMToolsForSW
                 Try
                     Err = "插入图片"
                     If g_BOM_Col_Preview > 0 Then
-                        BomCol(0) = Line_row : BomCol(1) = Line_col_Priview
+                        BomCol(0) = Line_row : BomCol(1) = Line_col_Preview
                         ' The picture is sized to the width of the target cell and the height of
                         ' its row.
                         PicSize(0) = xlSheet.Cells(BomCol(0), BomCol(1)).Width
@@ -254,7 +254,7 @@ Partial Public Class AdvBOMToolsForSW
                     Try
                         Err = "插入图片"
                         If g_BOM_Col_Preview > 0 Then
-                            BomCol(0) = Line_row : BomCol(1) = Line_col_Priview
+                            BomCol(0) = Line_row : BomCol(1) = Line_col_Preview
                             PicSize(0) = xlSheet.Cells(BomCol(0), BomCol(1)).Width
                             PicSize(1) = xlSheet.Rows(BomCol(0)).RowHeight
 
@@ -407,7 +407,7 @@ Partial Public Class AdvBOMToolsForSW
                         Try
                             Err = "插入图片"
                             If g_BOM_Col_Preview > 0 Then
-                                BomCol(0) = Line_row : BomCol(1) = Line_col_Priview
+                                BomCol(0) = Line_row : BomCol(1) = Line_col_Preview
                                 PicSize(0) = xlSheet.Cells(BomCol(0), BomCol(1)).Width
                                 PicSize(1) = xlSheet.Rows(BomCol(0)).RowHeight
 
@@ -448,7 +448,7 @@ Partial Public Class AdvBOMToolsForSW
                             Try
                                 Err = "插入图片"
                                 If g_BOM_Col_Preview > 0 Then
-                                    BomCol(0) = Line_row : BomCol(1) = Line_col_Priview
+                                    BomCol(0) = Line_row : BomCol(1) = Line_col_Preview
                                     PicSize(0) = xlSheet.Cells(BomCol(0), BomCol(1)).Width
                                     PicSize(1) = xlSheet.Rows(BomCol(0)).RowHeight
 

@@ -68,7 +68,7 @@ Partial Public Class AdvBOMToolsForSW
             Err = "PageSet"
             Dim uboundCol As Integer = UBound(g_BOM_Col_List, 2)
             Dim uboundRow As Integer = UBound(g_BomOut, 1)
-            Dim BOM_Code_Col As Integer = GetRightStr(g_BOM_Col_List(1, uboundCol), "-", True)    '写入数据的最后一列
+            Dim LastDataCol As Integer = GetRightStr(g_BOM_Col_List(1, uboundCol), "-", True)    '写入数据的最后一列
 
             Dim rowsHeader(2), rowsFooter(2) As Integer   '表头、表尾：0-总行数，1-起始行，2-结束行
             Dim Page_Rows As Integer
@@ -160,9 +160,9 @@ Partial Public Class AdvBOMToolsForSW
                 '排除非标行，斜体
                 If g_BOM_Type = "Sum" And S_Pasm.Checked = True Then
                     If g_BomOut(i, g_BOM_SYSCol + g_BOM_Col_Code) = "" Then
-                        ' BOM_Code_Col is not yet capped by g_BOM_Col_Stop here, so italics run to
+                        ' LastDataCol is not yet capped by g_BOM_Col_Stop here, so italics run to
                         ' the last configured column.
-                        xlSheet.Range(xlSheet.Cells(i_row, 1), xlSheet.Cells(i_row, BOM_Code_Col)).Font.Italic = 1
+                        xlSheet.Range(xlSheet.Cells(i_row, 1), xlSheet.Cells(i_row, LastDataCol)).Font.Italic = 1
                     End If
                 End If
                 i_row = i_row + 1   '目标序号
@@ -203,7 +203,7 @@ Partial Public Class AdvBOMToolsForSW
                     '排除非标行，斜体
                     If g_BOM_Type = "Sum" And S_Pasm.Checked = True Then
                         If g_BomOut(i, g_BOM_SYSCol + g_BOM_Col_Code) = "" Then
-                            xlSheet.Range(xlSheet.Cells(i_row, 1), xlSheet.Cells(i_row, BOM_Code_Col)).Font.Italic = 1
+                            xlSheet.Range(xlSheet.Cells(i_row, 1), xlSheet.Cells(i_row, LastDataCol)).Font.Italic = 1
                         End If
                     End If
 
@@ -215,12 +215,12 @@ Partial Public Class AdvBOMToolsForSW
 
             Err = "设置单元"
             ' Borders and the print area stop at the data cut-off column when it is narrower.
-            If g_BOM_Col_Stop > 0 And g_BOM_Col_Stop < BOM_Code_Col Then
-                BOM_Code_Col = g_BOM_Col_Stop
+            If g_BOM_Col_Stop > 0 And g_BOM_Col_Stop < LastDataCol Then
+                LastDataCol = g_BOM_Col_Stop
             End If
             '设置表格边框
-            xlSheet.Range(xlSheet.Cells(g_BOM_Line_Start, 1), xlSheet.Cells(PageNUM * Page_Rows, BOM_Code_Col)).Borders.LineStyle = 1
-            xlSheet.PageSetup.PrintArea = xlSheet.Range(xlSheet.Cells(1, 1), xlSheet.Cells(PageNUM * Page_Rows, BOM_Code_Col)).Address
+            xlSheet.Range(xlSheet.Cells(g_BOM_Line_Start, 1), xlSheet.Cells(PageNUM * Page_Rows, LastDataCol)).Borders.LineStyle = 1
+            xlSheet.PageSetup.PrintArea = xlSheet.Range(xlSheet.Cells(1, 1), xlSheet.Cells(PageNUM * Page_Rows, LastDataCol)).Address
             xlApp.CutCopyMode = False
 
             '复制标题行
@@ -247,13 +247,13 @@ Partial Public Class AdvBOMToolsForSW
             Next
 
 
-            Dim Rate() As Single   '存储单元 宽、高的缩放率
+            Dim PicSize() As Single   '存储单元格的宽、高
             Dim IntaddrCell() As Integer   '单元格地址行列
             Dim PicPath As String
             Err = "插入图片"
             If g_BOM_Col_Preview > 0 Then
                 ReDim IntaddrCell(1)
-                ReDim Rate(1)
+                ReDim PicSize(1)
                 ' One temporary PNG beside the output file is overwritten for each item, so each
                 ' picture is inserted before the next one is extracted.
                 PicPath = GetLeftStr2(strSave, "\", True) & "\SKs_PreviewPic.png"
@@ -263,8 +263,8 @@ Partial Public Class AdvBOMToolsForSW
 
                 ' These are the preview cell width and the first data row height, passed unchanged
                 ' for every picture.
-                Rate(0) = xlSheet.Cells(IntaddrCell(0), IntaddrCell(1)).Width
-                Rate(1) = xlSheet.Rows(IntaddrCell(0)).RowHeight
+                PicSize(0) = xlSheet.Cells(IntaddrCell(0), IntaddrCell(1)).Width
+                PicSize(1) = xlSheet.Rows(IntaddrCell(0)).RowHeight
                 For i = 0 To row_BOM - 1
                     If i > UBound(g_BomOut) Then  '是否完成数据写入
                         Exit For
@@ -273,7 +273,7 @@ Partial Public Class AdvBOMToolsForSW
                     Err = "1-提取图片" & "-i=" & i & ",path=" & g_BomOut(i, 0)
                     GetPreviewPng(g_BomOut(i, 0), PicPath, "")
                     Err = "1-插入图片" & "-i=" & i & ",path=" & g_BomOut(i, 0)
-                    AddPicToExcel(xlApp, xlSheet, PicPath, Rate, IntaddrCell)
+                    AddPicToExcel(xlApp, xlSheet, PicPath, PicSize, IntaddrCell)
                     IntaddrCell(0) = IntaddrCell(0) + 1
                 Next
 
@@ -289,7 +289,7 @@ Partial Public Class AdvBOMToolsForSW
                         Err = "2-提取图片" & "-i=" & i & ",path=" & g_BomOut(i, 0)
                         GetPreviewPng(g_BomOut(i, 0), PicPath, "")
                         Err = "2-插入图片" & "-i=" & i & ",path=" & g_BomOut(i, 0)
-                        AddPicToExcel(xlApp, xlSheet, PicPath, Rate, IntaddrCell)
+                        AddPicToExcel(xlApp, xlSheet, PicPath, PicSize, IntaddrCell)
                         IntaddrCell(0) = IntaddrCell(0) + 1
                     Next
                 Next

@@ -200,10 +200,10 @@ Partial Public Class AdvBOMToolsForSW
             ' AddLibPartsBom left the full path at UBound-2 and the parent path at UBound-1. A row
             ' matches when its path equals this row's parent path and its column 2 equals this
             ' row's column 8. Only earlier rows are scanned, and the result is "" when none match.
-            Dim ColParent As String = UBound(g_BOM_Tree, 2) - 2
-            Dim ColPath As String = UBound(g_BOM_Tree, 2) - 1
+            Dim ColPath As String = UBound(g_BOM_Tree, 2) - 2
+            Dim ColParent As String = UBound(g_BOM_Tree, 2) - 1
             For i = 0 To line - 1
-                If g_BOM_Tree(i, ColParent) = g_BOM_Tree(line, ColPath) And g_BOM_Tree(i, 2) = g_BOM_Tree(line, 8) Then
+                If g_BOM_Tree(i, ColPath) = g_BOM_Tree(line, ColParent) And g_BOM_Tree(i, 2) = g_BOM_Tree(line, 8) Then
                     GetParentCode = g_BOM_Tree(i, g_BOM_SYSCol + g_BOM_Col_Code)
                     Exit For
                 End If
@@ -234,15 +234,15 @@ Partial Public Class AdvBOMToolsForSW
         End Try
     End Function
 
-    Private Function GetColValueFormID(ID As String, ColName As String) As String
-        GetColValueFormID = ""
+    Private Function GetColValueFromID(ID As String, ColName As String) As String
+        GetColValueFromID = ""
         Try
             ' Single quotes in ID are doubled for the SQL string literal.
             Dim s_sql As String = "Select " & ColName & " From MainMateriel Where ID = '" & Replace(ID, "'", "''") & "'"
             Dim dt As System.Data.DataTable = PublicVariables.QuerySQLite(s_sql, PublicVariables.G_SKsLibrary, PublicVariables.G_Password_Lib)
             If Not dt.Rows.Count = 0 Then
                 ' Takes the first column of the first row, and stays "" when no row matches.
-                GetColValueFormID = dt.Rows(0).Item(0)
+                GetColValueFromID = dt.Rows(0).Item(0)
             End If
         Catch ex As Exception
             MsgBox(ex.Message)

@@ -10,7 +10,7 @@ Partial Public Class AdvBOMToolsForSW
 
     '模板导入：选择模板Excel文件
     Private Sub btnExeclSource_Click(sender As Object, e As EventArgs) Handles btnExeclSource.Click
-        Dim f As String = BrowseExcel("xlsx")
+        Dim f As String = BrowseFile("xlsx")
         If f <> "" Then TextExcel.Text = Replace(f, "/", "\")
     End Sub
 

@@ -134,7 +134,7 @@ Partial Public Class AdvBOMToolsForSW
     End Sub
 
     Private Sub btnBrowseLang_Click(sender As Object, e As EventArgs) Handles btnBrowseLang.Click
-        Dim lng As String = BrowseExcel("lng")
+        Dim lng As String = BrowseFile("lng")
         If lng <> "" Then LanguageData.Text = lng
     End Sub
 

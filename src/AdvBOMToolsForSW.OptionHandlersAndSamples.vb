@@ -446,7 +446,7 @@ Partial Public Class AdvBOMToolsForSW
                 ' The drawing number is stored in field g_BOM_SYSCol + 1, the first field after
                 ' the system's own preset columns. For example, with g_BOM_SYSCol = 5 it goes to
                 ' field 6 of the new record.
-                g_AllList_t(g_BOM_SYSCol + 1, UBound(g_AllList_t, 2)) = GetPropValueFormPropName("图号", CType(varCustomPropertyNames, String()), CType(varResolvedValues, String())).Trim
+                g_AllList_t(g_BOM_SYSCol + 1, UBound(g_AllList_t, 2)) = GetPropValueFromPropName("图号", CType(varCustomPropertyNames, String()), CType(varResolvedValues, String())).Trim
                 '取得属性，另外添加图号字段，很重要.
                 If varConfigCustomName IsNot Nothing Then
                     ' The configuration value wins. The file-level property is looked up only when
@@ -454,7 +454,7 @@ Partial Public Class AdvBOMToolsForSW
                     ' configuration had property names at all.
                     If g_AllList_t(g_BOM_SYSCol + 1, UBound(g_AllList_t, 2)) = "" Then
                         '没有配置信息，取文件属性
-                        g_AllList_t(g_BOM_SYSCol + 1, UBound(g_AllList_t, 2)) = GetPropValueFormPropName("图号", CType(varConfigCustomName, String()), CType(varConfigCustomTypes, String())).Trim
+                        g_AllList_t(g_BOM_SYSCol + 1, UBound(g_AllList_t, 2)) = GetPropValueFromPropName("图号", CType(varConfigCustomName, String()), CType(varConfigCustomTypes, String())).Trim
                     End If
                 End If
             End If

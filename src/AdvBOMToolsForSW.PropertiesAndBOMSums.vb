@@ -158,16 +158,16 @@ Partial Public Class AdvBOMToolsForSW
                 If vPrpValues0 IsNot Nothing Then
                     ' The configuration value wins, and the file-level value is used only when it
                     ' is empty. Trailing spaces are trimmed.
-                    GetFileProp = GetPropValueFormPropName(prpname, vPrpNames0, vPrpValues0).TrimEnd
+                    GetFileProp = GetPropValueFromPropName(prpname, vPrpNames0, vPrpValues0).TrimEnd
 
                     If vPrpNames IsNot Nothing Then
                         If GetFileProp = "" Then
-                            GetFileProp = GetPropValueFormPropName(prpname, vPrpNames, vPrpValues).TrimEnd
+                            GetFileProp = GetPropValueFromPropName(prpname, vPrpNames, vPrpValues).TrimEnd
                         End If
                     End If
                 Else
                     If vPrpNames IsNot Nothing Then
-                        GetFileProp = GetPropValueFormPropName(prpname, vPrpNames, vPrpValues).TrimEnd
+                        GetFileProp = GetPropValueFromPropName(prpname, vPrpNames, vPrpValues).TrimEnd
                     End If
                 End If
 
@@ -304,14 +304,14 @@ Partial Public Class AdvBOMToolsForSW
         End Try
     End Function
 
-    Private Function GetPropValueFormPropName(pName As String, pNames As String(), pValues As String()) As String
-        GetPropValueFormPropName = ""
+    Private Function GetPropValueFromPropName(pName As String, pNames As String(), pValues As String()) As String
+        GetPropValueFromPropName = ""
         If pName <> "" Then
             For j = 0 To UBound(pNames)
                 ' Names compare case-insensitively. The loop does not stop, so with duplicate
                 ' names the last value wins. An empty name returns "".
                 If pName.ToUpper = pNames(j).ToUpper Then
-                    GetPropValueFormPropName = pValues(j)
+                    GetPropValueFromPropName = pValues(j)
                 End If
             Next
         End If
@@ -583,11 +583,11 @@ Partial Public Class AdvBOMToolsForSW
         documentSpec = (g_dmDocMgr.GetDocument(docPath, GetDocType(docPath), True, RetVal))
         If documentSpec Is Nothing Then Exit Function '打不开的文档没有引用图纸
         Dim fileList As Array
-        Dim UsedPath As SwDMSearchOption
-        UsedPath = g_dmDocMgr.GetSearchOptionObject
-        UsedPath.AddSearchPath(SearchPath) '这个生成函数引 用到了图纸，一般路径至多情况一样。正好可用到
+        Dim dmSearchOpt As SwDMSearchOption
+        dmSearchOpt = g_dmDocMgr.GetSearchOptionObject
+        dmSearchOpt.AddSearchPath(SearchPath) '这个生成函数引 用到了图纸，一般路径至多情况一样。正好可用到
         ' Only files under SearchPath are reported as users of docPath.
-        fileList = documentSpec.WhereUsed(UsedPath)
+        fileList = documentSpec.WhereUsed(dmSearchOpt)
         documentSpec.CloseDoc()
         If fileList Is Nothing Then Exit Function '没有引用直接退出
         For i = 0 To fileList.Length - 1

@@ -633,11 +633,11 @@ Partial Public Class AdvBOMToolsForSW
             If DataGridViewFiles.Rows.Count <> 0 Then
                 ' The new first row becomes the current file. The folder keeps its trailing "\"
                 ' and the name loses its extension.
-                g_FilePach = DataGridViewFiles.Rows(0).Cells(0).Value
-                g_FileName = GetRightStr2(g_FilePach, "\", True)
+                g_FileFolder = DataGridViewFiles.Rows(0).Cells(0).Value
+                g_FileName = GetRightStr2(g_FileFolder, "\", True)
                 g_FileName = GetLeftStr2(g_FileName, ".", True)
-                g_FilePach = GetLeftStr2(g_FilePach, "\", True) + "\"
-                txtSearch.Text = g_FilePach
+                g_FileFolder = GetLeftStr2(g_FileFolder, "\", True) + "\"
+                txtSearch.Text = g_FileFolder
 
                 SetFileName("")
 

@@ -21,20 +21,20 @@ Partial Public Class AdvBOMToolsForSW
             Dim tString As String = "" '中间转换变量
             Dim Doc_Types As Long
             Dim DocVer As Integer
-            Dim Values As Object, propertyValues As Object, nameList As Object
-            Dim valueTypeList As Object
-            Dim docNameList As Object, docValues As Object, docPropertyValues As Object
-            Dim docValueTypeList As Object
+            Dim cfgNameList As Object, cfgTypeList As Object, cfgLinkedList As Object
+            Dim cfgValueList As Object
+            Dim docNameList As Object, docTypeList As Object, docLinkedList As Object
+            Dim docValueList As Object
             Dim DocVers As Integer
             Dim DrwList() As Object
-            Values = Nothing
-            propertyValues = Nothing
-            nameList = Nothing
-            valueTypeList = Nothing
+            cfgNameList = Nothing
+            cfgTypeList = Nothing
+            cfgLinkedList = Nothing
+            cfgValueList = Nothing
             docNameList = Nothing
-            docValues = Nothing
-            docPropertyValues = Nothing
-            docValueTypeList = Nothing
+            docTypeList = Nothing
+            docLinkedList = Nothing
+            docValueList = Nothing
 
             g_BOM_SYSCol = 10
             If g_BOM_Col_List Is Nothing Then
@@ -114,8 +114,8 @@ Partial Public Class AdvBOMToolsForSW
                     If g_FilesList(A_List_i, 1) = "" Then Conf_Name = swCfgMgr.GetActiveConfigurationName
                     Err = "GetConfigurationName"
                     swSubCfg1 = swCfgMgr.GetConfigurationByName(Conf_Name)
-                    swSubCfg1.GetAllCustomPropertyNamesAndValues(Values, propertyValues, valueTypeList, nameList)
-                    swDMDoc.GetAllCustomPropertyNamesAndValues(docNameList, docValues, docPropertyValues, docValueTypeList)
+                    swSubCfg1.GetAllCustomPropertyNamesAndValues(cfgNameList, cfgTypeList, cfgValueList, cfgLinkedList)
+                    swDMDoc.GetAllCustomPropertyNamesAndValues(docNameList, docTypeList, docLinkedList, docValueList)
 
                     ' The array starts with one empty slot. That slot is reused for the first row,
                     ' and a new one is appended only when slot 0 already holds a path.
@@ -142,17 +142,17 @@ Partial Public Class AdvBOMToolsForSW
                             g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = ""
                         Else
                             Err = "Col_List2：" & CStr(A_List_i)
-                            If Not Values Is Nothing Then
+                            If Not cfgNameList Is Nothing Then
                                 ' Configuration-level properties win. File-level properties only
                                 ' fill values that are still empty after this lookup.
-                                g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = GetPropValueFormPropName(g_BOM_Col_List(2, CustomProp), Values, valueTypeList).Trim '列排序的时候，只能从主表中查找
+                                g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = GetPropValueFromPropName(g_BOM_Col_List(2, CustomProp), cfgNameList, cfgValueList).Trim '列排序的时候，只能从主表中查找
                                 If Not docNameList Is Nothing Then
-                                    If g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = "" Then g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = GetPropValueFormPropName(g_BOM_Col_List(2, CustomProp), docNameList, docValueTypeList).Trim
+                                    If g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = "" Then g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = GetPropValueFromPropName(g_BOM_Col_List(2, CustomProp), docNameList, docValueList).Trim
                                 End If
                             Else
                                 Err = "Col_List3：" & CStr(A_List_i)
                                 If Not docNameList Is Nothing Then
-                                    g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = GetPropValueFormPropName(g_BOM_Col_List(2, CustomProp), docNameList, docValueTypeList).Trim
+                                    g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = GetPropValueFromPropName(g_BOM_Col_List(2, CustomProp), docNameList, docValueList).Trim
                                 End If
                             End If
 
@@ -219,8 +219,8 @@ Partial Public Class AdvBOMToolsForSW
                     If g_FilesList(A_List_i, 1) = "" Then Conf_Name = swCfgMgr.GetActiveConfigurationName
                     swSubCfg1 = swCfgMgr.GetConfigurationByName(Conf_Name)
 
-                    swSubCfg1.GetAllCustomPropertyNamesAndValues(Values, propertyValues, valueTypeList, nameList)
-                    swDMDoc.GetAllCustomPropertyNamesAndValues(docNameList, docValues, docPropertyValues, docValueTypeList)
+                    swSubCfg1.GetAllCustomPropertyNamesAndValues(cfgNameList, cfgTypeList, cfgValueList, cfgLinkedList)
+                    swDMDoc.GetAllCustomPropertyNamesAndValues(docNameList, docTypeList, docLinkedList, docValueList)
 
                     ' In list-only mode just the property arrays are needed, so the document can
                     ' be closed before the row is filled.
@@ -249,15 +249,15 @@ Partial Public Class AdvBOMToolsForSW
                             g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = ""
                         Else
                             Err = "Col_List2：" & CStr(A_List_i)
-                            If Not Values Is Nothing Then
-                                g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = GetPropValueFormPropName(g_BOM_Col_List(2, CustomProp), Values, valueTypeList).Trim '列排序的时候，只能从主表中查找
+                            If Not cfgNameList Is Nothing Then
+                                g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = GetPropValueFromPropName(g_BOM_Col_List(2, CustomProp), cfgNameList, cfgValueList).Trim '列排序的时候，只能从主表中查找
                                 If Not docNameList Is Nothing Then
-                                    If g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = "" Then g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = GetPropValueFormPropName(g_BOM_Col_List(2, CustomProp), docNameList, docValueTypeList).Trim
+                                    If g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = "" Then g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = GetPropValueFromPropName(g_BOM_Col_List(2, CustomProp), docNameList, docValueList).Trim
                                 End If
                             Else
                                 Err = "Col_List3：" & CStr(A_List_i)
                                 If Not docNameList Is Nothing Then
-                                    g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = GetPropValueFormPropName(g_BOM_Col_List(2, CustomProp), docNameList, docValueTypeList).Trim
+                                    g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = GetPropValueFromPropName(g_BOM_Col_List(2, CustomProp), docNameList, docValueList).Trim
                                 End If
                             End If
 

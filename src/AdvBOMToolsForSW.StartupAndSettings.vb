@@ -224,11 +224,11 @@ Partial Public Class AdvBOMToolsForSW
             DataGridViewFiles.Rows.Add(path, cfg, "1")
         End If
         GetConfigNameList(-1)
-        g_FilePach = DataGridViewFiles.Rows(0).Cells(0).Value
-        g_FileName = GetRightStr2(g_FilePach, "\", True)
+        g_FileFolder = DataGridViewFiles.Rows(0).Cells(0).Value
+        g_FileName = GetRightStr2(g_FileFolder, "\", True)
         g_FileName = GetLeftStr2(g_FileName, ".", True)
-        g_FilePach = GetLeftStr2(g_FilePach, "\", True) + "\"
-        txtSearch.Text = g_FilePach
+        g_FileFolder = GetLeftStr2(g_FileFolder, "\", True) + "\"
+        txtSearch.Text = g_FileFolder
         SetFileName("")
     End Sub
 
@@ -264,6 +264,6 @@ Partial Public Class AdvBOMToolsForSW
         If InStr(rule, "<") <> 0 Then rule = GetReplaceStrFromProp(path0, cfg, rule)
         Dim ext As String = GetRightStr2(g_BOM_Col_Option(12) & "", ".", False)
         If ext = "" Then ext = "xlsx"
-        txtSave.Text = g_FilePach & rule & "." & ext
+        txtSave.Text = g_FileFolder & rule & "." & ext
     End Sub
 End Class

@@ -94,7 +94,7 @@ Partial Public Class AdvBOMToolsForSW
     Dim g_Array(,) As String
 
     Dim g_FileName As String
-    Dim g_FilePach As String
+    Dim g_FileFolder As String
     Dim g_DOC_Number As String
     Dim g_SearchFolders() As String
     Dim g_SortFolders(,) As String
