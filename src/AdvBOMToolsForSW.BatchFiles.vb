@@ -193,11 +193,11 @@ Partial Public Class AdvBOMToolsForSW
 
     '遍历文件夹中的所有文件
     Private Sub GetAllFilesFromFolder(ByVal folderpath As String, Optional ByVal type As String = "")
-        Dim objfolder, objfc, objec
+        Dim objFSO, objFolder, objec
         Try
-            objfolder = CreateObject("scripting.filesystemobject")
-            objfc = objfolder.getfolder(folderpath)
-            For Each objec In objfc.Files
+            objFSO = CreateObject("scripting.filesystemobject")
+            objFolder = objFSO.getfolder(folderpath)
+            For Each objec In objFolder.Files
                 ' An empty type collects parts and assemblies, and any other value collects
                 ' drawings only.
                 If type = "" Then
@@ -214,12 +214,12 @@ Partial Public Class AdvBOMToolsForSW
             Next
 
             If CheckBoxSubFolder.Checked = True Then
-                For Each objec In objfc.SubFolders
+                For Each objec In objFolder.SubFolders
                     GetAllFilesFromFolder(objec.Path, type)
                 Next
             End If
-            objfolder = Nothing
-            objfc = Nothing
+            objFSO = Nothing
+            objFolder = Nothing
         Catch ex As Exception
             MsgBox(ex.Message + vbCrLf + "错误位置：GetAllFilesFromFolder")
         End Try
@@ -291,9 +291,7 @@ Partial Public Class AdvBOMToolsForSW
     Private Sub EP_ReadFileList(path As String)
         Dim newExcelPackage As ExcelPackage = Nothing
         Try
-            Dim newFljxb As New FileInfo(path)
-
-            newExcelPackage = New ExcelPackage(newFljxb)
+            newExcelPackage = New ExcelPackage(New FileInfo(path))
 
             Dim exlSheet As ExcelWorksheet = Nothing
 

@@ -121,7 +121,7 @@ Partial Public Class AdvBOMToolsForSW
             Next
             ' The save and close run even when no row applied. After an exception the document
             ' is closed unsaved and g_Batch stays False.
-            RetBool = swModel.Save3(1, swErrors, swWarnings)
+            RetBool = swModel.Save3(swSaveAsOptions_e.swSaveAsOptions_Silent, swErrors, swWarnings)
             swApp.CloseDoc(filepath)
             g_Batch = True
         Catch ex As Exception
@@ -137,24 +137,20 @@ Partial Public Class AdvBOMToolsForSW
             Dim fs As Object   'Scripting.FileSystemObject
             Dim fd As Object   'Scripting.Folder
             Dim cf As Object
-            Dim FilePath As String
             fs = CreateObject("scripting.filesystemobject")
             fd = fs.getfolder(folderpath)
             '文件的循环，并非文件夹的循环
             For Each cf In fd.Files
-                FilePath = cf.Path
                 ' Every file is passed on, whatever its type. Files that OpenSWFile rejects are
                 ' skipped.
-                ConfigModifyForFile(FilePath)
+                ConfigModifyForFile(cf.Path)
             Next
 
             ' Subfolders are walked depth-first, after the files of the current folder.
             If CheckBoxSubFolder.Checked = True Then
                 Dim sCf As Object  'subfolder
-                Dim subFdPath As String
                 For Each sCf In fd.SubFolders
-                    subFdPath = sCf.Path
-                    ConfigModifyForFolder(subFdPath)
+                    ConfigModifyForFolder(sCf.Path)
                 Next
             End If
             fs = Nothing
@@ -309,7 +305,7 @@ Partial Public Class AdvBOMToolsForSW
                     swConfig.AddRebuildSaveMark = True   '切换需更新的配置，方法优化。
                 End If
             Next
-            retbool = swModel.Save3(1, swErrors, swWarnings)
+            retbool = swModel.Save3(swSaveAsOptions_e.swSaveAsOptions_Silent, swErrors, swWarnings)
             ' Marks are cleared after that save, so later saves of this document do not rebuild
             ' every configuration again.
             For i = 0 To UBound(g_configName)
@@ -323,7 +319,7 @@ Partial Public Class AdvBOMToolsForSW
             ' Puts back the configuration that was active on entry, then saves that state.
             retbool = swModel.Extension.SelectByID2(ActiveCdName, "CONFIGURATIONS", 0, 0, 0, False, 0, Nothing, 0)
             retbool = swModel.ShowConfiguration2(ActiveCdName)
-            retbool = swModel.Save3(1, swErrors, swWarnings)
+            retbool = swModel.Save3(swSaveAsOptions_e.swSaveAsOptions_Silent, swErrors, swWarnings)
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "错误位置：自动激活配置。")
         End Try
@@ -353,7 +349,7 @@ Partial Public Class AdvBOMToolsForSW
             Err = "1"
             retbool = swModel.Extension.SelectByID2(ActiveCdName, "CONFIGURATIONS", 0, 0, 0, False, 0, Nothing, 0)
             retbool = swModel.ShowConfiguration2(ActiveCdName)
-            retbool = swModel.Save3(1, swErrors, swWarnings)
+            retbool = swModel.Save3(swSaveAsOptions_e.swSaveAsOptions_Silent, swErrors, swWarnings)
 
         Catch ex As Exception
             If Err <> "0" Then

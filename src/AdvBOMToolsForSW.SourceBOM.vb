@@ -127,21 +127,21 @@ Partial Public Class AdvBOMToolsForSW
                     g_AllList_t(1, i) = GetLeftStr2(GetRightStr2(tString, "\", True), ".", True) '文件名（不含后缀）
                     g_AllList_t(2, i) = g_FilesList(A_List_i, 1) '配置名称
                     g_AllList_t(3, i) = g_FilesList(A_List_i, 2) '装配数量
-                    g_AllList_t(4, i) = CStr(1) '层级
-                    g_AllList_t(5, i) = CStr(0) '层级2
+                    g_AllList_t(4, i) = "1" '层级
+                    g_AllList_t(5, i) = "0" '层级2
                     g_AllList_t(6, i) = "#" '文件类型
                     g_AllList_t(7, i) = "#" '父级ID
                     g_AllList_t(8, i) = "#" '是否带驱动尺寸
                     g_AllList_t(9, i) = "" 'DrwFile
                     g_AllList_t(10, i) = "" '虚
-                    Err = "系统变量：" & CStr(A_List_i)
+                    Err = "系统变量：" & A_List_i
                     For CustomProp = 0 To g_SortCount
-                        Err = "Col_List1：" & CStr(A_List_i)
+                        Err = "Col_List1：" & A_List_i
                         If g_BOM_Col_List Is Nothing Then Exit For
                         If g_BOM_Col_List(2, CustomProp) = "" Then
                             g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = ""
                         Else
-                            Err = "Col_List2：" & CStr(A_List_i)
+                            Err = "Col_List2：" & A_List_i
                             If Not cfgNameList Is Nothing Then
                                 ' Configuration-level properties win. File-level properties only
                                 ' fill values that are still empty after this lookup.
@@ -150,7 +150,7 @@ Partial Public Class AdvBOMToolsForSW
                                     If g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = "" Then g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = GetPropValueFromPropName(g_BOM_Col_List(2, CustomProp), docNameList, docValueList).Trim
                                 End If
                             Else
-                                Err = "Col_List3：" & CStr(A_List_i)
+                                Err = "Col_List3：" & A_List_i
                                 If Not docNameList Is Nothing Then
                                     g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = GetPropValueFromPropName(g_BOM_Col_List(2, CustomProp), docNameList, docValueList).Trim
                                 End If
@@ -159,7 +159,7 @@ Partial Public Class AdvBOMToolsForSW
                         End If
                     Next
 
-                    Err = "Col_List4：" & CStr(A_List_i)
+                    Err = "Col_List4：" & A_List_i
                     If Not g_PackGo Then
                         If g_BOM_Col_Level <> 0 Then
                             ' The width is the length of the level text plus its value, so a top
@@ -195,13 +195,13 @@ Partial Public Class AdvBOMToolsForSW
                         End If
 
                     End If
-                    Err = "特殊列值：" & CStr(A_List_i)
+                    Err = "特殊列值：" & A_List_i
                     'g_AllList_t(5, i) 是层级 0。可以用层级作为参数，避免0选定的时候读取顶层的信息
                     Call GetReferencesInfo(swSubCfg1, g_AllList_t(5, i), tString, g_AllList_t(g_BOM_SYSCol + g_BOM_Col_Code, i), g_AllList_t(2, i), "")
                     ' swSubCfg1 was taken from this document, so the document is closed only after
                     ' GetReferencesInfo has read it.
                     swDMDoc.CloseDoc()
-                    Err = "特殊列值2：" & CStr(A_List_i)
+                    Err = "特殊列值2：" & A_List_i
                     ' A false flag stops at once, skipping later list entries, the transpose and
                     ' the drawing search.
                     If Not g_BOM_OK Then
@@ -234,28 +234,28 @@ Partial Public Class AdvBOMToolsForSW
                     g_AllList_t(1, i) = GetLeftStr2(GetRightStr2(tString, "\", True), ".", True) '文件名（不含后缀）
                     g_AllList_t(2, i) = g_FilesList(A_List_i, 1) '配置名称
                     g_AllList_t(3, i) = g_FilesList(A_List_i, 2) '装配数量
-                    g_AllList_t(4, i) = CStr(1) '层级
-                    g_AllList_t(5, i) = CStr(0) '层级2
+                    g_AllList_t(4, i) = "1" '层级
+                    g_AllList_t(5, i) = "0" '层级2
                     g_AllList_t(6, i) = "#" '文件类型
                     g_AllList_t(7, i) = "#" '父级ID
                     g_AllList_t(8, i) = "#" '是否带驱动尺寸
                     g_AllList_t(9, i) = "" 'DrwFile
                     g_AllList_t(10, i) = "" '虚
-                    Err = "系统变量：" & CStr(A_List_i)
+                    Err = "系统变量：" & A_List_i
                     For CustomProp = 0 To g_SortCount
-                        Err = "Col_List1：" & CStr(A_List_i)
+                        Err = "Col_List1：" & A_List_i
                         If g_BOM_Col_List Is Nothing Then Exit For
                         If g_BOM_Col_List(2, CustomProp) = "" Then
                             g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = ""
                         Else
-                            Err = "Col_List2：" & CStr(A_List_i)
+                            Err = "Col_List2：" & A_List_i
                             If Not cfgNameList Is Nothing Then
                                 g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = GetPropValueFromPropName(g_BOM_Col_List(2, CustomProp), cfgNameList, cfgValueList).Trim '列排序的时候，只能从主表中查找
                                 If Not docNameList Is Nothing Then
                                     If g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = "" Then g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = GetPropValueFromPropName(g_BOM_Col_List(2, CustomProp), docNameList, docValueList).Trim
                                 End If
                             Else
-                                Err = "Col_List3：" & CStr(A_List_i)
+                                Err = "Col_List3：" & A_List_i
                                 If Not docNameList Is Nothing Then
                                     g_AllList_t(g_BOM_SYSCol + CustomProp + 1, i) = GetPropValueFromPropName(g_BOM_Col_List(2, CustomProp), docNameList, docValueList).Trim
                                 End If
@@ -264,7 +264,7 @@ Partial Public Class AdvBOMToolsForSW
                         End If
                     Next
 
-                    Err = "Col_List4：" & CStr(A_List_i)
+                    Err = "Col_List4：" & A_List_i
                     If Not g_PackGo Then
                         If g_BOM_Col_Level <> 0 Then
                             g_AllList_t(g_BOM_SYSCol + g_BOM_Col_Level, i) = FormatStr(g_AllList_t(5, i), Len(g_AllList_t(5, i)) + Val(g_AllList_t(5, i)), g_level_Space)
@@ -293,7 +293,7 @@ Partial Public Class AdvBOMToolsForSW
                         End If
 
                     End If
-                    Err = "特殊列值2：" & CStr(A_List_i)
+                    Err = "特殊列值2：" & A_List_i
                     If Not g_BOM_OK Then
                         Exit Sub
                     End If
@@ -309,19 +309,19 @@ Partial Public Class AdvBOMToolsForSW
             End If
 
             Err = "临时数组"
-            Dim g_BOM_Convert1(,) As String '非正式的数组
+            Dim BOM_Transposed(,) As String '非正式的数组
             ' The array is transposed to one row per item, indexed as (item, field), for the
             ' output steps.
-            ReDim g_BOM_Convert1(UBound(g_AllList_t, 2), UBound(g_AllList_t, 1))
-            For i = 0 To UBound(g_BOM_Convert1, 1)
-                For j = 0 To UBound(g_BOM_Convert1, 2)
-                    g_BOM_Convert1(i, j) = g_AllList_t(j, i) '行列转换，第1步
+            ReDim BOM_Transposed(UBound(g_AllList_t, 2), UBound(g_AllList_t, 1))
+            For i = 0 To UBound(BOM_Transposed, 1)
+                For j = 0 To UBound(BOM_Transposed, 2)
+                    BOM_Transposed(i, j) = g_AllList_t(j, i) '行列转换，第1步
                 Next
                 If g_BOM_Col_Code <> 0 Then
-                    If g_BOM_Convert1(i, g_BOM_SYSCol + g_BOM_Col_Code) = "" Then
+                    If BOM_Transposed(i, g_BOM_SYSCol + g_BOM_Col_Code) = "" Then
                         ' A missing code is replaced by the text after the last backslash of the
                         ' path, in angle brackets, so every row still has a code.
-                        g_BOM_Convert1(i, g_BOM_SYSCol + g_BOM_Col_Code) = "<" & GetRightStr2(g_BOM_Convert1(i, 0), "\", True) & ">" 'Code为空的组件，给一个默认的代码
+                        BOM_Transposed(i, g_BOM_SYSCol + g_BOM_Col_Code) = "<" & GetRightStr2(BOM_Transposed(i, 0), "\", True) & ">" 'Code为空的组件，给一个默认的代码
                     End If
 
                 End If
@@ -333,24 +333,24 @@ Partial Public Class AdvBOMToolsForSW
             ' A level cap of 0 means no cap. Otherwise only rows whose level field (5) is at most
             ' the cap are kept, so a cap of 2 keeps levels 0, 1 and 2.
             If Val(G_S_LevN) = 0 Then
-                g_BOM_Source = g_BOM_Convert1
+                g_BOM_Source = BOM_Transposed
             Else
                 Dim TempNum As Integer
                 ' Counting starts at -1 so the result is the upper bound for the ReDim, not a
                 ' count.
                 TempNum = -1
-                For m = 0 To UBound(g_BOM_Convert1, 1)
-                    If Val(g_BOM_Convert1(m, 5)) <= Val(G_S_LevN) Then
+                For m = 0 To UBound(BOM_Transposed, 1)
+                    If Val(BOM_Transposed(m, 5)) <= Val(G_S_LevN) Then
                         TempNum += 1
                     End If
                 Next
 
-                ReDim g_BOM_Source(TempNum, UBound(g_BOM_Convert1, 2))
+                ReDim g_BOM_Source(TempNum, UBound(BOM_Transposed, 2))
                 TempNum = 0
-                For m = 0 To UBound(g_BOM_Convert1, 1)
-                    If Val(g_BOM_Convert1(m, 5)) <= Val(G_S_LevN) Then
+                For m = 0 To UBound(BOM_Transposed, 1)
+                    If Val(BOM_Transposed(m, 5)) <= Val(G_S_LevN) Then
                         For n = 0 To UBound(g_BOM_Source, 2)
-                            g_BOM_Source(TempNum, n) = g_BOM_Convert1(m, n)
+                            g_BOM_Source(TempNum, n) = BOM_Transposed(m, n)
                         Next
                         TempNum += 1
                     End If
@@ -446,22 +446,22 @@ Partial Public Class AdvBOMToolsForSW
     ''' </summary>
     Private Sub GetVirPath()
         Try
-            Dim TotleName As String
+            Dim FileNameExt As String
             Dim FileTypeName As String
-            Dim IsReference As Boolean = True
+            Dim IsTreeValid As Boolean = True
             Call ConnectSldWorks(True)
             If swApp Is Nothing Then Exit Sub
 
             swModel = swApp.ActiveDoc
             If swModel Is Nothing Then Exit Sub
 
-            TotleName = GetRightStr2(swModel.GetPathName, "\", True)
-            FileTypeName = GetRightStr2(TotleName, ".", True).ToUpper
+            FileNameExt = GetRightStr2(swModel.GetPathName, "\", True)
+            FileTypeName = GetRightStr2(FileNameExt, ".", True).ToUpper
             If FileTypeName <> "SLDASM" Then Exit Sub
 
             swAssembly = swModel
-            IsReference = swAssembly.IsComponentTreeValid
-            If Not IsReference Then Exit Sub
+            IsTreeValid = swAssembly.IsComponentTreeValid
+            If Not IsTreeValid Then Exit Sub
 
             g_VirPrtPath = ""
             Dim vComponents As Object

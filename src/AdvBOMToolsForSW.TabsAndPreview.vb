@@ -11,11 +11,6 @@ Imports Microsoft.VisualBasic.FileIO.FileSystem
 Partial Public Class AdvBOMToolsForSW
     Inherits System.Windows.Forms.Form
 
-#Region "通用变量与函数"
-#End Region
-
-#Region "设置变量"
-#End Region
 
 
 #Region "通用调用函数"
@@ -25,7 +20,7 @@ Partial Public Class AdvBOMToolsForSW
             If g_BOM_Col_Option Is Nothing Then Exit Sub
             DataGridViewPrj.Rows.Clear()
             DataGridViewPrj.Columns.Clear()
-            Dim ErpArr() As String : Dim PrjText As String = ""
+            Dim PrjItems() As String : Dim PrjText As String = ""
             Dim Y1() As String : Dim k, m As Integer
             ' Option index 11 must exist. A shorter array throws here, and the error appears in
             ' the message box.
@@ -50,32 +45,30 @@ Partial Public Class AdvBOMToolsForSW
             ' Each "|" item becomes columns. An item without "=" gives one empty column, "=(…)"
             ' gives a numbered series, plain "=value" gives one column filled with that value, and
             ' an item containing "{" gives no column.
-            ErpArr = Split(PrjText, "|")
-            Dim xx(1, 0) As String
-            Dim MaxNum As Integer = UBound(ErpArr)
-            For i As Integer = 0 To MaxNum
-                If InStr(ErpArr(i), "=") = 0 Then
+            PrjItems = Split(PrjText, "|")
+            For i As Integer = 0 To UBound(PrjItems)
+                If InStr(PrjItems(i), "=") = 0 Then
                     DataGridViewPrj.Columns.Add(New DataGridViewTextBoxColumn())
-                    DataGridViewPrj.Columns(DataGridViewPrj.Columns.Count - 1).HeaderText = ErpArr(i)
+                    DataGridViewPrj.Columns(DataGridViewPrj.Columns.Count - 1).HeaderText = PrjItems(i)
                     DataGridViewPrj.Columns(DataGridViewPrj.Columns.Count - 1).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
                     ' The grid only ever holds one row, added once the first column exists.
                     If DataGridViewPrj.Rows.Count = 0 Then DataGridViewPrj.Rows.Add()
                 Else
-                    PrjText = GetRightStr(ErpArr(i), "=", True)
+                    PrjText = GetRightStr(PrjItems(i), "=", True)
                     If InStr(PrjText, "(") <> 0 Then
                         PrjText = GetStrIn2Sign(PrjText, "(", ")")
                         ' The count comes from Val, so non-numeric text yields zero and adds no
                         ' columns. Headers get suffixes 1, 2, 3 … up to the count.
                         For j As Double = 1 To Val(PrjText)
                             DataGridViewPrj.Columns.Add(New DataGridViewTextBoxColumn())
-                            DataGridViewPrj.Columns(DataGridViewPrj.Columns.Count - 1).HeaderText = GetLeftStr(ErpArr(i), "=", True) & j
+                            DataGridViewPrj.Columns(DataGridViewPrj.Columns.Count - 1).HeaderText = GetLeftStr(PrjItems(i), "=", True) & j
                             DataGridViewPrj.Columns(DataGridViewPrj.Columns.Count - 1).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
                             If DataGridViewPrj.Rows.Count = 0 Then DataGridViewPrj.Rows.Add()
                         Next
                     Else
                         If InStr(PrjText, "{") = 0 Then
                             DataGridViewPrj.Columns.Add(New DataGridViewTextBoxColumn())
-                            DataGridViewPrj.Columns(DataGridViewPrj.Columns.Count - 1).HeaderText = GetLeftStr(ErpArr(i), "=", True)
+                            DataGridViewPrj.Columns(DataGridViewPrj.Columns.Count - 1).HeaderText = GetLeftStr(PrjItems(i), "=", True)
                             DataGridViewPrj.Columns(DataGridViewPrj.Columns.Count - 1).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
                             If DataGridViewPrj.Rows.Count = 0 Then DataGridViewPrj.Rows.Add()
                             DataGridViewPrj.Rows(0).Cells(DataGridViewPrj.Columns.Count - 1).Value = PrjText
@@ -137,16 +130,14 @@ Partial Public Class AdvBOMToolsForSW
                 If swApp Is Nothing Then
                     Try
                         Dim clsid1 As New Guid("6894540C-3171-484F-9E97-6A962559BA30")
-                        Dim o1 As Object = Activator.CreateInstance(Type.GetTypeFromCLSID(clsid1))
-                        swApp = CType(o1, Object)
+                        swApp = Activator.CreateInstance(Type.GetTypeFromCLSID(clsid1))
                     Catch ex As Exception
                     End Try
                 End If
                 If swApp Is Nothing Then
                     Try
                         Dim clsid2 As New Guid("B4875E89-91F6-4124-BB63-2539727E98FA")
-                        Dim o2 As Object = Activator.CreateInstance(Type.GetTypeFromCLSID(clsid2))
-                        swApp = CType(o2, Object)
+                        swApp = Activator.CreateInstance(Type.GetTypeFromCLSID(clsid2))
                     Catch ex As Exception
                     End Try
                 End If
@@ -187,8 +178,7 @@ Partial Public Class AdvBOMToolsForSW
     Private Sub TabControlMain_Selected(sender As Object, e As System.Windows.Forms.TabControlEventArgs) Handles TabControlMain.Selected
         Try
             If e.TabPage Is Nothing Then Exit Sub
-            Dim TabIndex As String = e.TabPage.Name
-            Select Case TabIndex
+            Select Case e.TabPage.Name
                 Case "TabPageTable"
                     ' Nothing loads on this tab unless these registration checks pass.
                     If (G_RegEdition(3) = False Or ((G_RegCode(0, 0) = "B" Or G_RegCode(0, 0) = "C") And G_RegCode(5, 0) = "0")) Then Exit Select
@@ -207,8 +197,7 @@ Partial Public Class AdvBOMToolsForSW
                             ' When the text is empty, the old items are kept.
                             Dim LayerERP() As String = Split(ERP_FlagList.Text, vbNewLine)
                             ComboBoxFlag.Items.Clear()
-                            Dim MaxNum As Integer = UBound(LayerERP)
-                            For i As Integer = 0 To MaxNum
+                            For i As Integer = 0 To UBound(LayerERP)
                                 ComboBoxFlag.Items.Add(LayerERP(i))
                             Next
                             ' The "all records" entry always goes last. The first flag is selected
@@ -228,8 +217,7 @@ Partial Public Class AdvBOMToolsForSW
     Private Sub TabControlData_Selected(sender As Object, e As System.Windows.Forms.TabControlEventArgs) Handles TabControlData.Selected
         Try
             If G_RegEdition(3) = False Then Exit Sub
-            Dim TabIndex As String = e.TabPage.Name
-            Select Case TabIndex
+            Select Case e.TabPage.Name
                 Case "TabPageMat"
                     ' Templates load once, on the first visit to this tab.
                     If g_TabControlMAT = True Then Exit Select

@@ -23,7 +23,7 @@ Partial Public Class AdvBOMToolsForSW
         Dim AllStr As String
         Dim n As Integer = 0
 
-        Dim NewLine As Boolean = True
+        Dim IsNewName As Boolean = True
 
         ' Layout: 0 is the save root, 1 the reference folder, 2 the drawing folder, and 3 onward
         ' holds one entry per sort-folder column.
@@ -71,15 +71,15 @@ Partial Public Class AdvBOMToolsForSW
             g_BOM_Col_List(2, 0) = GetLeftStr(Data_Row(0), ":", True)
 
             For i = 1 To UBound(Data_Row)
-                NewLine = True
+                IsNewName = True
                 For j As Integer = 0 To i - 1
                     If GetLeftStr(Data_Row(i), ":", True) = g_BOM_Col_List(2, j) Then
-                        NewLine = False
+                        IsNewName = False
                         Exit For
                     End If
                 Next
 
-                If NewLine = True Then
+                If IsNewName = True Then
                     n = n + 1
                     g_BOM_Col_List(2, n) = GetLeftStr(Data_Row(i), ":", True)
                 End If
@@ -110,7 +110,7 @@ Partial Public Class AdvBOMToolsForSW
 
         If g_BOM_Col_List IsNot Nothing Then n = UBound(g_BOM_Col_List, 2)
 
-        NewLine = True
+        IsNewName = True
         Data_Row = Nothing
 
         '-----------------------------------------
@@ -133,15 +133,15 @@ Partial Public Class AdvBOMToolsForSW
             ReDim Preserve g_BOM_Col_List(3, UBound(g_BOM_Col_List, 2) + UBound(Data_Row) + 1)
 
             For i = 0 To UBound(Data_Row)
-                NewLine = True
+                IsNewName = True
                 For j As Integer = 0 To n
                     If GetLeftStr(Data_Row(i), ":", True) = g_BOM_Col_List(2, j) Then
-                        NewLine = False
+                        IsNewName = False
                         Exit For
                     End If
                 Next
 
-                If NewLine = True Then
+                If IsNewName = True Then
                     n = n + 1
                     g_BOM_Col_List(2, n) = GetLeftStr(Data_Row(i), ":", True)
                 End If
@@ -401,14 +401,14 @@ Partial Public Class AdvBOMToolsForSW
 
             g_PreView = False
             If g_BOM_Col_Option(11) <> "" Then
-                Dim myeq As String = ""
+                Dim PreviewValue As String = ""
                 Data_Row = Split(Replace(g_BOM_Col_Option(11).ToUpper, "]", ""), "/")
                 For i As Integer = 0 To UBound(Data_Row)
                     If GetLeftStr(Data_Row(i), "=", True) = "[PREVIEW" Then
-                        myeq = GetRightStr(Data_Row(i), "=", True)
-                        ' myeq is compared as a number. "1" turns preview on, and a non-numeric
+                        PreviewValue = GetRightStr(Data_Row(i), "=", True)
+                        ' PreviewValue is compared as a number. "1" turns preview on, and a non-numeric
                         ' value throws into the outer Catch, leaving g_BOM_SQL_OK False.
-                        If myeq = 1 Then
+                        If PreviewValue = 1 Then
                             g_PreView = True
                         End If
                         Exit For
