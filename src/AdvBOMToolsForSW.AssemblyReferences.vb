@@ -14,7 +14,6 @@ Partial Public Class AdvBOMToolsForSW
     Private Sub GetCutList(ByVal FileName As String, ByVal CfgName As String, ByVal clLevel As Integer, ByVal clCode As String, ByVal clCount As String)
         Try
             Dim DrwDoc As SwDMDocument18
-            Dim SwCfgMgr As SwDMConfigurationMgr
             Dim docType As SwDmDocumentType  'SwDmDocumentType
             Dim nRetVal As SwDmDocumentOpenError
             Dim Sw_Version As Integer
@@ -31,11 +30,10 @@ Partial Public Class AdvBOMToolsForSW
             Sw_Version = DrwDoc.GetVersion()
             If Sw_Version < g_SWVersion Then
             End If
-            SwCfgMgr = DrwDoc.ConfigurationManager
             arrCutListMainItem = DrwDoc.GetCutListItems2
 
             Dim CutListcount As Integer
-            Dim Maxcardcount As Integer
+            Dim itemIndex As Integer
             DrwDoc.CloseDoc()
             'Array = (Path,FileName,Config,Qty,Count,Level,parentPath,ParentCode,ParentCfg)
             If g_Array Is Nothing Then
@@ -51,8 +49,8 @@ Partial Public Class AdvBOMToolsForSW
                 ReDim Preserve g_Array(UBound(g_Array, 1), UBound(g_Array, 2) + (UBound(arrCutListMainItem) + 1))
             End If
             CutListcount = 0
-            For Maxcardcount = 0 To UBound(arrCutListMainItem)
-                vCutListItem = arrCutListMainItem(Maxcardcount)
+            For itemIndex = 0 To UBound(arrCutListMainItem)
+                vCutListItem = arrCutListMainItem(itemIndex)
                 g_Array(0, ncardcount + CutListcount) = vCutListItem.Name
                 g_Array(1, ncardcount + CutListcount) = vCutListItem.Name
                 g_Array(2, ncardcount + CutListcount) = CfgName
@@ -115,8 +113,8 @@ Partial Public Class AdvBOMToolsForSW
         Dim SwCfg As SwDMConfiguration14
         Dim nRetVal As SwDmDocumentOpenError
         Dim Sw_Version As Integer
-        Dim Asmcompnentarr As Object
-        Dim vCompOpenMode As ISwDMComponent7
+        Dim AsmComponentArr As Object
+        Dim vComp As ISwDMComponent7
         Dim ExtName As String
         Dim Ext_VirPath As String
         Dim ActualName As String
@@ -158,7 +156,6 @@ Partial Public Class AdvBOMToolsForSW
             Dim c_prtCusValResolves As Object = Nothing
 
             ActualName = ""
-            Folderpath = ""
             Folderpath = GetLeftStr2(parPath, "\", True) & "\"
             RefsPath = ""
             vRefName_p = Nothing
@@ -167,8 +164,8 @@ Partial Public Class AdvBOMToolsForSW
             vIsVirtual_p = Nothing
 
             '获取bvConfig子类
-            Asmcompnentarr = bvConfig.GetComponents '获取所有部件
-            If Asmcompnentarr Is Nothing Then Exit Sub
+            AsmComponentArr = bvConfig.GetComponents '获取所有部件
+            If AsmComponentArr Is Nothing Then Exit Sub
             '获取所有部件的路径和状态
             bvConfig.GetReferencesInformation2(vRefName_p, vRefCfg_p, vSuppressed_p, vIsVirtual_p)
 
@@ -182,26 +179,26 @@ Partial Public Class AdvBOMToolsForSW
             ' list.
             ReDim vAllRef(UBound(vRefName_p), 1)
             k = -1
-            For Each vCompOpenMode In Asmcompnentarr
+            For Each vComp In AsmComponentArr
                 k = k + 1
                 RefStatus = ""
                 ' Each single-character flag marks ExcludeFromBOM, IsEnvelope or IsHidden. Later
                 ' code only tests for these characters with InStr.
-                If vCompOpenMode.ExcludeFromBOM <> 0 Then RefStatus = RefStatus & "排"
-                If vCompOpenMode.IsEnvelope Then RefStatus = RefStatus & "封"
-                If vCompOpenMode.IsHidden Then RefStatus = RefStatus & "隐"
-                vAllRef(k, 0) = vCompOpenMode.PathName
+                If vComp.ExcludeFromBOM <> 0 Then RefStatus = RefStatus & "排"
+                If vComp.IsEnvelope Then RefStatus = RefStatus & "封"
+                If vComp.IsHidden Then RefStatus = RefStatus & "隐"
+                vAllRef(k, 0) = vComp.PathName
                 vAllRef(k, 1) = RefStatus
             Next
 
             ' Rows before this index belong to earlier branches. The duplicate search only scans
             ' rows added by this call and its recursion.
             allRefID = UBound(g_AllList_t, 2) + 1
-            For RefsMaxcardcount = 0 To UBound(vRefName_p)
-                Err = "1：" & vbCrLf & vRefName_p(RefsMaxcardcount)
+            For refIndex = 0 To UBound(vRefName_p)
+                Err = "1：" & vbCrLf & vRefName_p(refIndex)
                 docChk = True
                 g_BOM_OK = True
-                ActualName = vRefName_p(RefsMaxcardcount) '参考完整路径+文件名
+                ActualName = vRefName_p(refIndex) '参考完整路径+文件名
                 getPN = ""
                 ' A copy of the file beside the parent assembly takes priority over the stored
                 ' absolute path.
@@ -211,12 +208,12 @@ Partial Public Class AdvBOMToolsForSW
                     ActualName = allRefs_Path
                 End If
 
-                allRefs_Cfg = vRefCfg_p(RefsMaxcardcount)
+                allRefs_Cfg = vRefCfg_p(refIndex)
 
                 ExtName = ""
                 RefStatus = ""
-                If vSuppressed_p(RefsMaxcardcount) = True Then RefStatus = RefStatus & "压"
-                If vIsVirtual_p(RefsMaxcardcount) = True Then
+                If vSuppressed_p(refIndex) = True Then RefStatus = RefStatus & "压"
+                If vIsVirtual_p(refIndex) = True Then
                     RefStatus = RefStatus & "虚"
                     ' Ext_VirPath is g_VirPrtPath, then the text cut from the upper-cased file
                     ' name at "^" and ".", then the file name. It is set only for virtual
@@ -227,7 +224,7 @@ Partial Public Class AdvBOMToolsForSW
                     ExtName = getPN & "\" & ExtName
                     Ext_VirPath = g_VirPrtPath & "\" & ExtName
                 End If
-                RefStatus = RefStatus & vAllRef(RefsMaxcardcount, 1)
+                RefStatus = RefStatus & vAllRef(refIndex, 1)
 
                 ' Virtual references are never checked on disk. A missing real file gets a second
                 ' try in g_AsmPath when G_CurFolder is set.
@@ -289,8 +286,8 @@ Partial Public Class AdvBOMToolsForSW
                 If findInBom = False Then '不存在，添加一行数据。
                     Err = "2：" & vbCrLf & ActualName
                     Dim LinkPath As String
-                    Dim NoFindFile As Boolean
-                    NoFindFile = False
+                    Dim alreadyListed As Boolean
+                    alreadyListed = False
                     docType_p = GetDocType(ActualName)
                     If Dir(ActualName) = "" Then
                         LinkPath = ActualName
@@ -302,27 +299,27 @@ Partial Public Class AdvBOMToolsForSW
                             If g_IgnorePathErr Then
                                 docChk = False
                                 g_BOM_OK = True
-                                NoFindFile = False
+                                alreadyListed = False
                                 For a = 0 To UBound(g_ErrPath, 2)
                                     ' When the retry path equals the link path, only column 0 is
                                     ' compared.
                                     If LinkPath = ActualName Then
                                         If g_ErrPath(0, a) = LinkPath Then
-                                            NoFindFile = True
+                                            alreadyListed = True
                                             Exit For
                                         End If
                                     Else
                                         If g_ErrPath(0, a) = LinkPath Or g_ErrPath(0, a) = ActualName Then
-                                            NoFindFile = True
+                                            alreadyListed = True
                                             Exit For
                                         End If
                                         If g_ErrPath(1, a) = LinkPath Or g_ErrPath(1, a) = ActualName Then
-                                            NoFindFile = True
+                                            alreadyListed = True
                                             Exit For
                                         End If
                                     End If
                                 Next
-                                If Not NoFindFile Then
+                                If Not alreadyListed Then
                                     ' The last column of g_ErrPath is always kept empty. Each new
                                     ' entry is written there and then a fresh empty column is
                                     ' added. g_ErrPath must therefore hold at least one column
@@ -493,7 +490,7 @@ SKIPPROP:
 
                 For j = 0 To UBound(SubFolder)
                     testString = SubFolder(j) & fName
-                    If Dir(testString, 0) <> "" Then
+                    If Dir(testString, FileAttribute.Normal) <> "" Then
                         actualName = testString
                         g_BOM_OK = True
                         Exit For
@@ -507,13 +504,13 @@ SKIPPROP:
                 If S_Prefix.Text <> "" Or S_Suffix.Text <> "" Or S_SearchStr.Text <> "" Then
                     If S_SearchStr.Text <> "" Then pre_suffixPath = Replace(pre_suffixPath, S_SearchStr.Text, S_NewStr.Text)
                     testString = g_AsmPath & S_Prefix.Text & pre_suffixPath & S_Suffix.Text & Ext
-                    If Dir(testString, 0) <> "" Then
+                    If Dir(testString, FileAttribute.Normal) <> "" Then
                         actualName = testString
                         g_BOM_OK = True
                     Else
                         For j = 0 To UBound(SubFolder)
                             testString = SubFolder(j) & S_Prefix.Text & pre_suffixPath & S_Suffix.Text & Ext
-                            If Dir(testString, 0) <> "" Then
+                            If Dir(testString, FileAttribute.Normal) <> "" Then
                                 actualName = testString
                                 g_BOM_OK = True
                                 Exit For

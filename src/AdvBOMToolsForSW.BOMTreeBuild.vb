@@ -22,17 +22,16 @@ Partial Public Class AdvBOMToolsForSW
     '--------------------------树结构规则
 
     Private Function GetNewColValueBOM(ByVal bom_tmp As String(,)) As String(,)
-        Dim get_Array As String(,) = bom_tmp
         Try
             Dim datestr As String
             datestr = GetDateStr("-")
 
-            Dim bom_rows As Integer
-            bom_rows = UBound(g_BOM_Col_List, 2)
+            Dim lastColIndex As Integer
+            lastColIndex = UBound(g_BOM_Col_List, 2)
 
             Dim i As Integer, j As Integer
             '============================先引用后再:常量、层号、序号 
-            For i = 0 To bom_rows
+            For i = 0 To lastColIndex
                 ' Quoted values are resolved first so that the constants, processing and
                 ' conditions below see them.
                 If InStr(g_BOM_Col_List(3, i), "[引用]", CompareMethod.Binary) <> 0 Then bom_tmp = GetQuoteValue(bom_tmp, i, g_BOM_SYSCol, False, 0, Nothing)
@@ -41,7 +40,7 @@ Partial Public Class AdvBOMToolsForSW
             '=============================================================
             '1.常量、序号、上一级=======================
             Err = 1
-            For i = 0 To bom_rows
+            For i = 0 To lastColIndex
                 Select Case g_BOM_Col_List(3, i)
                     Case "[常量]", "[初值]"
                         bom_tmp = DefaultStr(bom_tmp, i, g_BOM_Col_List(2, i))
@@ -71,7 +70,7 @@ Partial Public Class AdvBOMToolsForSW
 
             '1.数据处理-------------------------------
             Err = 2
-            For i = 0 To bom_rows
+            For i = 0 To lastColIndex
                 ' Err goes into the rethrown message to show which column and rule failed.
                 Err = "4-" & i & "-" & g_BOM_Col_List(3, i)
                 Select Case g_BOM_Col_List(3, i)
@@ -110,16 +109,15 @@ Partial Public Class AdvBOMToolsForSW
             Next
 
             '2.排除条件-------------------------------
-            For i = 0 To bom_rows
+            For i = 0 To lastColIndex
                 ' Conditions run last so they test the final column values.
                 If InStr(g_BOM_Col_List(3, i), "[条件]") <> 0 Then bom_tmp = GetConditionStr(bom_tmp, i)
             Next
 
-            get_Array = bom_tmp
         Catch ex As Exception
             Throw New Exception(ex.Message & vbCrLf & "错误位置：GetNewColValueBOM-" & Err)
         End Try
-        Return get_Array
+        Return bom_tmp
     End Function
     Private Sub GetTreeCutListBOM()
         g_BOM_Tree = g_BOM_Source
@@ -129,8 +127,8 @@ Partial Public Class AdvBOMToolsForSW
         ' bom_temp is the same array as g_BOM_Source and g_BOM_Tree, so the "#n" markers written
         ' to column 4 below also show up in both.
         bom_temp = g_BOM_Source
-        Dim strCode, strLeng, strQty As String
-        Dim strCode2 As String
+        Dim partPath, cfgName, partLevel As String
+        Dim partCode As String
         Dim bo_Cut As Boolean = False
         g_Array = Nothing
         g_CutListPartCount = 1
@@ -142,14 +140,14 @@ Partial Public Class AdvBOMToolsForSW
                     If g_BOM_ValueCutList(0, n) <> "" And g_BOM_ValueCutList(1, n) <> "" Then
                         '--------------(0) TargetCode 目标构件, (1) ProcessCode 工序代码, (2) PartString 要加工零件，(3) ExProcess 不加工
                         If g_BOM_ValueCutList(0, n) = bom_temp(row, g_BOM_SYSCol + g_BOM_ValueCutList(1, n)) Then
-                            strCode = bom_temp(row, 0)
-                            strLeng = bom_temp(row, 2)
-                            strQty = bom_temp(row, 5)
-                            strCode2 = bom_temp(row, g_BOM_SYSCol + g_BOM_Col_Code)
+                            partPath = bom_temp(row, 0)
+                            cfgName = bom_temp(row, 2)
+                            partLevel = bom_temp(row, 5)
+                            partCode = bom_temp(row, g_BOM_SYSCol + g_BOM_Col_Code)
                             ' Markers "#1", "#2", ... are given in row order; this marker ties the
                             ' part row to its rows in g_Array, matched on field 4.
                             bom_temp(row, 4) = "#" & g_CutListPartCount
-                            GetCutList(strCode, strLeng, strQty, strCode2, bom_temp(row, 4))
+                            GetCutList(partPath, cfgName, partLevel, partCode, bom_temp(row, 4))
                             g_CutListPartCount = g_CutListPartCount + 1
                             bo_Cut = True
                         End If
@@ -170,12 +168,12 @@ Partial Public Class AdvBOMToolsForSW
         Dim i As Integer
         j = 0
         i = 0
-        ' Here col walks rows and row walks columns. Cut-list rows go directly after the part row
+        ' Cut-list rows go directly after the part row
         ' whose column 4 marker they share, and i then points past them.
-        For col As Integer = 0 To UBound(bom_temp, 1)
+        For row As Integer = 0 To UBound(bom_temp, 1)
             j = i
-            For row As Integer = 0 To UBound(bom_temp, 2)
-                g_BOM_TreeList(j, row) = bom_temp(col, row)
+            For col As Integer = 0 To UBound(bom_temp, 2)
+                g_BOM_TreeList(j, col) = bom_temp(row, col)
             Next
             ' A column setting of 0 means no such column, so no sequence number is written.
             If g_BOM_Col_No <> 0 Then g_BOM_TreeList(j, g_BOM_SYSCol + g_BOM_Col_No) = j + 1
@@ -201,17 +199,17 @@ Partial Public Class AdvBOMToolsForSW
                 Dim ii As Integer
                 Dim jj As Integer
                 ii = 0
-                For col As Integer = 0 To UBound(g_BOM_TreeList, 1)
+                For row As Integer = 0 To UBound(g_BOM_TreeList, 1)
                     ' For Input lists an empty level starts the next top number, and ".1" becomes
                     ' a child under it: "", ".1", ".1", "" become 1, 1.1, 1.2, 2.
-                    If g_BOM_TreeList(col, g_BOM_SYSCol + g_BOM_Col_Level) = "" Then
+                    If g_BOM_TreeList(row, g_BOM_SYSCol + g_BOM_Col_Level) = "" Then
                         ii = ii + 1
-                        g_BOM_TreeList(col, g_BOM_SYSCol + g_BOM_Col_Level) = ii
+                        g_BOM_TreeList(row, g_BOM_SYSCol + g_BOM_Col_Level) = ii
                         jj = 0
                     End If
-                    If g_BOM_TreeList(col, g_BOM_SYSCol + g_BOM_Col_Level) = ".1" Then
+                    If g_BOM_TreeList(row, g_BOM_SYSCol + g_BOM_Col_Level) = ".1" Then
                         jj = jj + 1
-                        g_BOM_TreeList(col, g_BOM_SYSCol + g_BOM_Col_Level) = ii & "." & jj
+                        g_BOM_TreeList(row, g_BOM_SYSCol + g_BOM_Col_Level) = ii & "." & jj
                     End If
                 Next
             End If
@@ -383,7 +381,7 @@ Partial Public Class AdvBOMToolsForSW
                     ' number.
                     If inBOM(i, 5) = "0" Then
                         inBOM(i, g_BOM_SYSCol + Col_Level) = 0
-                        GoTo AAA
+                        GoTo NextRow
                     End If
                     Dim Str_Position As Integer
                     ' Going shallower keeps the text before the position FindStrN returns, then
@@ -399,7 +397,7 @@ Partial Public Class AdvBOMToolsForSW
                     End If
                     inBOM(i, g_BOM_SYSCol + Col_Level) = tmp & Level
                 End If
-AAA:
+NextRow:
             Next
 
             If DataGridViewFiles.Rows.Count > 1 Then

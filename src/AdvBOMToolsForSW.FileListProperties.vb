@@ -29,7 +29,6 @@ Partial Public Class AdvBOMToolsForSW
 
             Dim FileCount As Integer
             FileCount = 0
-            Dim Add As Boolean
 
             If DataGridViewFiles.Rows.Count <> 0 Then
                 For i = 0 To DataGridViewFiles.Rows.Count - 1
@@ -63,8 +62,6 @@ Partial Public Class AdvBOMToolsForSW
                 g_BOM_Sum(i, 2) = FileList(1, i)
                 g_BOM_Sum(i, 3) = FileList(2, i)
             Next
-
-            Add = True
 
             For BOM_Row = 0 To UBound(g_BOM_Sum, 1)
 
@@ -460,8 +457,8 @@ Partial Public Class AdvBOMToolsForSW
 
                 ' A file that does not open keeps an empty configuration and empty properties.
                 If document IsNot Nothing Then
-                    Dim config As SwDMConfigurationMgr = document.ConfigurationManager
-                    g_BOM_Sum(i, 2) = config.GetActiveConfigurationName
+                    Dim configMgr As SwDMConfigurationMgr = document.ConfigurationManager
+                    g_BOM_Sum(i, 2) = configMgr.GetActiveConfigurationName
                     ' Closed before the property loop; GetFileProp is given the path, not this handle.
                     document.CloseDoc()
                 End If

@@ -51,7 +51,7 @@ Partial Public Class AdvBOMToolsForSW
         Try
 
             Dim retstr As String
-            Dim lenth As Integer
+            Dim length As Integer
             Dim strarry() As String
             ' Rule examples: "L3" keeps the first 3 characters, "R3" the last 3, and "M1-10" takes
             ' 10 characters from position 1. An unknown letter, or "M" without "-", returns "".
@@ -59,18 +59,15 @@ Partial Public Class AdvBOMToolsForSW
                 Case "L"
                     ' A non-numeric count after L or R makes CInt throw, and the error is rethrown
                     ' with this location added.
-                    lenth = CInt(Strings.Right(rule, Len(rule) - 1))
-                    retstr = Strings.Left(str0, lenth)
-                    Return retstr
+                    length = CInt(Strings.Right(rule, Len(rule) - 1))
+                    Return Strings.Left(str0, length)
                 Case "R"
-                    lenth = CInt(Strings.Right(rule, Len(rule) - 1))
-                    retstr = Strings.Right(str0, lenth)
-                    Return retstr
+                    length = CInt(Strings.Right(rule, Len(rule) - 1))
+                    Return Strings.Right(str0, length)
                 Case "M"
                     strarry = Split(rule, "-")
                     If UBound(strarry) > 0 Then
-                        retstr = Mid(str0, Val(Mid(strarry(0), 2)), Val(strarry(1)))
-                        Return retstr
+                        Return Mid(str0, Val(Mid(strarry(0), 2)), Val(strarry(1)))
                     End If
                 Case "S"  '当到S时，将右边作为分割字符，取其左边可不管有没有查到
                     ' Only the last character of the rule is the separator, so "S-" splits on "-".
@@ -95,9 +92,6 @@ Partial Public Class AdvBOMToolsForSW
             Dim pConfigMgr As SwDMConfigurationMgr
             Dim pConfig As SwDMConfiguration14
 
-            Dim vCfgNames As Object
-            Dim vCfgValues As Object
-
             Dim vPrpNames As Object
             Dim vPrpTypes As Object
             Dim vPrpValues As Object
@@ -108,7 +102,7 @@ Partial Public Class AdvBOMToolsForSW
             lDocType = GetDocType(path)
 
             ' Returns "" when the type is 0, and also when the document fails to open.
-            If lDocType = 0 Then Exit Function '不存在则退出
+            If lDocType = SwDmDocumentType.swDmDocumentUnknown Then Exit Function '不存在则退出
 
             Err = 2
             Dim documentSpec As SwDMDocument18
@@ -191,9 +185,7 @@ Partial Public Class AdvBOMToolsForSW
             path = GetLeftStr2(path, ".", True) & ".SLDDRW"
             If Dir(path) = "" Then Exit Sub
 
-            Dim icol As Integer
-            icol = UBound(g_BOM_Col_List, 2) ' 获取中列内容
-            For i = 0 To icol
+            For i = 0 To UBound(g_BOM_Col_List, 2) ' 获取中列内容
                 '[图纸] 符号表示 要查找图片文件
                 If InStr(g_BOM_Col_List(3, i), "[图纸]") <> 0 Then
                     ' Row 3 of g_BOM_Col_List flags drawing columns and row 2 holds the property

@@ -38,7 +38,7 @@ Partial Public Class AdvBOMToolsForSW
                         ' the flag is never cleared, so any empty pair lets every row through.
                         If g_BOM_ValueSum(0, j) <> "" And g_BOM_ValueSum(1, j) <> "" Then
                             If sOpenDrawBOM(i, 5) <> "#" And
-                                g_BOM_ValueSum(0, j) = sOpenDrawBOM(i, CDbl(g_BOM_SYSCol + g_BOM_ValueSum(1, j))) Then
+                                g_BOM_ValueSum(0, j) = sOpenDrawBOM(i, g_BOM_SYSCol + g_BOM_ValueSum(1, j)) Then
                                 bRowEnable = True
                                 Exit For
                             End If
@@ -339,8 +339,8 @@ Partial Public Class AdvBOMToolsForSW
                                         bom(t_i, 5) = bom(t_i2, 5) And
                                         bom(t_i2, g_BOM_SYSCol + g_BOM_Col_Diff) = bom(t_i, g_BOM_SYSCol + g_BOM_Col_Diff) Then
                                         'one part in manyrows
-                                        bom(t_i, 3) = CDbl(Val(bom(t_i, 3)) + Val(bom(t_i2, 3)))
-                                        bom(t_i, 4) = CDbl(Val(bom(t_i, 4)) + Val(bom(t_i2, 4)))
+                                        bom(t_i, 3) = Val(bom(t_i, 3)) + Val(bom(t_i2, 3))
+                                        bom(t_i, 4) = Val(bom(t_i, 4)) + Val(bom(t_i2, 4))
                                         bom(t_i, g_BOM_SYSCol + g_BOM_Col_Qty) = bom(t_i, 3)
                                         If g_BOM_Col_SumQty <> 0 Then bom(t_i, g_BOM_SYSCol + g_BOM_Col_SumQty) = bom(t_i, 4)
                                         If g_BOM_Col_GrossWeight > 0 And g_BOM_Col_Weight > 0 Then
@@ -357,8 +357,8 @@ Partial Public Class AdvBOMToolsForSW
                                     If bom(t_i, g_BOM_SYSCol + g_BOM_Col_Code) = bom(t_i2, g_BOM_SYSCol + g_BOM_Col_Code) And
                                         bom(t_i, 5) = bom(t_i2, 5) Then
                                         'one part in manyrows
-                                        bom(t_i, 3) = CDbl(Val(bom(t_i, 3)) + Val(bom(t_i2, 3)))
-                                        bom(t_i, 4) = CDbl(Val(bom(t_i, 4)) + Val(bom(t_i2, 4)))
+                                        bom(t_i, 3) = Val(bom(t_i, 3)) + Val(bom(t_i2, 3))
+                                        bom(t_i, 4) = Val(bom(t_i, 4)) + Val(bom(t_i2, 4))
                                         bom(t_i, g_BOM_SYSCol + g_BOM_Col_Qty) = bom(t_i, 3)
                                         If g_BOM_Col_GrossWeight > 0 And g_BOM_Col_Weight > 0 Then
                                             bom(t_i, g_BOM_SYSCol + g_BOM_Col_GrossWeight) = Val(bom(t_i, g_BOM_SYSCol + g_BOM_Col_Weight)) * Val(bom(t_i, 3))

@@ -20,15 +20,15 @@ Partial Public Class AdvBOMToolsForSW
     ''' Assumes rows are already grouped by the ParCode column; the counter restarts whenever that
     ''' column changes, e.g. step 10 gives 10, 20, 30, then 10 again.
     ''' </summary>
-    Private Sub SetSortSeq(ParCode As Integer, SortSeq As Integer, SortSeqSetp As Integer)
+    Private Sub SetSortSeq(ParCode As Integer, SortSeq As Integer, SortSeqStep As Integer)
         '设置次序类列号：系统/次级顺序
         Try
-            g_BOM_ERP2(0, SortSeq) = SortSeqSetp
+            g_BOM_ERP2(0, SortSeq) = SortSeqStep
             For i As Integer = 1 To UBound(g_BOM_ERP2)
                 If g_BOM_ERP2(i, ParCode) = g_BOM_ERP2(i - 1, ParCode) Then
-                    g_BOM_ERP2(i, SortSeq) = Val(g_BOM_ERP2(i - 1, SortSeq)) + SortSeqSetp
+                    g_BOM_ERP2(i, SortSeq) = Val(g_BOM_ERP2(i - 1, SortSeq)) + SortSeqStep
                 Else
-                    g_BOM_ERP2(i, SortSeq) = SortSeqSetp
+                    g_BOM_ERP2(i, SortSeq) = SortSeqStep
                 End If
             Next
         Catch ex As Exception
