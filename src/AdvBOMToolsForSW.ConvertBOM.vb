@@ -24,20 +24,20 @@ Partial Public Class AdvBOMToolsForSW
                 If InStr(g_BOM_Col_List(3, i), "MIN") <> 0 Then iConvertOut_Min = i
             Next
 
-            Dim irow As Integer '循环次数
+            Dim iLastCol As Integer '循环次数
             ' A g_BOM_Col_Stop of 0 means every column in g_BOM_Col_List is used. Otherwise only
             ' the columns before g_BOM_Col_Stop are used.
             If g_BOM_Col_Stop = 0 Then
-                irow = UBound(g_BOM_Col_List, 2)
+                iLastCol = UBound(g_BOM_Col_List, 2)
             Else
-                irow = g_BOM_Col_Stop - 1
+                iLastCol = g_BOM_Col_Stop - 1
             End If
 
             Dim g_BOM_New_Convert(,) As String
             ' Row 0 of g_BOM_New holds the column keys, so the copy drops it and shifts the data
             ' rows up by one.
-            ReDim g_BOM_New_Convert(UBound(g_BOM_New, 1) - 1, irow)
-            For i = 0 To irow '在当前表格中循环列
+            ReDim g_BOM_New_Convert(UBound(g_BOM_New, 1) - 1, iLastCol)
+            For i = 0 To iLastCol '在当前表格中循环列
                 For j = 0 To UBound(g_BOM_New, 2)
                     ' Columns are matched on key, so a list column whose key is absent from
                     ' g_BOM_New stays Nothing.
@@ -106,19 +106,15 @@ Partial Public Class AdvBOMToolsForSW
             Dim TMBOMDiam() As String = Nothing '转换的单位
             Dim TMBOMUnit() As String = Nothing '转换的单位
             Dim TMBOMStr1 As String = ""
-            Dim TMBOMStr2 As String = ""
-            Dim TMBOMStr3 As String = ""
-            Dim TMBOMStr4 As String = ""
             Dim TMBOMOut As String = ""
             Dim TMBOMOutRex As String = ""
             Dim TMBOMOutMin As String = ""
             Dim TMBOMOutUnit As String = ""
             Dim TMBOMOutUnit2 As String = ""
-            Dim Col1_Is320Mat As Integer = 0
-            Dim Col2_Is320Mat As Integer = 0
+            Dim matchCount As Integer = 0
             Dim Col1_MatVal As Double = 0
             Dim Col2_MatVal As Double = 0
-            Dim iCol As Integer = 0
+            Dim iRow As Integer = 0
             Err = 4
             ' The Diam and Unit lists are the "/"-separated text between the braces of the
             ' pattern. A later row of the same type replaces an earlier one.
@@ -137,13 +133,13 @@ Partial Public Class AdvBOMToolsForSW
             For Irex As Integer = 0 To UBound(g_BOM_Col_Table, 1) '先Ra
                 Err = "Ra"
                 If g_BOM_Col_Table(Irex, 1) = "Ra" Then
-                    For Icol = 0 To UBound(g_BOM_New_Convert, 1)
-                        If g_BOM_New_Convert(Icol, iConvert) <> "" AndAlso g_BOM_New_Convert(Icol, iConvertOut) = "" And g_BOM_New_Convert(Icol, iConvertOut_Min) = "" Then '输出为空，则进行判断
-                            Col1_Is320Mat = Regex.Matches(g_BOM_New_Convert(Icol, iConvert), g_BOM_Col_Table(Irex, 2)).Count
+                    For iRow = 0 To UBound(g_BOM_New_Convert, 1)
+                        If g_BOM_New_Convert(iRow, iConvert) <> "" AndAlso g_BOM_New_Convert(iRow, iConvertOut) = "" And g_BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
+                            matchCount = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2)).Count
                             '匹配<
-                            If Col1_Is320Mat <> 0 Then
+                            If matchCount <> 0 Then
                                 TMBOMOutRex = ""
-                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(Icol, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
+                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
                                 ' Only "<" is stripped, so a match of "<1.6" becomes "Max1.6". The
                                 ' Min setting is used as written when it holds no "[" or "{";
                                 ' otherwise "Min" is written.
@@ -157,28 +153,28 @@ Partial Public Class AdvBOMToolsForSW
                                 Else
                                     TMBOMOutMin = "Min"
                                 End If
-                                g_BOM_New_Convert(Icol, iConvertOut) = TMBOMOut
-                                g_BOM_New_Convert(Icol, iConvertOut_Min) = TMBOMOutMin
+                                g_BOM_New_Convert(iRow, iConvertOut) = TMBOMOut
+                                g_BOM_New_Convert(iRow, iConvertOut_Min) = TMBOMOutMin
                             End If
                         End If
                     Next
                 End If
                 Err = "<"
                 If g_BOM_Col_Table(Irex, 1) = "<" Then
-                    For Icol = 0 To UBound(g_BOM_New_Convert, 1)
-                        If g_BOM_New_Convert(Icol, iConvert) <> "" AndAlso g_BOM_New_Convert(Icol, iConvertOut) = "" And g_BOM_New_Convert(Icol, iConvertOut_Min) = "" Then '输出为空，则进行判断
-                            Col1_Is320Mat = Regex.Matches(g_BOM_New_Convert(Icol, iConvert), g_BOM_Col_Table(Irex, 2)).Count
+                    For iRow = 0 To UBound(g_BOM_New_Convert, 1)
+                        If g_BOM_New_Convert(iRow, iConvert) <> "" AndAlso g_BOM_New_Convert(iRow, iConvertOut) = "" And g_BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
+                            matchCount = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2)).Count
                             '匹配<
-                            If Col1_Is320Mat <> 0 Then
+                            If matchCount <> 0 Then
                                 TMBOMOutRex = ""
-                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(Icol, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
-                                GetConvertUnit(g_BOM_New_Convert(Icol, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
+                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
+                                GetConvertUnit(g_BOM_New_Convert(iRow, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
                                 If TMBOMOutUnit2 <> "" Then
                                     ' Dropping the literal text \S* from the pattern makes the
                                     ' second match stop before the trailing unit, which is then
                                     ' appended once from TMBOMOutUnit2.
                                     TMBOMOutRex = Replace(g_BOM_Col_Table(Irex, 2), "\S*", "")
-                                    TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(Icol, iConvert), TMBOMOutRex)(0).Value
+                                    TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), TMBOMOutRex)(0).Value
                                 End If
                                 If g_BOM_Col_Table(Irex, 3) = "[Rex]" Then
                                     TMBOMOut = "Max" & TMBOMStr1 & TMBOMOutUnit2
@@ -194,8 +190,8 @@ Partial Public Class AdvBOMToolsForSW
                                 Else
                                     TMBOMOutMin = ""
                                 End If
-                                g_BOM_New_Convert(Icol, iConvertOut) = TMBOMOut
-                                g_BOM_New_Convert(Icol, iConvertOut_Min) = TMBOMOutMin
+                                g_BOM_New_Convert(iRow, iConvertOut) = TMBOMOut
+                                g_BOM_New_Convert(iRow, iConvertOut_Min) = TMBOMOutMin
                             End If
                         End If
                     Next
@@ -203,17 +199,17 @@ Partial Public Class AdvBOMToolsForSW
                 '大于
                 Err = ">"
                 If g_BOM_Col_Table(Irex, 1) = ">" Then
-                    For Icol = 0 To UBound(g_BOM_New_Convert, 1)
-                        If g_BOM_New_Convert(Icol, iConvert) <> "" AndAlso g_BOM_New_Convert(Icol, iConvertOut) = "" And g_BOM_New_Convert(Icol, iConvertOut_Min) = "" Then '输出为空，则进行判断
-                            Col1_Is320Mat = Regex.Matches(g_BOM_New_Convert(Icol, iConvert), g_BOM_Col_Table(Irex, 2)).Count
+                    For iRow = 0 To UBound(g_BOM_New_Convert, 1)
+                        If g_BOM_New_Convert(iRow, iConvert) <> "" AndAlso g_BOM_New_Convert(iRow, iConvertOut) = "" And g_BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
+                            matchCount = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2)).Count
                             '匹配>
-                            If Col1_Is320Mat <> 0 Then
+                            If matchCount <> 0 Then
                                 TMBOMOutRex = ""
-                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(Icol, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
-                                GetConvertUnit(g_BOM_New_Convert(Icol, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
+                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
+                                GetConvertUnit(g_BOM_New_Convert(iRow, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
                                 If TMBOMOutUnit2 <> "" Then
                                     TMBOMOutRex = Replace(g_BOM_Col_Table(Irex, 2), "\S*", "")
-                                    TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(Icol, iConvert), TMBOMOutRex)(0).Value
+                                    TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), TMBOMOutRex)(0).Value
                                 End If
                                 If g_BOM_Col_Table(Irex, 3) = "[Rex]" Then
                                     TMBOMOut = "Max" & TMBOMStr1 & TMBOMOutUnit2
@@ -234,8 +230,8 @@ Partial Public Class AdvBOMToolsForSW
                                         TMBOMOutMin = ""
                                     End If
                                 End If
-                                g_BOM_New_Convert(Icol, iConvertOut) = TMBOMOut
-                                g_BOM_New_Convert(Icol, iConvertOut_Min) = TMBOMOutMin
+                                g_BOM_New_Convert(iRow, iConvertOut) = TMBOMOut
+                                g_BOM_New_Convert(iRow, iConvertOut_Min) = TMBOMOutMin
                             End If
                         End If
                     Next
@@ -243,19 +239,19 @@ Partial Public Class AdvBOMToolsForSW
                 '大于
                 Err = "Max"
                 If g_BOM_Col_Table(Irex, 1) = "Max" Then
-                    For Icol = 0 To UBound(g_BOM_New_Convert, 1)
-                        If g_BOM_New_Convert(Icol, iConvert) <> "" AndAlso g_BOM_New_Convert(Icol, iConvertOut) = "" And g_BOM_New_Convert(Icol, iConvertOut_Min) = "" Then '输出为空，则进行判断
-                            Col1_Is320Mat = Regex.Matches(g_BOM_New_Convert(Icol, iConvert), g_BOM_Col_Table(Irex, 2)).Count
-                            If Col1_Is320Mat <> 0 Then
+                    For iRow = 0 To UBound(g_BOM_New_Convert, 1)
+                        If g_BOM_New_Convert(iRow, iConvert) <> "" AndAlso g_BOM_New_Convert(iRow, iConvertOut) = "" And g_BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
+                            matchCount = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2)).Count
+                            If matchCount <> 0 Then
                                 TMBOMOutRex = ""
-                                GetConvertUnit(g_BOM_New_Convert(Icol, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
-                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(Icol, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
+                                GetConvertUnit(g_BOM_New_Convert(iRow, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
+                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
                                 If g_BOM_Col_Table(Irex, 3) = "[Rex]" Then
                                     TMBOMOut = "Max" & TMBOMStr1 & TMBOMOutUnit2
                                 Else
                                     ' "[Copy]" copies the whole source note into Max unchanged.
                                     If g_BOM_Col_Table(Irex, 3) = "[Copy]" Then
-                                        TMBOMOut = g_BOM_New_Convert(Icol, iConvert)
+                                        TMBOMOut = g_BOM_New_Convert(iRow, iConvert)
                                     Else
                                         TMBOMOut = "" '开比
                                     End If
@@ -267,7 +263,7 @@ Partial Public Class AdvBOMToolsForSW
                                     ' A "{Rep:" setting keeps the whole source note and only swaps
                                     ' the matched text for "Min0".
                                     If Strings.Left(g_BOM_Col_Table(Irex, 4), 5) = "{Rep:" Then
-                                        TMBOMOutMin = Replace(g_BOM_New_Convert(Icol, iConvert), TMBOMStr1, "Min0")
+                                        TMBOMOutMin = Replace(g_BOM_New_Convert(iRow, iConvert), TMBOMStr1, "Min0")
                                     Else
                                         If g_BOM_Col_Table(Irex, 4) <> "" Then
                                             If Regex.Matches(g_BOM_Col_Table(Irex, 4), "[\[{]").Count = 0 Then
@@ -280,8 +276,8 @@ Partial Public Class AdvBOMToolsForSW
                                         End If
                                     End If
                                 End If
-                                g_BOM_New_Convert(Icol, iConvertOut) = TMBOMOut
-                                g_BOM_New_Convert(Icol, iConvertOut_Min) = TMBOMOutMin
+                                g_BOM_New_Convert(iRow, iConvertOut) = TMBOMOut
+                                g_BOM_New_Convert(iRow, iConvertOut_Min) = TMBOMOutMin
                             End If
                         End If
                     Next
@@ -289,21 +285,19 @@ Partial Public Class AdvBOMToolsForSW
 
                 Err = "±"
                 If g_BOM_Col_Table(Irex, 1) = "±" Then
-                    For Icol = 0 To UBound(g_BOM_New_Convert, 1)
-                        If g_BOM_New_Convert(Icol, iConvert) <> "" AndAlso g_BOM_New_Convert(Icol, iConvertOut) = "" And g_BOM_New_Convert(Icol, iConvertOut_Min) = "" Then '输出为空，则进行判断
+                    For iRow = 0 To UBound(g_BOM_New_Convert, 1)
+                        If g_BOM_New_Convert(iRow, iConvert) <> "" AndAlso g_BOM_New_Convert(iRow, iConvertOut) = "" And g_BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
                             ' The text without whitespace is written back before the match test,
                             ' so every unclaimed cell that reaches a ± row loses its spaces even
                             ' if the pattern then fails.
-                            g_BOM_New_Convert(Icol, iConvert) = Regex.Replace(g_BOM_New_Convert(Icol, iConvert), "\s", "")
-                            Col1_Is320Mat = Regex.Matches(g_BOM_New_Convert(Icol, iConvert), g_BOM_Col_Table(Irex, 2)).Count
+                            g_BOM_New_Convert(iRow, iConvert) = Regex.Replace(g_BOM_New_Convert(iRow, iConvert), "\s", "")
+                            matchCount = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2)).Count
                             '匹配±
-                            If Col1_Is320Mat <> 0 Then
+                            If matchCount <> 0 Then
                                 TMBOMOutRex = ""
-                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(Icol, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
-                                TMBOMStr2 = GetLeftStr(g_BOM_New_Convert(Icol, iConvert), "±", True)
-                                TMBOMStr3 = GetRightStr(g_BOM_New_Convert(Icol, iConvert), "±", True)
-                                GetConvertUnit(g_BOM_New_Convert(Icol, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
-                                TMBOMOutRex = Regex.Replace(g_BOM_New_Convert(Icol, iConvert), "[^0-9\.±]", "").ToString
+                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
+                                GetConvertUnit(g_BOM_New_Convert(iRow, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
+                                TMBOMOutRex = Regex.Replace(g_BOM_New_Convert(iRow, iConvert), "[^0-9\.±]", "")
                                 Col1_MatVal = CDbl(GetLeftStr(TMBOMOutRex, "±", True))
                                 Col2_MatVal = CDbl(GetRightStr(TMBOMOutRex, "±", True))
                                 ' With Col1_MatVal 10 and Col2_MatVal 0.2 this gives Max 10.2 and
@@ -312,8 +306,8 @@ Partial Public Class AdvBOMToolsForSW
                                 TMBOMOutMin = Col1_MatVal - Col2_MatVal
                                 ' The diameter symbol goes before "Max" here, while the +- rule
                                 ' puts "Max" first.
-                                g_BOM_New_Convert(Icol, iConvertOut) = TMBOMOutUnit & "Max" & TMBOMOut & TMBOMOutUnit2
-                                g_BOM_New_Convert(Icol, iConvertOut_Min) = TMBOMOutUnit & "Min" & TMBOMOutMin & TMBOMOutUnit2
+                                g_BOM_New_Convert(iRow, iConvertOut) = TMBOMOutUnit & "Max" & TMBOMOut & TMBOMOutUnit2
+                                g_BOM_New_Convert(iRow, iConvertOut_Min) = TMBOMOutUnit & "Min" & TMBOMOutMin & TMBOMOutUnit2
                             End If
                         End If
                     Next
@@ -321,16 +315,16 @@ Partial Public Class AdvBOMToolsForSW
 
                 Err = "+-"
                 If g_BOM_Col_Table(Irex, 1) = "+-" Then
-                    For Icol = 0 To UBound(g_BOM_New_Convert, 1)
-                        If g_BOM_New_Convert(Icol, iConvert) <> "" AndAlso g_BOM_New_Convert(Icol, iConvertOut) = "" And g_BOM_New_Convert(Icol, iConvertOut_Min) = "" Then '输出为空，则进行判断
-                            Col1_Is320Mat = Regex.Matches(g_BOM_New_Convert(Icol, iConvert), g_BOM_Col_Table(Irex, 2)).Count
+                    For iRow = 0 To UBound(g_BOM_New_Convert, 1)
+                        If g_BOM_New_Convert(iRow, iConvert) <> "" AndAlso g_BOM_New_Convert(iRow, iConvertOut) = "" And g_BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
+                            matchCount = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2)).Count
                             '匹配+(0.27/+0.3)
-                            If Col1_Is320Mat <> 0 Then
+                            If matchCount <> 0 Then
                                 TMBOMOutRex = ""
-                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(Icol, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
-                                TMBOMStr1 = g_BOM_New_Convert(Icol, iConvert)
-                                GetConvertUnit(g_BOM_New_Convert(Icol, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
-                                TMBOMOutRex = Regex.Replace(g_BOM_New_Convert(Icol, iConvert), "[^0-9\.+-/]", "").ToString
+                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
+                                TMBOMStr1 = g_BOM_New_Convert(iRow, iConvert)
+                                GetConvertUnit(g_BOM_New_Convert(iRow, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
+                                TMBOMOutRex = Regex.Replace(g_BOM_New_Convert(iRow, iConvert), "[^0-9\.+-/]", "")
                                 ' The pattern's second character is the sign of the upper
                                 ' deviation and its last character the sign of the lower one. "-"
                                 ' makes a deviation negative, and any other character counts as
@@ -348,8 +342,8 @@ Partial Public Class AdvBOMToolsForSW
                                 ' under "-", the outputs are Max20.1 and Min19.8.
                                 TMBOMOut = Val(TMBOMOutRex) + Col1_MatVal * f_01
                                 TMBOMOutMin = Val(TMBOMOutRex) + Col2_MatVal * f_02
-                                g_BOM_New_Convert(Icol, iConvertOut) = "Max" & TMBOMOutUnit & TMBOMOut & TMBOMOutUnit2
-                                g_BOM_New_Convert(Icol, iConvertOut_Min) = "Min" & TMBOMOutUnit & TMBOMOutMin & TMBOMOutUnit2
+                                g_BOM_New_Convert(iRow, iConvertOut) = "Max" & TMBOMOutUnit & TMBOMOut & TMBOMOutUnit2
+                                g_BOM_New_Convert(iRow, iConvertOut_Min) = "Min" & TMBOMOutUnit & TMBOMOutMin & TMBOMOutUnit2
                             End If
                         End If
                     Next
@@ -358,17 +352,17 @@ Partial Public Class AdvBOMToolsForSW
                 '将开头写0的属性保留
                 Err = "Text"
                 If g_BOM_Col_Table(Irex, 1) = "Text" Then
-                    For Icol = 0 To UBound(g_BOM_New_Convert, 1)
+                    For iRow = 0 To UBound(g_BOM_New_Convert, 1)
                         ' Cells marked "[数据错误]" are left unconverted.
-                        If g_BOM_New_Convert(Icol, iConvert) <> "" AndAlso
-                            InStr(g_BOM_New_Convert(Icol, iConvert), "[数据错误]") = 0 And
-                            g_BOM_New_Convert(Icol, iConvertOut) = "" And
-                            g_BOM_New_Convert(Icol, iConvertOut_Min) = "" Then '输出为空，则进行判断
+                        If g_BOM_New_Convert(iRow, iConvert) <> "" AndAlso
+                            InStr(g_BOM_New_Convert(iRow, iConvert), "[数据错误]") = 0 And
+                            g_BOM_New_Convert(iRow, iConvertOut) = "" And
+                            g_BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
                             If g_BOM_Col_Table(Irex, 3) = "[Copy]" Then
-                                g_BOM_New_Convert(Icol, iConvertOut) = g_BOM_New_Convert(Icol, iConvert)
+                                g_BOM_New_Convert(iRow, iConvertOut) = g_BOM_New_Convert(iRow, iConvert)
                             End If
                             If g_BOM_Col_Table(Irex, 4) = "[Copy]" Then
-                                g_BOM_New_Convert(Icol, iConvertOut_Min) = g_BOM_New_Convert(Icol, iConvert)
+                                g_BOM_New_Convert(iRow, iConvertOut_Min) = g_BOM_New_Convert(iRow, iConvert)
                             End If
                         End If
                     Next
@@ -376,7 +370,7 @@ Partial Public Class AdvBOMToolsForSW
             Next
 
 
-            ' The result has no header row, and its columns follow g_BOM_Col_List up to irow, so
+            ' The result has no header row, and its columns follow g_BOM_Col_List up to iLastCol, so
             ' callers must index g_BOM_New by that list from here on.
             g_BOM_New = g_BOM_New_Convert
 

@@ -21,23 +21,20 @@ Partial Public Class AdvBOMToolsForSW
 
         Dim xlApp As Excel.Application
         Dim xlBook As Excel.Workbook
-        Dim xlSheet, xlSheetSrc As Excel.Worksheet
-        Dim xlRanges As Excel.Range
+        Dim xlSheet As Excel.Worksheet
 
         Dim i As Double, j As Integer, k As Integer
-        Dim filename, path, rg As String
+        Dim filename, path As String
         Dim Line_row, Line_col, Line_col_Preview As Integer
-        Dim BomRows() As String, PicInfo() As String
-        Dim SumRow As Integer, SumRowIni As Integer, SumRows As String
-        Dim PicPath, SumSortArr() As String, TreeSortArr() As String, PageNum() As String
-        Dim Length As Integer, BomCol() As Integer, PicSize() As Single
-        Dim PicCopy As String, PreviewPng As String, CopyRange() As String
-        Dim i_Copy As Integer, j_Copy As Integer
-        Dim AddRows, CopyRowsNum, PageCount As Integer
-        Dim CopyRows(), CopyCols() As Integer
+        Dim BomRows() As String, PageOpts() As String
+        Dim SumRow As Integer, SumRowIni As Integer
+        Dim PageNum() As String
+        Dim Length As Integer, PicCell() As Integer, PicSize() As Single
+        Dim PreviewPng As String, CopyRange() As String
+        Dim j_Copy As Integer
+        Dim PageCount As Integer
         Dim Line_col_mc, Line_row_mc, i_mc, j_mc As Integer
-        Dim SumSortValue, TreeSortValue, i_mcc As Integer
-        Dim ws_SumCols As String()
+        Dim i_mcc As Integer
         Dim Lastcol As Integer
         Dim SumLast As Integer
         Dim SumPage, PageIni_mc, PageCount_mc As Integer
@@ -54,11 +51,10 @@ Partial Public Class AdvBOMToolsForSW
             xlApp = Nothing
             xlBook = Nothing
             xlSheet = Nothing
-            xlSheetSrc = Nothing
 
-            filename = txtBorwse.Text.ToString.Trim
+            filename = txtBorwse.Text.Trim
 
-            path = txtSave.Text.ToString.Trim
+            path = txtSave.Text.Trim
 
             If Dir(filename) = "" Then
                 MsgBox("未发现模板文件，请检查模板路径是否正确。")
@@ -94,8 +90,8 @@ Partial Public Class AdvBOMToolsForSW
             Dim PageRange(1, 1) As Integer
             ' Option 11 is uppercased, stripped of "]" and split on "/". Each part then looks like
             ' "[KEY=value".
-            PicInfo = Split(Replace(g_BOM_Col_Option(11).ToUpper, "]", ""), "/")
-            ReDim BomCol(1), PicSize(1)
+            PageOpts = Split(Replace(g_BOM_Col_Option(11).ToUpper, "]", ""), "/")
+            ReDim PicCell(1), PicSize(1)
 
             ' Every preview is written to this single PNG beside the output file, so each one
             ' overwrites the one before.
@@ -106,19 +102,19 @@ Partial Public Class AdvBOMToolsForSW
             ' The PAGECOPY entry uses the PAGEROWS value already parsed, so PAGEROWS must come
             ' before PAGECOPY in the option string; otherwise the page height is 0 and the copy
             ' range ends one row above its start.
-            For i_mc = 0 To UBound(PicInfo)
-                If GetLeftStr(PicInfo(i_mc), "=", True) = "[PAGEROWS" Then Line_row_mc = CInt(GetRightStr(PicInfo(i_mc), "=", True))
-                If GetLeftStr(PicInfo(i_mc), "=", True) = "[PAGENUM" Then PageNum = Split(GetRightStr(PicInfo(i_mc), "=", True), ",")
-                If GetLeftStr(PicInfo(i_mc), "=", True) = "[BOMROWS" Then BomRows = Split(GetRightStr(PicInfo(i_mc), "=", True), ",")
-                If GetLeftStr(PicInfo(i_mc), "=", True) = "[PAGECOPY" Then
+            For i_mc = 0 To UBound(PageOpts)
+                If GetLeftStr(PageOpts(i_mc), "=", True) = "[PAGEROWS" Then Line_row_mc = CInt(GetRightStr(PageOpts(i_mc), "=", True))
+                If GetLeftStr(PageOpts(i_mc), "=", True) = "[PAGENUM" Then PageNum = Split(GetRightStr(PageOpts(i_mc), "=", True), ",")
+                If GetLeftStr(PageOpts(i_mc), "=", True) = "[BOMROWS" Then BomRows = Split(GetRightStr(PageOpts(i_mc), "=", True), ",")
+                If GetLeftStr(PageOpts(i_mc), "=", True) = "[PAGECOPY" Then
                     ' PageRange holds the template page used for copying. For "[PAGECOPY=51,12"
                     ' with 50 rows per page, it covers rows 51 to 100 and columns 1 to 12.
-                    PageRange(0, 0) = Val(GetLeftStr(GetRightStr(PicInfo(i_mc), "=", True), ",", True))
+                    PageRange(0, 0) = Val(GetLeftStr(GetRightStr(PageOpts(i_mc), "=", True), ",", True))
                     PageRange(0, 1) = 1
                     PageRange(1, 0) = PageRange(0, 0) + Line_row_mc - 1
-                    PageRange(1, 1) = Val(GetRightStr(PicInfo(i_mc), ",", True))
+                    PageRange(1, 1) = Val(GetRightStr(PageOpts(i_mc), ",", True))
                 End If
-                If GetLeftStr(PicInfo(i_mc), "=", True) = "[RANGECOPY" Then CopyRange = Split(GetRightStr(PicInfo(i_mc), "=", True), ",")
+                If GetLeftStr(PageOpts(i_mc), "=", True) = "[RANGECOPY" Then CopyRange = Split(GetRightStr(PageOpts(i_mc), "=", True), ",")
             Next
 
             Line_col_Preview = 0
@@ -207,16 +203,16 @@ Partial Public Class AdvBOMToolsForSW
                 Try
                     Err = "插入图片"
                     If g_BOM_Col_Preview > 0 Then
-                        BomCol(0) = Line_row : BomCol(1) = Line_col_Preview
+                        PicCell(0) = Line_row : PicCell(1) = Line_col_Preview
                         ' The picture is sized to the width of the target cell and the height of
                         ' its row.
-                        PicSize(0) = xlSheet.Cells(BomCol(0), BomCol(1)).Width
-                        PicSize(1) = xlSheet.Rows(BomCol(0)).RowHeight
+                        PicSize(0) = xlSheet.Cells(PicCell(0), PicCell(1)).Width
+                        PicSize(1) = xlSheet.Rows(PicCell(0)).RowHeight
 
                         Err = "1-提取图片-i=" & i & ",path=" & g_BomOut(i, 0)
                         GetPreviewPng(g_BomOut(i, 0), PreviewPng, "")
                         Err = "1-插入图片-i=" & i & ",path=" & g_BomOut(i, 0)
-                        AddPicToExcel(xlApp, xlSheet, PreviewPng, PicSize, BomCol)
+                        AddPicToExcel(xlApp, xlSheet, PreviewPng, PicSize, PicCell)
                     End If
                 Catch ex As Exception
                 End Try
@@ -254,14 +250,14 @@ Partial Public Class AdvBOMToolsForSW
                     Try
                         Err = "插入图片"
                         If g_BOM_Col_Preview > 0 Then
-                            BomCol(0) = Line_row : BomCol(1) = Line_col_Preview
-                            PicSize(0) = xlSheet.Cells(BomCol(0), BomCol(1)).Width
-                            PicSize(1) = xlSheet.Rows(BomCol(0)).RowHeight
+                            PicCell(0) = Line_row : PicCell(1) = Line_col_Preview
+                            PicSize(0) = xlSheet.Cells(PicCell(0), PicCell(1)).Width
+                            PicSize(1) = xlSheet.Rows(PicCell(0)).RowHeight
 
                             Err = "2-提取图片-i=" & i & ",path=" & g_BomOut(i, 0)
                             GetPreviewPng(g_BomOut(i, 0), PreviewPng, "")
                             Err = "2-插入图片-i=" & i & ",path=" & g_BomOut(i, 0)
-                            AddPicToExcel(xlApp, xlSheet, PreviewPng, PicSize, BomCol)
+                            AddPicToExcel(xlApp, xlSheet, PreviewPng, PicSize, PicCell)
                         End If
                     Catch ex As Exception
                     End Try
@@ -407,14 +403,14 @@ Partial Public Class AdvBOMToolsForSW
                         Try
                             Err = "插入图片"
                             If g_BOM_Col_Preview > 0 Then
-                                BomCol(0) = Line_row : BomCol(1) = Line_col_Preview
-                                PicSize(0) = xlSheet.Cells(BomCol(0), BomCol(1)).Width
-                                PicSize(1) = xlSheet.Rows(BomCol(0)).RowHeight
+                                PicCell(0) = Line_row : PicCell(1) = Line_col_Preview
+                                PicSize(0) = xlSheet.Cells(PicCell(0), PicCell(1)).Width
+                                PicSize(1) = xlSheet.Rows(PicCell(0)).RowHeight
 
                                 Err = "1-提取图片-i=" & i & ",path=" & g_BomOut(i, 0)
                                 GetPreviewPng(g_BomOut(i, 0), PreviewPng, "")
                                 Err = "1-插入图片-i=" & i & ",path=" & g_BomOut(i, 0)
-                                AddPicToExcel(xlApp, xlSheet, PreviewPng, PicSize, BomCol)
+                                AddPicToExcel(xlApp, xlSheet, PreviewPng, PicSize, PicCell)
                             End If
                         Catch ex As Exception
                         End Try
@@ -448,14 +444,14 @@ Partial Public Class AdvBOMToolsForSW
                             Try
                                 Err = "插入图片"
                                 If g_BOM_Col_Preview > 0 Then
-                                    BomCol(0) = Line_row : BomCol(1) = Line_col_Preview
-                                    PicSize(0) = xlSheet.Cells(BomCol(0), BomCol(1)).Width
-                                    PicSize(1) = xlSheet.Rows(BomCol(0)).RowHeight
+                                    PicCell(0) = Line_row : PicCell(1) = Line_col_Preview
+                                    PicSize(0) = xlSheet.Cells(PicCell(0), PicCell(1)).Width
+                                    PicSize(1) = xlSheet.Rows(PicCell(0)).RowHeight
 
                                     Err = "2-提取图片-i=" & i & ",path=" & g_BomOut(i, 0)
                                     GetPreviewPng(g_BomOut(i, 0), PreviewPng, "")
                                     Err = "2-插入图片-i=" & i & ",path=" & g_BomOut(i, 0)
-                                    AddPicToExcel(xlApp, xlSheet, PreviewPng, PicSize, BomCol)
+                                    AddPicToExcel(xlApp, xlSheet, PreviewPng, PicSize, PicCell)
                                 End If
                             Catch ex As Exception
                             End Try
@@ -504,7 +500,6 @@ Partial Public Class AdvBOMToolsForSW
             xlBook.SaveAs(path)
 
             xlSheet = Nothing
-            xlSheetSrc = Nothing
             xlTempSheet = Nothing
 
             xlBook.Close()

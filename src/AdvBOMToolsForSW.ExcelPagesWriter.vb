@@ -33,10 +33,9 @@ Partial Public Class AdvBOMToolsForSW
             ' Err holds the step reached, and the Catch adds it to the message.
             Err = "ExcelApplication"
             Dim xlSheet As Excel.Worksheet = Nothing
-            Dim xlRange As Excel.Worksheet = Nothing
 
-            Dim strBrowse As String = txtBorwse.Text.ToString.Trim
-            Dim strSave As String = txtSave.Text.ToString.Trim
+            Dim strBrowse As String = txtBorwse.Text.Trim
+            Dim strSave As String = txtSave.Text.Trim
             If Dir(strBrowse) = "" Then
                 MsgBox("未发现模板文件，请检查模板路径是否正确。", MsgBoxStyle.OkOnly)
                 Exit Sub
@@ -248,23 +247,23 @@ Partial Public Class AdvBOMToolsForSW
 
 
             Dim PicSize() As Single   '存储单元格的宽、高
-            Dim IntaddrCell() As Integer   '单元格地址行列
+            Dim PicCell() As Integer   '单元格地址行列
             Dim PicPath As String
             Err = "插入图片"
             If g_BOM_Col_Preview > 0 Then
-                ReDim IntaddrCell(1)
+                ReDim PicCell(1)
                 ReDim PicSize(1)
                 ' One temporary PNG beside the output file is overwritten for each item, so each
                 ' picture is inserted before the next one is extracted.
                 PicPath = GetLeftStr2(strSave, "\", True) & "\SKs_PreviewPic.png"
 
-                IntaddrCell(0) = g_BOM_Line_Start
-                IntaddrCell(1) = ColPreview
+                PicCell(0) = g_BOM_Line_Start
+                PicCell(1) = ColPreview
 
                 ' These are the preview cell width and the first data row height, passed unchanged
                 ' for every picture.
-                PicSize(0) = xlSheet.Cells(IntaddrCell(0), IntaddrCell(1)).Width
-                PicSize(1) = xlSheet.Rows(IntaddrCell(0)).RowHeight
+                PicSize(0) = xlSheet.Cells(PicCell(0), PicCell(1)).Width
+                PicSize(1) = xlSheet.Rows(PicCell(0)).RowHeight
                 For i = 0 To row_BOM - 1
                     If i > UBound(g_BomOut) Then  '是否完成数据写入
                         Exit For
@@ -273,13 +272,13 @@ Partial Public Class AdvBOMToolsForSW
                     Err = "1-提取图片" & "-i=" & i & ",path=" & g_BomOut(i, 0)
                     GetPreviewPng(g_BomOut(i, 0), PicPath, "")
                     Err = "1-插入图片" & "-i=" & i & ",path=" & g_BomOut(i, 0)
-                    AddPicToExcel(xlApp, xlSheet, PicPath, PicSize, IntaddrCell)
-                    IntaddrCell(0) = IntaddrCell(0) + 1
+                    AddPicToExcel(xlApp, xlSheet, PicPath, PicSize, PicCell)
+                    PicCell(0) = PicCell(0) + 1
                 Next
 
 
                 For p = 1 To PageNUM - 1
-                    IntaddrCell(0) = (p * Page_Rows) + rowsHeader(0) + 1
+                    PicCell(0) = (p * Page_Rows) + rowsHeader(0) + 1
                     i_row_new = (row_BOM + (p - 1) * row_Stop)
                     For i = i_row_new To row_BOM + p * row_Stop - 1
                         If i > uboundRow Then  '是否完成数据写入
@@ -289,8 +288,8 @@ Partial Public Class AdvBOMToolsForSW
                         Err = "2-提取图片" & "-i=" & i & ",path=" & g_BomOut(i, 0)
                         GetPreviewPng(g_BomOut(i, 0), PicPath, "")
                         Err = "2-插入图片" & "-i=" & i & ",path=" & g_BomOut(i, 0)
-                        AddPicToExcel(xlApp, xlSheet, PicPath, PicSize, IntaddrCell)
-                        IntaddrCell(0) = IntaddrCell(0) + 1
+                        AddPicToExcel(xlApp, xlSheet, PicPath, PicSize, PicCell)
+                        PicCell(0) = PicCell(0) + 1
                     Next
                 Next
             End If
@@ -308,7 +307,6 @@ Partial Public Class AdvBOMToolsForSW
 
             xlBook.SaveAs(strSave)
             xlSheet = Nothing
-            xlRange = Nothing
             sht = Nothing
             xlBook.Close()
             xlBook = Nothing

@@ -49,9 +49,9 @@ Partial Public Class AdvBOMToolsForSW
                 Dim xlSheetDefault As Excel.Worksheet = Nothing
                 Dim xlSheetERP2 As Excel.Worksheet = Nothing '第2页面(仅ERP类型输出)
                 Dim xlSheetERP3 As Excel.Worksheet = Nothing '第3页面(仅ERP类型输出)
-                Dim xlfile As String = txtBorwse.Text.ToString.Trim
+                Dim xlfile As String = txtBorwse.Text.Trim
                 Dim savepath2 As String = savepath
-                If savepath2 = "" Then savepath2 = txtSave.Text.ToString.Trim
+                If savepath2 = "" Then savepath2 = txtSave.Text.Trim
                 If Dir(xlfile) = "" Then
                     MsgBox("未发现模板文件，请检查模板路径是否正确。")
                     Exit Sub
@@ -105,7 +105,7 @@ Partial Public Class AdvBOMToolsForSW
                     Next
                 End If
 
-                Dim iRowType As Integer '当前数据列在Excel中的起始列号
+                Dim iExcelCol As Integer '当前数据列在Excel中的起始列号
                 Dim iBOMLevMax As Integer = 0 '所选配置中最大层数。
                 Dim tmp2 As String
                 Dim iLC As Integer
@@ -114,7 +114,7 @@ Partial Public Class AdvBOMToolsForSW
                     ProgressBarTree.Value = ij + 1
                     Err = "写入1：i=" & ij
                     If g_BOM_Col_Level > 0 Then '计算最大层级。
-                        tmp2 = CStr(g_BomOut(ij, g_BOM_SYSCol + g_BOM_Col_Level))
+                        tmp2 = g_BomOut(ij, g_BOM_SYSCol + g_BOM_Col_Level)
                         If tmp2 Is Nothing Or tmp2 = "" Then
                             tmp2 = ""
                         End If
@@ -127,18 +127,18 @@ Partial Public Class AdvBOMToolsForSW
 
                     For ih = 0 To iLastCol '逐列写入列表数据到excel中
                         Err = "写入2：ij=" & ij & "," & ih
-                        iRowType = Val(GetLeftStr(g_BOM_Col_List(1, ih), "-", True))
+                        iExcelCol = Val(GetLeftStr(g_BOM_Col_List(1, ih), "-", True))
                         ' A g_BOM_Col_Stop of 0 writes every column. A positive value skips any
                         ' column whose start column lies beyond it.
                         If g_BOM_Col_Stop > 0 Then
-                            If g_BOM_Col_Stop >= iRowType Then '判断最大截至列
+                            If g_BOM_Col_Stop >= iExcelCol Then '判断最大截至列
                                 ' Data row ij goes to Excel row ij + g_BOM_Line_Start. Data
                                 ' columns in g_BomOut start after g_BOM_SYSCol + 1 system columns.
-                                xlSheetDefault.Cells(ij + g_BOM_Line_Start, iRowType).Value = g_BomOut(ij, ih + g_BOM_SYSCol + 1) '逐行写入1列数据
+                                xlSheetDefault.Cells(ij + g_BOM_Line_Start, iExcelCol).Value = g_BomOut(ij, ih + g_BOM_SYSCol + 1) '逐行写入1列数据
                                 If InStr(g_BOM_Col_List(1, ih), "-") Then '合并单元格
-                                    xlSheetDefault.Range(xlSheetDefault.Cells(ij + g_BOM_Line_Start, iRowType), xlSheetDefault.Cells(ij + g_BOM_Line_Start, Val(GetRightStr(g_BOM_Col_List(1, ih), "-", True)))).Merge()
+                                    xlSheetDefault.Range(xlSheetDefault.Cells(ij + g_BOM_Line_Start, iExcelCol), xlSheetDefault.Cells(ij + g_BOM_Line_Start, Val(GetRightStr(g_BOM_Col_List(1, ih), "-", True)))).Merge()
                                 End If
-                                If (iRowType = iPMinCol) And (iPMaxCol > -1) And (iPMinCol > -1) Then '将最大、最小合并
+                                If (iExcelCol = iPMinCol) And (iPMaxCol > -1) And (iPMinCol > -1) Then '将最大、最小合并
                                     ' The comparison runs when the MIN column is written. The MAX
                                     ' cell must already hold its value by then, and the two cells
                                     ' merge only when they are equal.
@@ -148,11 +148,11 @@ Partial Public Class AdvBOMToolsForSW
                                 End If
                             End If
                         Else
-                            xlSheetDefault.Cells(ij + g_BOM_Line_Start, iRowType).Value = g_BomOut(ij, ih + g_BOM_SYSCol + 1) '逐行写入1列数据
+                            xlSheetDefault.Cells(ij + g_BOM_Line_Start, iExcelCol).Value = g_BomOut(ij, ih + g_BOM_SYSCol + 1) '逐行写入1列数据
                             If InStr(g_BOM_Col_List(1, ih), "-") Then '合并单元格
-                                xlSheetDefault.Range(xlSheetDefault.Cells(ij + g_BOM_Line_Start, iRowType), xlSheetDefault.Cells(ij + g_BOM_Line_Start, Val(GetRightStr(g_BOM_Col_List(1, ih), "-", True)))).Merge()
+                                xlSheetDefault.Range(xlSheetDefault.Cells(ij + g_BOM_Line_Start, iExcelCol), xlSheetDefault.Cells(ij + g_BOM_Line_Start, Val(GetRightStr(g_BOM_Col_List(1, ih), "-", True)))).Merge()
                             End If
-                            If (iRowType = iPMinCol) And (iPMaxCol > -1) And (iPMinCol > -1) Then '将最大、最小合并
+                            If (iExcelCol = iPMinCol) And (iPMaxCol > -1) And (iPMinCol > -1) Then '将最大、最小合并
                                 If xlSheetDefault.Cells(ij + g_BOM_Line_Start, iPMaxCol).Value = xlSheetDefault.Cells(ij + g_BOM_Line_Start, iPMinCol).Value Then
                                     xlSheetDefault.Range(xlSheetDefault.Cells(ij + g_BOM_Line_Start, iPMaxCol), xlSheetDefault.Cells(ij + g_BOM_Line_Start, iPMinCol)).Merge()
                                 End If

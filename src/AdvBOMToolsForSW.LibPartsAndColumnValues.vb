@@ -124,8 +124,8 @@ Partial Public Class AdvBOMToolsForSW
 
             ' Sorts on the full path, then column 0. GetParentCode looks only at earlier rows, and
             ' item numbers follow this order.
-            Dim m_ColText() As Integer = {ColPath, 0}
-            g_BOM_Tree = Sort2DAdv(g_BOM_Tree, m_ColText, True, False)
+            Dim sortCols() As Integer = {ColPath, 0}
+            g_BOM_Tree = Sort2DAdv(g_BOM_Tree, sortCols, True, False)
 
             g_BOM_OK = True
         Catch ex As Exception
@@ -303,7 +303,7 @@ Partial Public Class AdvBOMToolsForSW
             ' Row 0 holds the bracketed name as written, row 1 the index of the matching column.
             Dim QuoteAddress(,) As String = New String(1, 0) {}
             Dim j As Integer = 0 '对引用[XX]计数
-            Dim i_Complete As Boolean, j_q As Integer  '跳出While循环标志符
+            Dim i_Continue As Boolean, j_q As Integer  '跳出While循环标志符
 
             While InStr(strParameter, "[") > 0
                 QuoteAddress(0, UBound(QuoteAddress, 2)) = GetStrIn2Sign(strParameter, "[", "]")
@@ -328,19 +328,19 @@ Partial Public Class AdvBOMToolsForSW
             ReDim Preserve QuoteAddress(1, UBound(QuoteAddress, 2) - 1)
 
             strParameter = t_BOM_Col_List(2, jValue)
-            i_Complete = True
+            i_Continue = True
             For i = 0 To UBound(inBOM)
                 ' The value lands at SYSCol + jValue + 1 + ColAlter, and referenced columns use
                 ' the same +1 + ColAlter offset.
                 inBOM(i, SYSCol + jValue + 1 + ColAlter) = strParameter
                 j = 0
-                i_Complete = True
+                i_Continue = True
                 ' Repeats because a substituted value can itself hold references, and stops after
                 ' about 21 passes.
-                While i_Complete And InStr(inBOM(i, SYSCol + jValue + 1 + ColAlter), "[") > 0
+                While i_Continue And InStr(inBOM(i, SYSCol + jValue + 1 + ColAlter), "[") > 0
                     If j > 20 Then
                         If InStr(inBOM(i, SYSCol + jValue + 1 + ColAlter), "[") = 0 Then MsgBox("处理[引用]选项时，发现有超出预期的[]符号，请检查模板设置及模型属性。" & vbCrLf & "file=" & inBOM(i, 1) & vbCrLf & "属性=" & inBOM(i, SYSCol + jValue + 1 + ColAlter))
-                        i_Complete = False
+                        i_Continue = False
                     End If
                     For k = 0 To UBound(QuoteAddress, 2)
                         If sign = False Then
@@ -355,13 +355,13 @@ Partial Public Class AdvBOMToolsForSW
                 End While
 
                 j = 0
-                i_Complete = True
+                i_Continue = True
                 ' A single pass replaces every wrapper, so this loop normally ends after one
                 ' round.
-                While i_Complete And InStr(inBOM(i, SYSCol + jValue + 1 + ColAlter), "《") > 0
+                While i_Continue And InStr(inBOM(i, SYSCol + jValue + 1 + ColAlter), "《") > 0
                     If j > 20 Then
                         If InStr(inBOM(i, SYSCol + jValue + 1 + ColAlter), "[") = 0 Then MsgBox("处理[引用]选项时，发现有超出预期的[]符号，请检查模板设置及模型属性。" & vbCrLf & "file=" & inBOM(i, 1) & vbCrLf & "属性=" & inBOM(i, SYSCol + jValue + 1 + ColAlter))
-                        i_Complete = False
+                        i_Continue = False
                     End If
                     inBOM(i, SYSCol + jValue + 1 + ColAlter) = Replace(inBOM(i, SYSCol + jValue + 1 + ColAlter), "《", "[")
                     inBOM(i, SYSCol + jValue + 1 + ColAlter) = Replace(inBOM(i, SYSCol + jValue + 1 + ColAlter), "》", "]")
@@ -420,27 +420,27 @@ Partial Public Class AdvBOMToolsForSW
                 End While
 
                 j = 0
-                Dim SigleValue(1) As String
-                Dim SigleMath(0) As String
-                Dim SigleStr As String
+                Dim SingleValue(1) As String
+                Dim SingleMath(0) As String
+                Dim SingleStr As String
                 While InStr(inBOM(i, SYSCol + jValue + 1), "《") > 0
                     If j > 100 Then
                         MsgBox("发现无限循环！可能您的模板设置有误，请检查规则。")
                         Exit For
                     End If
-                    SigleStr = inBOM(i, SYSCol + jValue + 1)
-                    SigleValue(0) = GetStrIn2Sign(SigleStr, "《", "》")
-                    SigleStr = Replace(SigleStr, "《" & SigleValue(0) & "》", "")
-                    'SigleStr=0.5<>100mg
-                    SigleMath(0) = GetStrIn2Sign(SigleStr, "<", ">")
-                    SigleValue(1) = GetStrIn2Sign(SigleStr, "《", "》")
+                    SingleStr = inBOM(i, SYSCol + jValue + 1)
+                    SingleValue(0) = GetStrIn2Sign(SingleStr, "《", "》")
+                    SingleStr = Replace(SingleStr, "《" & SingleValue(0) & "》", "")
+                    'SingleStr=0.5<>100mg
+                    SingleMath(0) = GetStrIn2Sign(SingleStr, "<", ">")
+                    SingleValue(1) = GetStrIn2Sign(SingleStr, "《", "》")
 
                     ' Only multiplication is evaluated: operands 0.5 and 100mg give Val("0.5") *
                     ' Val("100mg") = 0.5 * 100 = 50, since Val reads the leading number. Anything
                     ' else leaves the cell as it is.
-                    Select Case SigleMath(0)
+                    Select Case SingleMath(0)
                         Case "*"
-                            inBOM(i, SYSCol + jValue + 1) = Val(SigleValue(0)) * Val(SigleValue(1))
+                            inBOM(i, SYSCol + jValue + 1) = Val(SingleValue(0)) * Val(SingleValue(1))
                         Case Else
                             Exit While
                     End Select
