@@ -450,9 +450,9 @@ Partial Public Class AdvBOMToolsForSW
         ' serverType 1 reads the first set of fields, trimmed. Any other value reads the second
         ' set as typed.
         If serverType = 1 Then
-            Server = txtServer.Text.ToString.Trim
-            User = txtUser.Text.ToString.Trim
-            PWD = txtPassword.Text.ToString.Trim
+            Server = txtServer.Text.Trim
+            User = txtUser.Text.Trim
+            PWD = txtPassword.Text.Trim
             If Database = "" Then Database = txtDatabase.Text
         Else
             Server = txtServer2.Text
@@ -468,7 +468,7 @@ Partial Public Class AdvBOMToolsForSW
         Else
             Try
                 strPara = "server=" & Server & ";uid=" & User & ";pwd=" & PWD & ";database=" & Database
-                sqlConn = New SqlClient.SqlConnection(If(strPara, ""))
+                sqlConn = New SqlClient.SqlConnection(strPara)
                 sqlConn.Open()
                 TestSQLDB = True
                 sqlConn.Close()

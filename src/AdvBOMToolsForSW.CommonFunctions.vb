@@ -9,7 +9,6 @@ Partial Public Class AdvBOMToolsForSW
     Private Function BrowseFile(filetype As String) As String
         BrowseFile = ""
         Dim myOpenDialog As New OpenFileDialog
-        Dim myFileName As String = ""
         Dim myFileinput As String = ""
         '选择文件
         If filetype = "xlsx" Then
@@ -50,7 +49,7 @@ Partial Public Class AdvBOMToolsForSW
         End If
 
         If myOpenDialog.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-            myFileinput = Replace(myOpenDialog.FileName.ToString, "/", "\")
+            myFileinput = Replace(myOpenDialog.FileName, "/", "\")
         End If
         myOpenDialog.Dispose()
         myOpenDialog = Nothing
@@ -317,21 +316,21 @@ footer:
         ' PosArr holds the original row numbers. Only these are reordered, and ArrIn stays
         ' unchanged until the rows are copied out at the end.
         Dim PosArr() As Integer = (New Integer(EndRow) {})
-        Dim GaryFlag() As Integer
+        Dim GroupFlag() As Integer
 
-        ReDim GaryFlag(EndRow)
+        ReDim GroupFlag(EndRow)
 
-        Dim bIsSame As Boolean
+        Dim Ascending As Boolean
 
         For i = StartRow To EndRow'将数组的序号复制给PosArr，用于对数组的引用
             PosArr(i) = i
-            GaryFlag(i) = 0
+            GroupFlag(i) = 0
         Next
 
-        bIsSame = True
-        If Col_Order(1) <> 0 Then bIsSame = False
+        Ascending = True
+        If Col_Order(1) <> 0 Then Ascending = False
 
-        QSort(ArrIn, PosArr, Col_Order(0), StartRow, EndRow, bIsSame) '基于第一优先关键字进行快速排序
+        QSort(ArrIn, PosArr, Col_Order(0), StartRow, EndRow, Ascending) '基于第一优先关键字进行快速排序
 
         Dim LowP As Integer'用于定义分组的下限
         Dim HighP As Integer'用于定义分组的上限
@@ -341,8 +340,8 @@ footer:
             LowP = StartRow'上限等于下限
             HighP = StartRow'上限等于下限
 
-            bIsSame = True
-            If Col_Order(r + 1) <> 0 Then bIsSame = False
+            Ascending = True
+            If Col_Order(r + 1) <> 0 Then Ascending = False
 
             ' A group ends where column r-2 changes or where an earlier pass left a -1 flag. The
             ' flags build up across passes, so deeper keys never move rows across an earlier
@@ -354,14 +353,14 @@ footer:
                 ElseIf Comparer.Default.Compare(ArrIn(PosArr(HighP), Col_Order(r - 2)), ArrIn(PosArr(HighP - 1), Col_Order(r - 2))) <> 0 Then
 
                 Else
-                    If GaryFlag(HighP) <> -1 Then Continue Do
+                    If GroupFlag(HighP) <> -1 Then Continue Do
                 End If
 
                 ' A group runs from LowP to HighP-1, so only groups of two or more rows are
                 ' sorted.
-                If HighP - LowP > 1 Then QSort(ArrIn, PosArr, Col_Order(r), LowP, HighP - 1, bIsSame)
+                If HighP - LowP > 1 Then QSort(ArrIn, PosArr, Col_Order(r), LowP, HighP - 1, Ascending)
 
-                If HighP <= EndRow Then GaryFlag(HighP) = -1
+                If HighP <= EndRow Then GroupFlag(HighP) = -1
                 LowP = HighP
             Loop
         Next
@@ -396,7 +395,7 @@ footer:
         Dim i As Integer
         Dim j As Integer
         Dim tmp As Integer
-        Dim MidPos As String
+        Dim Pivot As String
         Dim CF As Integer
         Dim CE As Integer
         ' The seed comes from a new Guid because a default-seeded Random created in quick
@@ -405,17 +404,17 @@ footer:
         Dim ra As Random = New Random(Guid.NewGuid().GetHashCode())
         i = Low
         j = High
-        MidPos = ArrIn(Positions(ra.Next(Low, High + 1)), Key)
+        Pivot = ArrIn(Positions(ra.Next(Low, High + 1)), Key)
         CF = -1
         CE = 1
         If Order = False Then CF = 1 : CE = -1
         Do While i <= j
             ' Comparer.Default compares the cell text as strings, not numbers. For example, "10"
             ' sorts before "9". The i < High and j > Low checks stop the scans at the range ends.
-            Do While Comparer.Default.Compare(ArrIn(Positions(i), Key), MidPos) = CF AndAlso i < High
+            Do While Comparer.Default.Compare(ArrIn(Positions(i), Key), Pivot) = CF AndAlso i < High
                 i = i + 1
             Loop
-            Do While Comparer.Default.Compare(ArrIn(Positions(j), Key), MidPos) = CE AndAlso j > Low
+            Do While Comparer.Default.Compare(ArrIn(Positions(j), Key), Pivot) = CE AndAlso j > Low
                 j = j - 1
             Loop
             If (i <= j) Then
@@ -575,15 +574,11 @@ footer:
     End Sub
 
     Private Function GetTextList(str As String) As String()
-        Dim list() As String
         GetTextList = Nothing
         Try
             If str = "" Then Exit Function
-            Dim a() As String = Split(str, g_sign_str)
-            list = a
-            Return list
+            Return Split(str, g_sign_str)
         Catch ex As Exception
-            list = Nothing
             MsgBox(ex.Message & vbNewLine & "Err: GetTextList")
         End Try
     End Function

@@ -60,7 +60,7 @@ Partial Public Class AdvBOMToolsForSW
 
 
             '-----------------------------获取ERP_Table中ExportDB_Index索引的记录-----------------------------
-            Dim G_ExternalDB_ERP = "Persist Security Info=False;" & "Data Source=" & txtServer2.Text & ";Initial Catalog=" & txtDatabase2.Text & ";User ID=" & txtUser2.Text & ";Password=" & txtPassword2.Text
+            Dim ErpConnStr = "Persist Security Info=False;" & "Data Source=" & txtServer2.Text & ";Initial Catalog=" & txtDatabase2.Text & ";User ID=" & txtUser2.Text & ";Password=" & txtPassword2.Text
             ' Takes the table name after the "-" label prefix set in GetERPTableList. An empty
             ' result stops the method before any query.
             Dim TableName As String = GetRightStr(ERPITEM.Text, "-", False)
@@ -78,7 +78,7 @@ Partial Public Class AdvBOMToolsForSW
 
             '填写DataGridViewERPITEM
             Sqlstr = "SELECT " & Col1 & " FROM " & QuoteSqlTableName(TableName) & StrWhere
-            SqlTable = G_ExecuteSQL(G_ExternalDB_ERP, Sqlstr, "GetRecordListIndex-1", 1)
+            SqlTable = G_ExecuteSQL(ErpConnStr, Sqlstr, "GetRecordListIndex-1", 1)
 
             ' Rows are cleared only when the query returns data. On an empty result the grid keeps
             ' whatever it held, which is why callers clear all three grids first.
@@ -106,7 +106,7 @@ Partial Public Class AdvBOMToolsForSW
                 End If
 
                 Sqlstr = "SELECT " & Col2 & " FROM " & QuoteSqlTableName(TableName) & StrWhere
-                SqlTable = G_ExecuteSQL(G_ExternalDB_ERP, Sqlstr, "GetRecordListIndex-2", 1)
+                SqlTable = G_ExecuteSQL(ErpConnStr, Sqlstr, "GetRecordListIndex-2", 1)
 
                 If SqlTable.Rows.Count <> 0 Then
                     DataGridViewERPBOM.Rows.Clear()
@@ -129,7 +129,7 @@ Partial Public Class AdvBOMToolsForSW
                 End If
 
                 Sqlstr = "SELECT " & Col3 & "  FROM " & QuoteSqlTableName(TableName) & StrWhere
-                SqlTable = G_ExecuteSQL(G_ExternalDB_ERP, Sqlstr, "GetRecordListIndex-3", 1)
+                SqlTable = G_ExecuteSQL(ErpConnStr, Sqlstr, "GetRecordListIndex-3", 1)
 
                 If SqlTable.Rows.Count <> 0 Then
                     DataGridViewERPBOM2.Rows.Clear()
@@ -156,7 +156,6 @@ Partial Public Class AdvBOMToolsForSW
         Dim Col_IndexBOM1 As Integer = 0 'DataGridViewERPBOM列序号
         Dim Col_IndexBOM2 As Integer = 0 'DataGridViewERPBOM2列序号
         Dim tmpERPITEM As String()
-        Dim SqlServer = txtDatabase2.Text 'txtDatabase2保存的是ERP数据库名称
 
         Try
             If (G_RegEdition(3) = False) Or ((G_RegCode(0, 0) = "B") Or (G_RegCode(0, 0) = "C")) And (G_RegCode(5, 0) = "0") Then Exit Sub
@@ -267,9 +266,8 @@ Partial Public Class AdvBOMToolsForSW
 
     Private Sub GetRecordIndex()
         Dim Sqlstr As String, SqlTable As DataTable
-        Dim G_ExternalDB_ERP As String
+        Dim ErpConnStr As String
         Dim Filter As String = ""
-        Dim Additional As String = ""
         Try
             If g_RecordIndexOK = False Then Exit Sub
 
@@ -293,15 +291,13 @@ Partial Public Class AdvBOMToolsForSW
             Sqlstr = Sqlstr & " FROM ERP_Index "
             ' With no item table loaded, the list is left holding only the all-records entry.
             If ERPITEM.Text = "" Then Exit Sub
-            G_ExternalDB_ERP = "Persist Security Info=False;" & "Data Source=" & txtServer2.Text & ";Initial Catalog=" & txtDatabase2.Text & ";User ID=" & txtUser2.Text & ";Password=" & txtPassword2.Text
+            ErpConnStr = "Persist Security Info=False;" & "Data Source=" & txtServer2.Text & ";Initial Catalog=" & txtDatabase2.Text & ";User ID=" & txtUser2.Text & ";Password=" & txtPassword2.Text
             '增加筛选
-            Filter = " WHERE ((""TMName"" = N'" & Replace(ComBoxTableName.Text, "'", "''") & "') OR (""TMName"" = N'" & Replace(ComBoxTableName.Text, "'", "''") & "{B#E}')) " & Additional
+            Filter = " WHERE ((""TMName"" = N'" & Replace(ComBoxTableName.Text, "'", "''") & "') OR (""TMName"" = N'" & Replace(ComBoxTableName.Text, "'", "''") & "{B#E}')) "
             Dim FlagTitle As String = GetLeftStr(ComboBoxFlag.Text, "-", True)
-            Dim AddFilter As String = ""
             ' A status prefix of "*" means no status filter.
             If FlagTitle <> "*" Then
-                AddFilter = " AND (""Status"" = N'" & Replace(FlagTitle, "'", "''") & "') "
-                Filter = Filter & AddFilter
+                Filter = Filter & " AND (""Status"" = N'" & Replace(FlagTitle, "'", "''") & "') "
             End If
             If ERP_Record.Text <> "" Then
                 Filter = Filter & " AND (""Description"" LIKE N'%" & Replace(ERP_Record.Text, "'", "''") & "%') "
@@ -310,7 +306,7 @@ Partial Public Class AdvBOMToolsForSW
             Filter = Filter & " ORDER BY ""ID"" DESC "
             Sqlstr = Sqlstr & Filter
 
-            SqlTable = G_ExecuteSQL(G_ExternalDB_ERP, Sqlstr, "GetRecordIndex", 1)
+            SqlTable = G_ExecuteSQL(ErpConnStr, Sqlstr, "GetRecordIndex", 1)
 
             If SqlTable.Rows.Count <> 0 Then
                 For i = 0 To SqlTable.Rows.Count - 1
@@ -356,7 +352,7 @@ Partial Public Class AdvBOMToolsForSW
         GetRecordIndex()
     End Sub
     Private Sub CancelRecord_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelRecord.Click
-        Dim G_ExternalDB_ERP As String, Sqlstr As String
+        Dim ErpConnStr As String, Sqlstr As String
         Try
             ' Requires at least the item and level-BOM table names to be loaded.
             If txtDatabase2.Text = "" Or ERPITEM.Text = "" Or ERPBOM.Text = "" Then Exit Sub
@@ -391,11 +387,11 @@ Partial Public Class AdvBOMToolsForSW
             ''''''''''''''''''''''''''''''''''''''''''''''''''''''
             '----------------1、修改ERP_Index中的记录状态
             Dim recordcount = 0
-            G_ExternalDB_ERP = "Persist Security Info=False;" & "Data Source=" & txtServer2.Text & ";Initial Catalog=" & txtDatabase2.Text & ";User ID=" & txtUser2.Text & ";Password=" & txtPassword2.Text
+            ErpConnStr = "Persist Security Info=False;" & "Data Source=" & txtServer2.Text & ";Initial Catalog=" & txtDatabase2.Text & ";User ID=" & txtUser2.Text & ";Password=" & txtPassword2.Text
             ' Only ERP_Index's Status changes; the exchange table rows are untouched.
             Sqlstr = "Update ERP_Index  SET ""Status"" = N'" & Replace(ComboBoxFlag2.Text, "'", "''") & "' " 'status 状态更新
             Sqlstr = Sqlstr & " WHERE (""ID"" = N'" & Replace(GetLeftStr(ComboBoxRecord.Text, "-", True), "'", "''") & "') "
-            G_ExecuteSQL(G_ExternalDB_ERP, Sqlstr, "CancelRecord-1", 1)
+            G_ExecuteSQL(ErpConnStr, Sqlstr, "CancelRecord-1", 1)
 
             ''清空内容
             DataGridViewERPITEM.Rows.Clear()
@@ -409,7 +405,7 @@ Partial Public Class AdvBOMToolsForSW
         End Try
     End Sub
     Private Sub DelRecord_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DelRecord.Click
-        Dim G_ExternalDB_ERP As String, Sqlstr As String
+        Dim ErpConnStr As String, Sqlstr As String
         Try
             If txtDatabase2.Text = "" Or ERPITEM.Text = "" Or ERPBOM.Text = "" Then Exit Sub
 
@@ -446,7 +442,7 @@ Partial Public Class AdvBOMToolsForSW
             ''''''''''''''''''''''''''''''''''''''''''''''''''''''
             '----------------1、删除ERP_Index记录
             Dim TableIndex As String = ComboBoxRecord.Text '记录表名
-            G_ExternalDB_ERP = "Persist Security Info=False;" & "Data Source=" & txtServer2.Text & ";Initial Catalog=" & txtDatabase2.Text & ";User ID=" & txtUser2.Text & ";Password=" & txtPassword2.Text
+            ErpConnStr = "Persist Security Info=False;" & "Data Source=" & txtServer2.Text & ";Initial Catalog=" & txtDatabase2.Text & ";User ID=" & txtUser2.Text & ";Password=" & txtPassword2.Text
 
             TableIndex = GetLeftStr(ComboBoxRecord.Text, "-", True) '记录表名
             ' Refuses "***" because the DELETEs below would otherwise target the ID "***" rather
@@ -461,22 +457,22 @@ Partial Public Class AdvBOMToolsForSW
                 ' row. If a detail delete throws, the index entry remains and the record can still
                 ' be selected.
                 Sqlstr = "DELETE FROM " & QuoteSqlTableName(TableName) & " WHERE (""ID_Index"" = N'" & Replace(TableIndex, "'", "''") & "') "
-                G_ExecuteSQL(G_ExternalDB_ERP, Sqlstr, "DelRecord-2", 1)
+                G_ExecuteSQL(ErpConnStr, Sqlstr, "DelRecord-2", 1)
             End If
             TableName = GetRightStr(ERPBOM.Text, "-", False)
             If TableName <> "" Then
                 Sqlstr = "DELETE FROM " & QuoteSqlTableName(TableName) & " WHERE (""ID_Index"" = N'" & Replace(TableIndex, "'", "''") & "') "
-                G_ExecuteSQL(G_ExternalDB_ERP, Sqlstr, "DelRecord-3", 1)
+                G_ExecuteSQL(ErpConnStr, Sqlstr, "DelRecord-3", 1)
             End If
             TableName = GetRightStr(ERPBOM2.Text, "-", False)
             If TableName <> "" Then
                 Sqlstr = "DELETE FROM " & QuoteSqlTableName(TableName) & " WHERE (""ID_Index"" = N'" & Replace(TableIndex, "'", "''") & "') "
-                G_ExecuteSQL(G_ExternalDB_ERP, Sqlstr, "DelRecord-4", 1)
+                G_ExecuteSQL(ErpConnStr, Sqlstr, "DelRecord-4", 1)
             End If
 
             Sqlstr = "DELETE FROM ERP_Index "
             Sqlstr = Sqlstr & " WHERE (""ID"" = N'" & Replace(TableIndex, "'", "''") & "') "
-            G_ExecuteSQL(G_ExternalDB_ERP, Sqlstr, "DelRecord-1", 1)
+            G_ExecuteSQL(ErpConnStr, Sqlstr, "DelRecord-1", 1)
 
             ''清空内容
             DataGridViewERPITEM.Rows.Clear()

@@ -158,7 +158,7 @@ Partial Public Class AdvBOMToolsForSW
             If t_DataGridView.Columns.Count <= 0 Then
                 Exit Sub
             End If
-            Dim rcount As Integer = t_DataGridView.CurrentRow.Index
+            Dim curRow As Integer = t_DataGridView.CurrentRow.Index
             Dim rowmax As Integer = t_DataGridView.Rows.Count - 1
             Dim columnmax As Integer = t_DataGridView.Columns.Count - 1
 
@@ -181,7 +181,7 @@ Partial Public Class AdvBOMToolsForSW
                 ' 3, and the original, now at 4, is deleted.
                 t_DataGridView.Columns.RemoveAt(colIndex + 1)
                 t_DataGridView.ClearSelection()
-                t_DataGridView.Rows.Item(rcount).Cells(colIndex - 1).Selected = True
+                t_DataGridView.Rows.Item(curRow).Cells(colIndex - 1).Selected = True
                 g_ColIndex1 = colIndex
                 g_ColIndex2 = colIndex - 1
             Else
@@ -201,7 +201,7 @@ Partial Public Class AdvBOMToolsForSW
                 Next
                 t_DataGridView.Columns.RemoveAt(colIndex)
                 t_DataGridView.ClearSelection()
-                t_DataGridView.Rows.Item(rcount).Cells(colIndex + 1).Selected = True
+                t_DataGridView.Rows.Item(curRow).Cells(colIndex + 1).Selected = True
                 g_ColIndex1 = colIndex
                 g_ColIndex2 = colIndex + 1
             End If
@@ -216,9 +216,9 @@ Partial Public Class AdvBOMToolsForSW
                 Exit Sub
             End If
 
-            Dim rowIindex As Integer = DataGridViewBOMList.CurrentCell.RowIndex
-            Dim colIIndex As Integer = DataGridViewBOMList.CurrentCell.ColumnIndex
-            If rowIindex >= 0 And colIIndex >= 0 Then
+            Dim rowIndex As Integer = DataGridViewBOMList.CurrentCell.RowIndex
+            Dim colIndex As Integer = DataGridViewBOMList.CurrentCell.ColumnIndex
+            If rowIndex >= 0 And colIndex >= 0 Then
                 g_ColIndex2 = -1
             End If
         Catch ex As Exception
@@ -232,22 +232,22 @@ Partial Public Class AdvBOMToolsForSW
                 If DataGridViewBOMList.Columns.Count <= 0 Then
                     Exit Sub
                 End If
-                Dim colIIndex As Integer = DataGridViewBOMList.CurrentCell.ColumnIndex
+                Dim colIndex As Integer = DataGridViewBOMList.CurrentCell.ColumnIndex
                 ' Column 0 stays fixed, so column 1 cannot move left of it.
-                If colIIndex <= 1 Then
+                If colIndex <= 1 Then
                     Exit Sub
                 End If
                 ' After a move the new cell is marked with Selected, which does not change
                 ' CurrentCell. The tracked index is used so repeated clicks keep moving the same
                 ' column.
                 If g_ColIndex2 <> -1 And g_ColIndex2 <> g_ColIndex1 Then
-                    colIIndex = g_ColIndex2
+                    colIndex = g_ColIndex2
                 End If
 
                 ' ColLeftRight replaces this with the new index when the move goes ahead.
-                g_ColIndex2 = colIIndex
-                If colIIndex > 1 Then
-                    Call ColLeftRight(DataGridViewBOMList, colIIndex, "L")
+                g_ColIndex2 = colIndex
+                If colIndex > 1 Then
+                    Call ColLeftRight(DataGridViewBOMList, colIndex, "L")
                 End If
             End If
         Catch ex As Exception
@@ -261,17 +261,17 @@ Partial Public Class AdvBOMToolsForSW
                 If DataGridViewBOMList.Columns.Count <= 0 Then
                     Exit Sub
                 End If
-                Dim colIIndex As Integer = DataGridViewBOMList.CurrentCell.ColumnIndex
+                Dim colIndex As Integer = DataGridViewBOMList.CurrentCell.ColumnIndex
                 ' Column 0 never moves right either. The last column is rejected inside
                 ' ColLeftRight.
-                If colIIndex = 0 Then
+                If colIndex = 0 Then
                     Exit Sub
                 End If
                 If g_ColIndex2 <> -1 And g_ColIndex2 <> g_ColIndex1 Then
-                    colIIndex = g_ColIndex2
+                    colIndex = g_ColIndex2
                 End If
-                g_ColIndex2 = colIIndex
-                Call ColLeftRight(DataGridViewBOMList, colIIndex, "R")
+                g_ColIndex2 = colIndex
+                Call ColLeftRight(DataGridViewBOMList, colIndex, "R")
             End If
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -325,7 +325,7 @@ Partial Public Class AdvBOMToolsForSW
             End If
             ' Suppresses Excel prompts so that Open does not wait on a dialog.
             xlApp.DisplayAlerts = False
-            xlBook = xlApp.Workbooks.Open(TextCheckList.Text.ToString.Trim)
+            xlBook = xlApp.Workbooks.Open(TextCheckList.Text.Trim)
 
             xlSheet = xlBook.Worksheets(1)
             ' With no data in A2 the function returns False without loading anything.
@@ -359,9 +359,7 @@ Partial Public Class AdvBOMToolsForSW
         EP_ReadCheckList = False
         Dim ExcelPack As OfficeOpenXml.ExcelPackage = Nothing
         Try
-            Dim strPath As String = TextCheckList.Text
-            Dim fi As New IO.FileInfo(strPath)
-            ExcelPack = New OfficeOpenXml.ExcelPackage(fi)
+            ExcelPack = New OfficeOpenXml.ExcelPackage(New IO.FileInfo(TextCheckList.Text))
             Dim xlSheet As OfficeOpenXml.ExcelWorksheet = ExcelPack.Workbook.Worksheets(1)
 
             If ExcelPack Is Nothing Then
@@ -421,9 +419,9 @@ Partial Public Class AdvBOMToolsForSW
             MsgBox("请先指定对照表Excel文件。")
             Exit Sub
         End If
-        Dim ListName As String = GetRightStr2(TextCheckList.Text.ToString, "\", True)
+        Dim ListName As String = GetRightStr2(TextCheckList.Text, "\", True)
 
-        Dim answer As DialogResult = MsgBox("正在进行模板信息导入，如已存在该同名模板，将采取覆盖操作。" + vbCrLf + "您确定要继续导入？", MsgBoxStyle.YesNo)
+        Dim answer As MsgBoxResult = MsgBox("正在进行模板信息导入，如已存在该同名模板，将采取覆盖操作。" + vbCrLf + "您确定要继续导入？", MsgBoxStyle.YesNo)
         If answer <> MsgBoxResult.Yes Then
             Exit Sub
         End If
@@ -450,23 +448,21 @@ Partial Public Class AdvBOMToolsForSW
             Exit Sub
         End Try
         Try
-            Dim SQLCMDxls, SQLcolumn As String
-            SQLcolumn = "SetCheckList"
+            Dim SQLCMDxls, ErrPlace As String
+            ErrPlace = "SetCheckList"
             ' Re-importing under the same name deletes the old rows first. This is the overwrite
             ' the prompt warns about.
             SQLCMDxls = "DELETE From SK_BOM_CheckList " & " WHERE (" & "TBName = '" & SqlText(ListName) & "') "
             ' The delete and the inserts always go through ExecuteSQLite, whatever G_S_SaveSQL is.
-            Call ExecuteSQLite(SQLCMDxls, SQLcolumn, "")
+            Call ExecuteSQLite(SQLCMDxls, ErrPlace, "")
 
-            Dim i As Integer
             ' UBound of dimension 2 is the last row index, so a one-row table gives 0 and one
             ' insert.
-            i = UBound(g_CheckList, 2)
-            For cnt As Integer = 0 To i
+            For cnt As Integer = 0 To UBound(g_CheckList, 2)
                 SQLCMDxls = ("INSERT INTO " & "SK_BOM_CheckList " & " (MatchedValue, CorrespondingValue, TBName, DBName) " _
                   & " VALUES " & "('" & SqlText(g_CheckList(0, cnt)) & "', '" & SqlText(g_CheckList(1, cnt)) & "', '" & SqlText(ListName) & "', '" & SqlText(G_ComName) & "')")
-                SQLcolumn = "Check_List"
-                Call ExecuteSQLite(SQLCMDxls, SQLcolumn, "")
+                ErrPlace = "Check_List"
+                Call ExecuteSQLite(SQLCMDxls, ErrPlace, "")
             Next
             MsgBox("对照表【" & ListName & "】导入成功！")
             Call ShowCheckListName()

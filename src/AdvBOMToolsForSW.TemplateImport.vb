@@ -89,7 +89,7 @@ Partial Public Class AdvBOMToolsForSW
         Dim Col_Des As Integer = -1
         Dim Col_Qty As Integer = -1
         Dim Col_Parent As Integer = -1
-        Dim I, J, K As Integer
+        Dim I, J As Integer
 
         For I = 0 To UBound(g_BOM_Col_List, 2) Step 1
             If InStr(g_BOM_Col_List(3, I), "$代号") <> 0 Then
@@ -232,7 +232,6 @@ Partial Public Class AdvBOMToolsForSW
             Exit Sub
         End Try
         Try
-            Dim iDiffer As Boolean = False
             Dim sFrom As String
             '清除原有选项
             VarSqlDeleteString = "DELETE From SK_BOM_List  WHERE (TMName = '" + QuoteSqlValue(g_BOM_Col_Option(g_ExlOption)) + "') "

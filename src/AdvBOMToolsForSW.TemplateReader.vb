@@ -25,7 +25,7 @@ Partial Public Class AdvBOMToolsForSW
             objExcel.DisplayAlerts = False
             '打开指定EXCEL工作簿
             Dim objWorkBook As Microsoft.Office.Interop.Excel.Workbook
-            objWorkBook = objExcel.Workbooks.Open(TextExcel.Text.ToString.Trim)
+            objWorkBook = objExcel.Workbooks.Open(TextExcel.Text.Trim)
             Dim objSheet As Microsoft.Office.Interop.Excel.Worksheet
             Dim int_cont As Integer '列数
             Dim int_X_R As Integer = 0
@@ -48,7 +48,7 @@ Partial Public Class AdvBOMToolsForSW
             ' dimension of an array.
             ReDim g_BOM_Col_List(3, int_cont) '列数
             ReDim g_BOM_Col_List0(0, int_cont) '列数
-            Dim STRT1 As String = ""
+            Dim ColTitle As String = ""
             ' Headers are read from column D rightwards and stop at the first empty cell, so a gap
             ' ends the column list.
             While objSheet.Cells(int_X_R + 1, 4 + int_cont).Value IsNot Nothing
@@ -60,9 +60,9 @@ Partial Public Class AdvBOMToolsForSW
                 ReDim Preserve g_BOM_Col_List(3, int_cont)
                 ReDim Preserve g_BOM_Col_List0(0, int_cont)
                 If int_X_R > 0 Then
-                    STRT1 = objSheet.Cells(1, 4 + int_cont).Value
-                    If STRT1 IsNot Nothing Then
-                        g_BOM_Col_List0(0, int_cont) = STRT1
+                    ColTitle = objSheet.Cells(1, 4 + int_cont).Value
+                    If ColTitle IsNot Nothing Then
+                        g_BOM_Col_List0(0, int_cont) = ColTitle
                     Else
                         ' A column with no type in row 1 gets NVARCHAR(200).
                         g_BOM_Col_List0(0, int_cont) = "NVARCHAR(200)"
@@ -89,7 +89,7 @@ Partial Public Class AdvBOMToolsForSW
             ' This holds g_ExlOption + 1 entries. The last entry is the text GetRightStr2 takes
             ' from the file path at "\", not a sheet value.
             ReDim g_BOM_Col_Option(g_ExlOption)
-            g_BOM_Col_Option(g_ExlOption) = GetRightStr2(TextExcel.Text.ToString, "\", True)
+            g_BOM_Col_Option(g_ExlOption) = GetRightStr2(TextExcel.Text, "\", True)
             ' Options come from column C, starting on the row after the last attribute row. That
             ' is row 6 when B1 starts with "$0" and row 5 otherwise. With g_ExlOption = 0 no cell
             ' is read.
@@ -118,10 +118,7 @@ mmends:
         EP_ReadExcel = False
 
         Try
-            Dim string_path As String
-            string_path = TextExcel.Text
-            Dim workbook As New System.IO.FileInfo(string_path)
-            Dim excel As New OfficeOpenXml.ExcelPackage(workbook)
+            Dim excel As New OfficeOpenXml.ExcelPackage(New System.IO.FileInfo(TextExcel.Text))
             Dim worksheets As OfficeOpenXml.ExcelWorksheet
             worksheets = excel.Workbook.Worksheets("设置")
             Dim int_X_R As Integer = 0
@@ -139,7 +136,7 @@ mmends:
             Dim int_cont As Integer
             ReDim g_BOM_Col_List(3, int_cont) '列数
             ReDim g_BOM_Col_List0(0, int_cont) '列数
-            Dim STRT1 As String = ""
+            Dim ColTitle As String = ""
             While worksheets.Cells(int_X_R + 1, 4 + int_cont).Value IsNot Nothing
 
                 ' Records the current column index so the error message shows where reading
@@ -149,9 +146,9 @@ mmends:
                 ReDim Preserve g_BOM_Col_List(3, int_cont)
                 ReDim Preserve g_BOM_Col_List0(0, int_cont)
                 If int_X_R > 0 Then
-                    STRT1 = worksheets.Cells(1, 4 + int_cont).Value
-                    If STRT1 IsNot Nothing Then
-                        g_BOM_Col_List0(0, int_cont) = STRT1
+                    ColTitle = worksheets.Cells(1, 4 + int_cont).Value
+                    If ColTitle IsNot Nothing Then
+                        g_BOM_Col_List0(0, int_cont) = ColTitle
                     Else
                         g_BOM_Col_List0(0, int_cont) = "NVARCHAR(200)"
                     End If
@@ -173,7 +170,7 @@ mmends:
             End While
 
             ReDim g_BOM_Col_Option(g_ExlOption)
-            g_BOM_Col_Option(g_ExlOption) = GetRightStr2(TextExcel.Text.ToString, "\", True)
+            g_BOM_Col_Option(g_ExlOption) = GetRightStr2(TextExcel.Text, "\", True)
             For int_cont = 0 To g_ExlOption - 1
                 If worksheets.Cells(int_X_R + int_cont + 5, 3).Value IsNot Nothing Then
                     g_BOM_Col_Option(int_cont) = worksheets.Cells(int_X_R + int_cont + 5, 3).Value.ToString
