@@ -106,7 +106,7 @@ Partial Public Class AdvBOMToolsForSW
     End Sub
 
     '获取基本零件模板
-    Private Sub GetBasicDataTemp(ByVal tempName As String, ByVal comboxName As ComboBox)
+    Private Sub GetBasicDataTemp(ByVal bomType As String, ByVal combo As ComboBox)
         Dim sql As String
         Dim dt As DataTable
         Dim Rowcount As Integer = 0
@@ -114,7 +114,7 @@ Partial Public Class AdvBOMToolsForSW
 
 
             sql = "SELECT TMName  From SK_BOM_Option " & _
-                " WHERE (BOM = '" & Replace(tempName, "'", "''") & "')"
+                " WHERE (BOM = '" & Replace(bomType, "'", "''") & "')"
             dt = Execute_SQL("", sql)
             If dt IsNot Nothing Then
                 Rowcount = dt.Rows.Count
@@ -126,9 +126,9 @@ Partial Public Class AdvBOMToolsForSW
                         ' Names are cut at "." by GetLeftStr2 and appended. The combo box is not
                         ' cleared here, so a second call adds the names again. The first name
                         ' becomes the selection.
-                        comboxName.Items.Add(GetLeftStr2(dt.Rows(i)(0).ToString, ".", True))
+                        combo.Items.Add(GetLeftStr2(dt.Rows(i)(0).ToString, ".", True))
                     Next
-                    comboxName.Text = comboxName.Items(0)
+                    combo.Text = combo.Items(0)
                 End If
             End If
         Catch ex As Exception
@@ -215,9 +215,7 @@ Partial Public Class AdvBOMToolsForSW
                 sql = "ORDER BY rowid Limit 101 "
             End If
 
-            Dim status As String = DataGridViewTitle.Rows(0).Cells(verCol).Value
-
-            If status = "--" Then
+            If CStr(DataGridViewTitle.Rows(0).Cells(verCol).Value) = "--" Then
                 SearchStatus = True
             Else
                 SearchStatus = False
@@ -343,10 +341,9 @@ Partial Public Class AdvBOMToolsForSW
             Dim Rowcount As Integer = Me.DataGridViewTable.Rows.Count - 1
             Dim Colcount As Integer = Me.DataGridViewTable.Columns.Count - 1
             Dim i As Integer
-            Dim k As Integer
-            Dim C11 As String '列名1
-            Dim C12 As String
-            Dim C13 As String '列内容1
+            Dim SetStr As String '列名1
+            Dim ColStr As String
+            Dim ValStr As String '列内容1
             Dim dtNum As Integer = 0
             ' Tag is indexed (column, marked row). ReDim Preserve can grow only the last
             ' dimension, so marked rows go in the second one. Tag(0) is the ID cell, and Tag(k) is
@@ -354,12 +351,8 @@ Partial Public Class AdvBOMToolsForSW
             Dim Tag(Colcount - 1, 0) As String '标记的内容，二维，0=数据，1=行数
             Dim RowTag(0) As Integer '标记的行，一维
             Dim SQLComm As String '执行的sql命令
-            Dim PartCodeOrder As Integer '零件代号所在的栏目
-            Dim PartID As String '零件ID
-            Dim DataType As String '数据类型
-            Dim UpdateDate = True '所要进行的操作
-            Dim DBName As String = "BasicData"
-            Dim CompID As String = "" '公司代码
+            Dim cellValue As String '单元格内容
+            Dim doUpdate = True '所要进行的操作
 
             ' Starting from Nothing lets the check after the loop tell that no row was marked.
             Tag = Nothing
@@ -403,7 +396,7 @@ Partial Public Class AdvBOMToolsForSW
             Next
 
             For i = 0 To UBound(Tag, 2)
-                UpdateDate = True
+                doUpdate = True
                 ' Reset for each marked row.
                 g_UpdateSQL = False
                 '检查所要更新的零件
@@ -412,42 +405,42 @@ Partial Public Class AdvBOMToolsForSW
                     ' rows are still saved.
                     If Tag(CodeOrder, i) = "" Then
                         MsgBox("【" & g_BasicDataTable(0, CodeOrder - 1) & "】为空的条目不进行更新！")
-                        UpdateDate = False
+                        doUpdate = False
                     End If
                 End If
-                If UpdateDate = False Then GoTo NEXTi
+                If doUpdate = False Then GoTo NEXTi
 
                 '调整输入数据
-                PartID = Replace(Tag(1, i), "'", "''")
-                ' C11 builds the SET list for an update, and C12 and C13 the column and value
+                cellValue = Replace(Tag(1, i), "'", "''")
+                ' SetStr builds the SET list for an update, and ColStr and ValStr the column and value
                 ' lists for an insert. All three follow table column order, starting with table
                 ' column 0, held in Tag(1).
-                C11 = g_BasicDataTable(0, 0) & " = '" & PartID & "'" '列名1
-                C12 = g_BasicDataTable(0, 0) '列名2
-                C13 = "'" & PartID & "'" '列内容1
+                SetStr = g_BasicDataTable(0, 0) & " = '" & cellValue & "'" '列名1
+                ColStr = g_BasicDataTable(0, 0) '列名2
+                ValStr = "'" & cellValue & "'" '列内容1
                 For j As Integer = 2 To UBound(Tag, 1)
                     '更新日期都调整一下
                     If InStr(g_BasicDataTable(1, j - 1), "$日期") Then
-                        C11 = C11 & ", " & g_BasicDataTable(0, j - 1) & " = '" & g_NowStr & "'"
-                        C12 = C12 & ", " & g_BasicDataTable(0, j - 1)
-                        C13 = C13 & ", " & "'" & g_NowStr & "'"
+                        SetStr = SetStr & ", " & g_BasicDataTable(0, j - 1) & " = '" & g_NowStr & "'"
+                        ColStr = ColStr & ", " & g_BasicDataTable(0, j - 1)
+                        ValStr = ValStr & ", " & "'" & g_NowStr & "'"
                     Else
-                        PartID = Replace(Tag(j, i), "'", "''")
-                        C11 &= ", " & g_BasicDataTable(0, j - 1) & " = '" & PartID & "'"
-                        C12 &= ", " & g_BasicDataTable(0, j - 1)
-                        C13 &= ", " & "'" & PartID & "'"
+                        cellValue = Replace(Tag(j, i), "'", "''")
+                        SetStr &= ", " & g_BasicDataTable(0, j - 1) & " = '" & cellValue & "'"
+                        ColStr &= ", " & g_BasicDataTable(0, j - 1)
+                        ValStr &= ", " & "'" & cellValue & "'"
                     End If
                 Next
 
                 '选择数据库操作
                 If Tag(0, i) <> "" Then
-                    SQLComm = " Update " & g_BOM_Col_Option_Basic(5) & " SET " & C11 & " WHERE rowid = " & Tag(0, i) & " "
+                    SQLComm = " Update " & g_BOM_Col_Option_Basic(5) & " SET " & SetStr & " WHERE rowid = " & Tag(0, i) & " "
                 Else
-                    SQLComm = "INSERT INTO " & g_BOM_Col_Option_Basic(5) & " (TMName, DBName, " & C12 & ")  " & _
-                                "VALUES ('" & Replace(ComboBoxBasicTempList.Text, "'", "''") & "', '" & Replace(G_ComName, "'", "''") & "', " & C13 & ")"
+                    SQLComm = "INSERT INTO " & g_BOM_Col_Option_Basic(5) & " (TMName, DBName, " & ColStr & ")  " & _
+                                "VALUES ('" & Replace(ComboBoxBasicTempList.Text, "'", "''") & "', '" & Replace(G_ComName, "'", "''") & "', " & ValStr & ")"
                 End If
                 '在物料数据库中操作
-                ExecuteSQLite(SQLComm, DBName, G_MatDb)
+                ExecuteSQLite(SQLComm, "BasicData", G_MatDb)
 NEXTi:
             Next
 
@@ -480,17 +473,17 @@ NEXTi:
 
     Private Sub btnBrowsePath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowsePath.Click '浏览excel对照关系
         Try
-            Dim [Of] As System.Windows.Forms.OpenFileDialog = New System.Windows.Forms.OpenFileDialog
-            With [Of]
+            Dim ofd As System.Windows.Forms.OpenFileDialog = New System.Windows.Forms.OpenFileDialog
+            With ofd
                 .Filter = "Excel File (*.xls;*.xlsx;*.xlsm)|*.xls;*.xlsx;*.xlsm|All files (*.*)|*.*"
                 .FilterIndex = 1
                 .Title = "选择数据文件（Excel格式）"
             End With
-            If [Of].ShowDialog() = Windows.Forms.DialogResult.OK Then
-                Me.InputExcel.Text = [Of].FileName
+            If ofd.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                Me.InputExcel.Text = ofd.FileName
             End If
-            [Of].Dispose()
-            [Of] = Nothing
+            ofd.Dispose()
+            ofd = Nothing
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & "Err: btnBrowsePath")
         End Try
@@ -587,11 +580,9 @@ NEXTi:
 
 
     Private Function BrowseExcelPath(ByVal TextBox_Path As String) As String
-        Dim outPath As String = ""
-        Dim [Of] As OpenFileDialog = New OpenFileDialog
+        Dim ofd As OpenFileDialog = New OpenFileDialog
         Dim defaultpath As String = TextBox_Path
         Dim filepath As String = ""
-        Dim filename As String = ""
         If defaultpath <> "" Then
             ' A last segment containing a dot is taken as a file name, and GetLeftStr2 trims the
             ' path so the dialog opens in a folder.
@@ -599,22 +590,19 @@ NEXTi:
                 defaultpath = GetLeftStr2(defaultpath, "\", True)
             End If
         End If
-        With [Of]
+        With ofd
             .Title = "选择Excel文件"
             .Filter = "Excel File (*.xls;*.xlsx;*.xlsm)|*.xls;*.xlsx;*.xlsm|All files (*.*)|*.*"
             .FilterIndex = 1
             .InitialDirectory = defaultpath
         End With
-        If [Of].ShowDialog() = Windows.Forms.DialogResult.OK Then
-            filepath = Replace([Of].FileName.ToString, "/", "\")
+        If ofd.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            filepath = Replace(ofd.FileName, "/", "\")
         End If
-        [Of].Dispose()
-        [Of] = Nothing
+        ofd.Dispose()
+        ofd = Nothing
         ' Cancel leaves filepath empty, and the function returns "".
-        If filepath <> "" Then
-            outPath = filepath
-        End If
-        BrowseExcelPath = outPath
+        BrowseExcelPath = filepath
     End Function
 
 End Class

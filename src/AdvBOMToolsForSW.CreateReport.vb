@@ -100,7 +100,7 @@ Partial Public Class AdvBOMToolsForSW
                 names &= ", [" & g_BOM_Col_List(0, k) & "]" : pars &= ", @p" & (k + 2)
             Next
             For i As Integer = 0 To UBound(g_BomOut, 1)
-                Dim values As New List(Of Object) From {g_BOM_Col_Option(12), G_ComName}
+                Dim values As New List(Of Object) From {g_BOM_Col_Option(g_ExlOption), G_ComName}
                 For k As Integer = 0 To UBound(g_BOM_Col_List, 2)
                     values.Add(If(g_BomOut(i, g_BOM_SYSCol + k + 1), ""))
                 Next

@@ -15,8 +15,8 @@ Partial Public Class AdvBOMToolsForSW
             End If
 
             Err = "ExcelApplication"
-            Dim filename As String = txtBorwse.Text.ToString.Trim
-            Dim path As String = txtSave.Text.ToString.Trim
+            Dim filename As String = txtBorwse.Text.Trim
+            Dim path As String = txtSave.Text.Trim
             If Dir(filename) = "" Then
                 MsgBox("未发现模板文件，请检查模板路径是否正确。")
                 Exit Sub
@@ -189,8 +189,8 @@ Partial Public Class AdvBOMToolsForSW
             End If
 
             Err = "ExcelApplication"
-            Dim strBrowse As String = txtBorwse.Text.ToString.Trim
-            Dim strSave As String = txtSave.Text.ToString.Trim
+            Dim strBrowse As String = txtBorwse.Text.Trim
+            Dim strSave As String = txtSave.Text.Trim
             If Dir(strBrowse) = "" Then
                 MsgBox("未发现模板文件，请检查模板路径是否正确。", MsgBoxStyle.OkOnly)
                 Exit Sub

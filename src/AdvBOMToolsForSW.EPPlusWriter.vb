@@ -35,17 +35,16 @@ Partial Public Class AdvBOMToolsForSW
             End If
             Dim j As Integer, i As Integer
             Dim wbpath As String, excelpath As String = savepath, x As Integer
-            If excelpath = "" Then excelpath = txtSave.Text.ToString.Trim
-            wbpath = txtBorwse.Text.ToString.Trim
+            If excelpath = "" Then excelpath = txtSave.Text.Trim
+            wbpath = txtBorwse.Text.Trim
             If Dir(wbpath) = "" Then
                 MsgBox("未发现模板文件，请检查模板路径是否正确。")
                 Exit Sub
             End If
             Err = "ExcelApplication"
-            Dim _Excel As New System.IO.FileInfo(wbpath)
-            Dim xlPackage As ExcelPackage = New ExcelPackage(_Excel)
-            Dim xlsheet, xlRSheet, xlERPsheet As ExcelWorksheet
-            xlsheet = Nothing : xlRSheet = Nothing : xlERPsheet = Nothing
+            Dim xlPackage As ExcelPackage = New ExcelPackage(New System.IO.FileInfo(wbpath))
+            Dim xlsheet, xlSheetERP2, xlSheetERP3 As ExcelWorksheet
+            xlsheet = Nothing : xlSheetERP2 = Nothing : xlSheetERP3 = Nothing
             If xlPackage Is Nothing Then
                 MsgBox("xlApp Is Nothing", vbOKOnly)
                 Exit Sub
@@ -153,31 +152,31 @@ Partial Public Class AdvBOMToolsForSW
                 If Not g_BOM_ERP2 Is Nothing Then
                     ' ERP2 goes to the second worksheet and ERP3 to the third, so the template
                     ' must contain both.
-                    xlRSheet = xlPackage.Workbook.Worksheets(2)
+                    xlSheetERP2 = xlPackage.Workbook.Worksheets(2)
                     For i = 0 To UBound(g_BOM_ERP2, 1)
                         For j = 0 To UBound(g_BOM_ERP2, 2)
-                            xlRSheet.Cells(i + g_BOM_Line_Start, j + 1).Value = g_BOM_ERP2(i, j)
-                            xlRSheet.Cells(i + g_BOM_Line_Start, j + 1).Style.Border.BorderAround(ExcelBorderStyle.Thin)
+                            xlSheetERP2.Cells(i + g_BOM_Line_Start, j + 1).Value = g_BOM_ERP2(i, j)
+                            xlSheetERP2.Cells(i + g_BOM_Line_Start, j + 1).Style.Border.BorderAround(ExcelBorderStyle.Thin)
                         Next
                     Next
 
                     ' The print area runs from A1 to the last ERP row: 10 rows starting at row 3
                     ' end at row 12.
-                    xlRSheet.PrinterSettings.PrintArea = xlRSheet.Cells(1, 1, UBound(g_BOM_ERP2, 1) + g_BOM_Line_Start, UBound(g_BOM_ERP2, 2) + 1)
+                    xlSheetERP2.PrinterSettings.PrintArea = xlSheetERP2.Cells(1, 1, UBound(g_BOM_ERP2, 1) + g_BOM_Line_Start, UBound(g_BOM_ERP2, 2) + 1)
                 End If
 
                 Err = "ERP3"
                 If Not g_BOM_ERP3 Is Nothing Then
-                    xlERPsheet = xlPackage.Workbook.Worksheets(3)
+                    xlSheetERP3 = xlPackage.Workbook.Worksheets(3)
                     For i = 0 To UBound(g_BOM_ERP3, 1)
                         For j = 0 To UBound(g_BOM_ERP3, 2)
-                            xlERPsheet.Cells(i + g_BOM_Line_Start, j + 1).Value = g_BOM_ERP3(i, j)
-                            xlERPsheet.Cells(i + g_BOM_Line_Start, j + 1).Style.Border.BorderAround(ExcelBorderStyle.Thin)
+                            xlSheetERP3.Cells(i + g_BOM_Line_Start, j + 1).Value = g_BOM_ERP3(i, j)
+                            xlSheetERP3.Cells(i + g_BOM_Line_Start, j + 1).Style.Border.BorderAround(ExcelBorderStyle.Thin)
                         Next
                     Next
 
-                    xlERPsheet.Cells(g_BOM_Line_Start, 1, UBound(g_BOM_ERP3, 1) + g_BOM_Line_Start, UBound(g_BOM_ERP3, 2) + 1).Style.Border.BorderAround(ExcelBorderStyle.Thin)
-                    xlERPsheet.PrinterSettings.PrintArea = xlERPsheet.Cells(1, 1, UBound(g_BOM_ERP3, 1) + g_BOM_Line_Start, UBound(g_BOM_ERP3, 2) + 1)
+                    xlSheetERP3.Cells(g_BOM_Line_Start, 1, UBound(g_BOM_ERP3, 1) + g_BOM_Line_Start, UBound(g_BOM_ERP3, 2) + 1).Style.Border.BorderAround(ExcelBorderStyle.Thin)
+                    xlSheetERP3.PrinterSettings.PrintArea = xlSheetERP3.Cells(1, 1, UBound(g_BOM_ERP3, 1) + g_BOM_Line_Start, UBound(g_BOM_ERP3, 2) + 1)
                 End If
             End If
 
@@ -264,20 +263,20 @@ Partial Public Class AdvBOMToolsForSW
 
             If xlPackage.Workbook.Worksheets.Count > 1 Then
                 Dim ws As ExcelWorksheet = Nothing
-                Dim oksheet(0) As String, k As Integer = 0
+                Dim delSheets(0) As String, k As Integer = 0
                 ' Names are collected first and deleted after the loop, because the collection is
                 ' being enumerated. A workbook with a single sheet keeps it.
                 For Each ws In xlPackage.Workbook.Worksheets
                     If ws.Name = "设置" Or ws.Name = "Settings" Then
-                        ReDim Preserve oksheet(k)
-                        oksheet(k) = ws.Name
+                        ReDim Preserve delSheets(k)
+                        delSheets(k) = ws.Name
                         k += 1
                     End If
                 Next
-                For i = 0 To UBound(oksheet, 1)
+                For i = 0 To UBound(delSheets, 1)
                     ' Slot 0 stays Nothing when no sheet matched; that compares equal to "" and is
                     ' skipped.
-                    If oksheet(i) <> "" Then xlPackage.Workbook.Worksheets.Delete(oksheet(i))
+                    If delSheets(i) <> "" Then xlPackage.Workbook.Worksheets.Delete(delSheets(i))
                 Next
             End If
 
@@ -285,14 +284,13 @@ Partial Public Class AdvBOMToolsForSW
             '获取最大层级，进行分组
             If g_BOM_Type = "Tree" And PublicVariables.G_LevGroup And g_BOM_Col_Level > 0 And Strings.Left(PublicVariables.G_S_Lev, 4) <> "层级深度" Then
                 Dim iRows() As Integer
-                Dim n As Integer, lvOk As Integer
-                Dim lvCur As Integer = 1
+                Dim n As Integer, misses As Integer
                 For i = 0 To iLevel
-                    lvOk = 0 : n = 0
+                    misses = 0 : n = 0
                     ' ExcelRowsGroup returns the level, first row and last row, or Nothing. The
                     ' scan resumes from the last grouped row and stops after two calls in a row
                     ' find nothing.
-                    Do While n < i_Y1 And lvOk < 2
+                    Do While n < i_Y1 And misses < 2
                         iRows = ExcelRowsGroup(g_BomOut, n, i, g_BOM_Line_Start, g_BOM_SYSCol + g_BOM_Col_Level)
                         If iRows Is Nothing = False Then
                             For j = iRows(1) To iRows(2)
@@ -300,16 +298,15 @@ Partial Public Class AdvBOMToolsForSW
                                 xlsheet.Row(j).Collapsed = False
                             Next
                             n = iRows(2) - g_BOM_Line_Start
-                            lvOk = 0
+                            misses = 0
                         End If
-                        lvOk += 1
+                        misses += 1
                     Loop
                 Next
             End If
 
-            _Excel = New System.IO.FileInfo(excelpath)
             ' Saving under the output path leaves the template file unchanged.
-            xlPackage.SaveAs(_Excel)
+            xlPackage.SaveAs(New System.IO.FileInfo(excelpath))
             xlPackage.Dispose()
             ProgressBarTree.Visible = False
             If MsgBox("数据写入完成！是否打开该文件？", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then ShellExecute(Handle, "open", excelpath, vbNullString, vbNullString, 3)

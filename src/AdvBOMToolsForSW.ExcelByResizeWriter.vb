@@ -52,18 +52,18 @@ Partial Public Class AdvBOMToolsForSW
             xlSheetERP3 = Nothing
 
             Dim TemplatePath As String
-            TemplatePath = txtBorwse.Text.ToString.Trim
+            TemplatePath = txtBorwse.Text.Trim
 
             Dim List_bomRows As Integer
             Dim List_bomCols As Integer
-            Dim Template_bomCols As Integer
-            Dim Template_bomRows As Integer
+            Dim firstCol As Integer
+            Dim lastCol As Integer
             Dim outBomTitle As String
             Dim outBomCol As String
             Dim Bomout_temp(,) As String ''临时数组行数
 
             savepath2 = savepath
-            If savepath2 = "" Then savepath2 = txtSave.Text.ToString.Trim()
+            If savepath2 = "" Then savepath2 = txtSave.Text.Trim()
 
             If Dir(TemplatePath) = "" Then
                 MsgBox("未发现模板文件，请检查模板路径是否正确。")
@@ -95,8 +95,8 @@ Partial Public Class AdvBOMToolsForSW
             ''>>>>>>>>>>>>>>>>>>>>>>>>>>写入表头信息<<<<<<<<<<<<<<<<<<<<<<<<<<<<<<<<<< 
             List_bomCols = UBound(g_BOM_Col_List, 2)
             List_bomRows = UBound(g_BomOut, 1)
-            Template_bomCols = GetLeftStr(g_BOM_Col_List(1, 0), "-", True)
-            Template_bomRows = GetRightStr(g_BOM_Col_List(1, List_bomCols), "-", True)
+            firstCol = GetLeftStr(g_BOM_Col_List(1, 0), "-", True)
+            lastCol = GetRightStr(g_BOM_Col_List(1, List_bomCols), "-", True)
             ReDim Bomout_temp(List_bomRows, List_bomCols)
 
             ProgressBarTree.Visible = True
@@ -141,7 +141,7 @@ Partial Public Class AdvBOMToolsForSW
             ''***********写入数据**********
             Err = "Range.Resize"
             ' Chr(64 + n) gives a column letter only for n from 1 to 26. For example, 3 gives "C".
-            outBomCol = Chr(64 + Template_bomCols)
+            outBomCol = Chr(64 + firstCol)
             ' The whole table is written in one assignment. UBound is inclusive, hence the +1 on
             ' the row and column counts.
             xlSheet.Range(outBomCol & CStr(g_BOM_Line_Start), Missing.Value).Resize(List_bomRows + 1, List_bomCols + 1).Value = Bomout_temp '' 数组值会与范围合并赋值
@@ -186,46 +186,46 @@ Partial Public Class AdvBOMToolsForSW
             ''>>>>>>插入图片<<<<<<<
             Dim col As Integer
             Dim Pic_location() As Integer
-            Dim Pic_Width() As Single
-            Dim BmpFile As String
+            Dim Pic_Size() As Single
+            Dim SldFile As String
             Dim photoPath As String
 
             col = 0
             If g_BOM_Col_Preview > 0 Then col = GetLeftStr(g_BOM_Col_List(1, g_BOM_Col_Preview - 1), "-", True)
             Err = "插入图片"
             ReDim Pic_location(1)
-            ReDim Pic_Width(1)
-            BmpFile = ""
+            ReDim Pic_Size(1)
+            SldFile = ""
             ' The same image path is reused for every row's preview.
             photoPath = GetLeftStr2(savepath2, "\", True) & "\SKs_PreviewPic.png"
 
             If g_BOM_Col_Preview > 0 Then
                 Pic_location(0) = g_BOM_Line_Start
                 Pic_location(1) = col
-                Pic_Width(0) = xlSheet.Cells(Pic_location(0), Pic_location(1)).Width
+                Pic_Size(0) = xlSheet.Cells(Pic_location(0), Pic_location(1)).Width
                 ' With option "1", the picture size is the cell width times S_PicHn. A zero,
                 ' negative or non-numeric value falls back to half the width. For example, width
                 ' 60 with factor 1.5 gives 90.
                 If Microsoft.VisualBasic.Left(S_PreviewPic.Text, 1) = "1" Then
-                    Pic_Width(1) = Pic_Width(0) * Val(S_PicHn.Text)
-                    If Pic_Width(1) <= 0 Then Pic_Width(1) = Pic_Width(0) * 0.5
+                    Pic_Size(1) = Pic_Size(0) * Val(S_PicHn.Text)
+                    If Pic_Size(1) <= 0 Then Pic_Size(1) = Pic_Size(0) * 0.5
                 Else
-                    Pic_Width(1) = xlSheet.Cells(Pic_location(0), Pic_location(1)).Height
+                    Pic_Size(1) = xlSheet.Cells(Pic_location(0), Pic_location(1)).Height
                 End If
                 For i = 0 To List_bomRows
                     Pic_location(0) = g_BOM_Line_Start + i
                     ' g_BOM_SYSCol = -1 marks CSV-loaded data. That data has no path in column 0,
                     ' so the path column is used instead.
                     If g_BOM_SYSCol <> -1 Then
-                        BmpFile = g_BomOut(i, 0)
+                        SldFile = g_BomOut(i, 0)
                     ElseIf g_BOM_Col_Path <> 0 Then ''加载CSV时
-                        BmpFile = g_BomOut(i, g_BOM_Col_Path - 1)
+                        SldFile = g_BomOut(i, g_BOM_Col_Path - 1)
                     End If
-                    If BmpFile <> "" Then
+                    If SldFile <> "" Then
                         ' Rows whose file does not exist get no picture.
-                        If Dir(BmpFile) <> "" Then
-                            Call GetPreviewPng(BmpFile, photoPath, "")
-                            Call AddPicToExcel(xlApp, xlSheet, photoPath, Pic_Width, Pic_location)
+                        If Dir(SldFile) <> "" Then
+                            Call GetPreviewPng(SldFile, photoPath, "")
+                            Call AddPicToExcel(xlApp, xlSheet, photoPath, Pic_Size, Pic_location)
                         End If
                     End If
                 Next
@@ -234,10 +234,10 @@ Partial Public Class AdvBOMToolsForSW
             Err = "设置单元"
             ''<<<<<<<<<<<<<<<<<插入图片<<<<<<<<<<<<<<<<<<<<<<<<<<<
 
-            If (g_BOM_Col_Stop > 0 And g_BOM_Col_Stop < Template_bomRows) Then Template_bomRows = g_BOM_Col_Stop
+            If (g_BOM_Col_Stop > 0 And g_BOM_Col_Stop < lastCol) Then lastCol = g_BOM_Col_Stop
             ''设置边框
-            xlSheet.Range(xlSheet.Cells(g_BOM_Line_Start, 1), xlSheet.Cells(List_bomRows + g_BOM_Line_Start, Template_bomRows)).Borders.LineStyle = 1
-            xlSheet.PageSetup.PrintArea = xlSheet.Range(xlSheet.Cells(1, 1), xlSheet.Cells(List_bomRows + g_BOM_Line_Start, Template_bomRows)).Address
+            xlSheet.Range(xlSheet.Cells(g_BOM_Line_Start, 1), xlSheet.Cells(List_bomRows + g_BOM_Line_Start, lastCol)).Borders.LineStyle = 1
+            xlSheet.PageSetup.PrintArea = xlSheet.Range(xlSheet.Cells(1, 1), xlSheet.Cells(List_bomRows + g_BOM_Line_Start, lastCol)).Address
 
             ''写入无效路径文件
             If UBound(g_ErrPath, 2) > 0 Then
@@ -323,8 +323,8 @@ Partial Public Class AdvBOMToolsForSW
         ' descendants}, or Nothing when no row at this depth below i_Start has children. For
         ' example, with Line_Start 5, parent "1.2" at index 3, and "1.2.1" and "1.2.2" at indexes
         ' 4 and 6, it returns {2, 9, 11}.
-        Dim row0 As Integer ''基准行
-        Dim row1 As Integer ''起始行
+        Dim lastRow As Integer ''基准行
+        Dim firstRow As Integer ''起始行
         Dim BaseDot As String
 
         Try
@@ -338,23 +338,23 @@ Partial Public Class AdvBOMToolsForSW
             For row_i = i_Start To UBound(bomOut, 1) - 1
                 If Regex.Matches(bomOut(row_i, Col_Level) & "", "\.").Count = spot_Count Then
 
-                    row1 = Line_Start + row_i + 1
+                    firstRow = Line_Start + row_i + 1
                     ''获取起始行
-                    row0 = 0
+                    lastRow = 0
                     BaseDot = bomOut(row_i, Col_Level) & "."
                     ''搜索相同基数或小于基数的行级
                     For j As Integer = row_i + 1 To UBound(bomOut, 1)
                         ' Any later row whose level begins with the parent's level plus "." counts
-                        ' as a descendant, even if it is not contiguous. row0 keeps the last such
+                        ' as a descendant, even if it is not contiguous. lastRow keeps the last such
                         ' row.
                         If Microsoft.VisualBasic.Left(bomOut(j, Col_Level), Len(BaseDot)) = BaseDot Then ''全部
-                            row0 = Line_Start + j ''如有相同基数或小于基数的行级，则往下增加行
+                            lastRow = Line_Start + j ''如有相同基数或小于基数的行级，则往下增加行
                         End If
                     Next
-                    If row0 > 0 Then
+                    If lastRow > 0 Then
                         Grp_line(0) = spot_Count + 1
-                        Grp_line(1) = row1
-                        Grp_line(2) = row0
+                        Grp_line(1) = firstRow
+                        Grp_line(2) = lastRow
                         Return Grp_line
                     End If
                 End If

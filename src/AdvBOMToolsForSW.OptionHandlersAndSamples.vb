@@ -364,7 +364,7 @@ Partial Public Class AdvBOMToolsForSW
         ISwDMConfiguration14)
         Debug.Print(" ")
         Debug.Print("---- Components Info")
-        Dim Documents As SwDMDocument18
+        Dim dmDoc As SwDMDocument18
         Dim dmConfigMgr As SwDMConfigurationMgr
         Dim dmConfiguration As SwDMConfiguration14
         Dim eError As SwDmDocumentOpenError
@@ -378,7 +378,6 @@ Partial Public Class AdvBOMToolsForSW
         Dim varConfigResolvedValues As Object
         Dim varConfigCustomTypes As Object
         Dim lCount As Integer                        'the number in array
-        Dim sTablePath(lCount) As String
         Dim varRefPaths As Object
         Dim varConfigNames As Object
         Dim sPath As String
@@ -387,7 +386,7 @@ Partial Public Class AdvBOMToolsForSW
         Dim varResult As Object
         Dim swCompInfo7 As ISwDMComponent7                  '7
         Dim vInst As Object
-        Dim lTableType As Long
+        Dim lDocType As Long
 
         varResult = bvConfig.GetComponents
         If varResult Is Nothing Then
@@ -396,7 +395,6 @@ Partial Public Class AdvBOMToolsForSW
         bvConfig.GetReferencesInformation2(varRefPaths, varConfigNames, Nothing, Nothing)
         lCount = UBound(varResult)
         lng = UBound(varRefPaths)
-        ReDim sTablePath(lCount)
         For n As Integer = 0 To UBound(varResult)
             swCompInfo7 = CType(varResult(n), ISwDMComponent7)
 
@@ -416,12 +414,12 @@ Partial Public Class AdvBOMToolsForSW
             swCompInfo7 = CType(varResult(i), ISwDMComponent7)
             sPath = swCompInfo7.PathName
             sPath = varRefPaths(i)
-            lTableType = GetDocType(sPath)
-            Documents = g_dmDocMgr.GetDocument(sPath, lTableType, True,
+            lDocType = GetDocType(sPath)
+            dmDoc = g_dmDocMgr.GetDocument(sPath, lDocType, True,
          eError)
 
             ' --- configuration object
-            dmConfigMgr = Documents.ConfigurationManager
+            dmConfigMgr = dmDoc.ConfigurationManager
 
             vConfig = varConfigNames(i)
             ' vConfig is the referenced configuration name for component i. The lookup depends on
@@ -432,7 +430,7 @@ Partial Public Class AdvBOMToolsForSW
             varCustomPropertyTypes)
 
             '--- document properties
-            Documents.GetAllCustomPropertyNamesAndValues(
+            dmDoc.GetAllCustomPropertyNamesAndValues(
             varConfigCustomName, varConfigCustomValues, varConfigResolvedValues,
             varConfigCustomTypes)
 
@@ -459,14 +457,14 @@ Partial Public Class AdvBOMToolsForSW
                 End If
             End If
 
-            If lTableType = SwDmDocumentType.swDmDocumentAssembly Then
+            If lDocType = SwDmDocumentType.swDmDocumentAssembly Then
                 ' Sub-assemblies are walked depth first. Their components are appended right after
                 ' the assembly's own record, so the record order follows the assembly tree.
                 GetReferencesInfo1(dmConfiguration)
             End If
             ' dmConfiguration was taken from this document, so the document is closed only after
             ' the recursion has read it.
-            Documents.CloseDoc()
+            dmDoc.CloseDoc()
 
 
         Next
@@ -475,25 +473,25 @@ Partial Public Class AdvBOMToolsForSW
     Public Sub GetRefFiles()
 
         '直接递归获取参考信息
-        Dim Documents As SwDMDocument18
+        Dim dmDoc As SwDMDocument18
         Dim eError As SwDmDocumentOpenError
         Dim sPath As String           'SW file path
-        Dim lTableType As Long         'the SW file type
+        Dim lDocType As Long         'the SW file type
         ' --- add more refer file
         For nERow As Integer = 0 To UBound(g_FilesList, 1)
             sPath = g_FilesList(nERow, 0)
-            lTableType = GetDocType(sPath)
+            lDocType = GetDocType(sPath)
 
             ' A new class factory and application are created on every pass, so g_dmDocMgr ends up
             ' as the instance made for the last file in the list.
             g_dmClassFact = CreateObject("SwDocumentMgr.SwDMClassFactory")
             g_dmDocMgr = g_dmClassFact.GetApplication(sLicenseKey)
-            Documents = g_dmDocMgr.GetDocument(sPath, lTableType, True, eError)
+            dmDoc = g_dmDocMgr.GetDocument(sPath, lDocType, True, eError)
 
         Next
     End Sub
 
-    Public Sub NewMethod(ByVal dmDoc As SwDMDocument18)
+    Public Sub PrintExternalReferences(ByVal dmDoc As SwDMDocument18)
 
         Dim dmSearchOpt As SwDMSearchOption
         Dim sec As SwDMExternalReferenceOption2 = g_dmDocMgr.GetExternalReferenceOptionObject2
@@ -518,21 +516,20 @@ Partial Public Class AdvBOMToolsForSW
 
         Dim eError As SwDmDocumentOpenError
         Dim sPath As String                         'SW file path
-        Dim lTableType As Long                  'the SW file type
+        Dim lDocType As Long                  'the SW file type
         ' --- add more refer file
-        sPath = ""
         sPath = "D:\PDM\示例项目\小图标\03H100000.SLDDRW"
 
-        lTableType = GetDocType(sPath)
-        swDMDoc = g_dmDocMgr.GetDocument(sPath, lTableType, True, eError)
+        lDocType = GetDocType(sPath)
+        swDMDoc = g_dmDocMgr.GetDocument(sPath, lDocType, True, eError)
 
-        Dim varReferencedTables As Object
+        Dim varTableNames As Object
 
-        varReferencedTables = swDMDoc.GetTableNames(SwDmTableType.swDmTableTypeBom)
+        varTableNames = swDMDoc.GetTableNames(SwDmTableType.swDmTableTypeBom)
 
         ' Only the first BOM table of the drawing is read. A drawing without a BOM table fails
         ' here.
-        dmTable = swDMDoc.GetTable(varReferencedTables(0))
+        dmTable = swDMDoc.GetTable(varTableNames(0))
 
         Dim lRow As Integer
         Dim lCol As Integer
@@ -583,29 +580,19 @@ Partial Public Class AdvBOMToolsForSW
         Try
 
 
-            Dim xslFile As IO.FileInfo = New IO.FileInfo("C:\temp\test.xlsx")
+            Dim xlsxFile As IO.FileInfo = New IO.FileInfo("C:\temp\test.xlsx")
             Dim eP As OfficeOpenXml.ExcelPackage = Nothing
-            Dim eWb As OfficeOpenXml.ExcelWorkbook = Nothing
             Dim eWs As OfficeOpenXml.ExcelWorksheet = Nothing
-            Dim erc As OfficeOpenXml.ExcelRange = Nothing
-            Dim ecb As OfficeOpenXml.ExcelCellBase = Nothing
-            Dim sa As String
-            Dim sv As String
 
             Try
                 ' The package is opened without a password first. Only if that throws is the
                 ' password overload tried.
-                eP = New OfficeOpenXml.ExcelPackage(xslFile) '第一个选项里是文件路径，第二个选项是密码
+                eP = New OfficeOpenXml.ExcelPackage(xlsxFile) '第一个选项里是文件路径，第二个选项是密码
             Catch ex1 As Exception
-                eP = New OfficeOpenXml.ExcelPackage(xslFile, "AB")
+                eP = New OfficeOpenXml.ExcelPackage(xlsxFile, "AB")
             End Try
 
             eWs = eP.Workbook.Worksheets(1)  '这个从1开始的
-            sa = "#R10C7"
-            sv = "请点击"
-
-            ecb = eWs.Cells(3, 2)
-            erc = eWs.Cells(3, 2)
 
             eWs.Cells(12, 5).Value = 110
             eWs.Cells(13, 5).Value = 210
@@ -622,17 +609,14 @@ Partial Public Class AdvBOMToolsForSW
     Private Sub EPPlus2()
         Try
 
-            Dim xslFile As IO.FileInfo = New IO.FileInfo("C:\temp\test.xlsx")
+            Dim xlsxFile As IO.FileInfo = New IO.FileInfo("C:\temp\test.xlsx")
             Dim eP As OfficeOpenXml.ExcelPackage = Nothing
-            Dim eWb As OfficeOpenXml.ExcelWorkbook = Nothing
             Dim eWs As OfficeOpenXml.ExcelWorksheet = Nothing
-            Dim erc As OfficeOpenXml.ExcelRange = Nothing
-            Dim ecb As OfficeOpenXml.ExcelCellBase = Nothing
 
             Try
-                eP = New OfficeOpenXml.ExcelPackage(xslFile) '第一个选项里是文件路径，第二个选项是密码
+                eP = New OfficeOpenXml.ExcelPackage(xlsxFile) '第一个选项里是文件路径，第二个选项是密码
             Catch ex1 As Exception
-                eP = New OfficeOpenXml.ExcelPackage(xslFile, "AB")
+                eP = New OfficeOpenXml.ExcelPackage(xlsxFile, "AB")
             End Try
 
             eWs = eP.Workbook.Worksheets(1)  '这个从1开始的

@@ -178,12 +178,12 @@ Partial Public Class AdvBOMToolsForSW
         Dim conn As SqlConnection = Nothing
 
         Dim str_server, str_dbname, str_username, str_password As String
-        Dim bSucess As Boolean = False
+        Dim bSuccess As Boolean = False
 
-        str_server = txtServer.Text.ToString().Trim()
+        str_server = txtServer.Text.Trim()
         str_dbname = dbname
-        str_username = txtUser.Text.ToString().Trim()
-        str_password = txtPassword.Text.ToString().Trim()
+        str_username = txtUser.Text.Trim()
+        str_password = txtPassword.Text.Trim()
 
         ' The values are trimmed before this check, so a field holding only spaces counts as
         ' blank. The password loses leading and trailing spaces too.
@@ -195,17 +195,17 @@ Partial Public Class AdvBOMToolsForSW
         Dim str_conn As String = ("server=" + str_server + ";uid=" + str_username + ";pwd=" + str_password + ";database=" + str_dbname)
 
         Try
-            conn = New SqlConnection(If(str_conn, ""))
+            conn = New SqlConnection(str_conn)
             conn.Open()
-            bSucess = True
+            bSuccess = True
             conn.Close()
 
-            If bSucess Then
+            If bSuccess Then
                 g_SQL_TEST = True
             End If
 
         Catch ex As Exception
-            If bSucess = False Then
+            If bSuccess = False Then
                 MsgBox("连接SQL数据库【" + str_server + "\" + str_dbname + "】失败！" + vbLf + ex.Message, MsgBoxStyle.Information)
             End If
 
@@ -785,9 +785,7 @@ Partial Public Class AdvBOMToolsForSW
     End Sub
 
     Private Sub btnSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSave.Click
-        Dim strSelectedFolder As String = ""
-
-        strSelectedFolder = BrowseFolder()
+        Dim strSelectedFolder As String = BrowseFolder()
 
         If strSelectedFolder = "" Then
             Exit Sub
@@ -803,8 +801,7 @@ Partial Public Class AdvBOMToolsForSW
     End Sub
 
     Private Sub btnSearch_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSearch.Click
-        Dim strSelectedFolder As String = ""
-        strSelectedFolder = BrowseFolder()
+        Dim strSelectedFolder As String = BrowseFolder()
         If strSelectedFolder = "" Then
             Exit Sub
         End If
@@ -814,8 +811,7 @@ Partial Public Class AdvBOMToolsForSW
     End Sub
 
     Private Sub btnPackgo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnPackgo.Click
-        Dim strSelectedFolder As String = ""
-        strSelectedFolder = BrowseFolder()
+        Dim strSelectedFolder As String = BrowseFolder()
         If strSelectedFolder = "" Then
             Exit Sub
         End If

@@ -262,7 +262,7 @@ Partial Public Class AdvBOMToolsForSW
         If rule = "" Then rule = "[文件名]"
         rule = Replace(Replace(Replace(rule, "[日期]", GetDateStr("")), "[文件名]", g_FileName), "[配置]", cfg)
         If InStr(rule, "<") <> 0 Then rule = GetReplaceStrFromProp(path0, cfg, rule)
-        Dim ext As String = GetRightStr2(g_BOM_Col_Option(12) & "", ".", False)
+        Dim ext As String = GetRightStr2(g_BOM_Col_Option(g_ExlOption) & "", ".", False)
         If ext = "" Then ext = "xlsx"
         txtSave.Text = g_FileFolder & rule & "." & ext
     End Sub

@@ -352,21 +352,21 @@ Module PublicVariables
             Dim MatchIndex As Integer = 0
             Dim MatchLen As Integer = 0
             Dim InputLen As Integer = 0
-            Dim NumberStr As Integer = -1
+            Dim matchCount As Integer = -1
             Dim NumberIndex As Integer = 0
             If System.Text.RegularExpressions.Regex.IsMatch(input, pattern) Then
-                NumberStr = System.Text.RegularExpressions.Regex.Matches(input, pattern).Count    '''''筛选出所有符合条件的个数
-                If NumberStr = 0 Then Return (SKRegexStr)
-                SKRegexStr = System.Text.RegularExpressions.Regex.Replace(input, pattern, replaceStr).ToString()
+                matchCount = System.Text.RegularExpressions.Regex.Matches(input, pattern).Count    '''''筛选出所有符合条件的个数
+                If matchCount = 0 Then Return (SKRegexStr)
+                SKRegexStr = System.Text.RegularExpressions.Regex.Replace(input, pattern, replaceStr)
                 ''''''MatchStrN --> 返回所有符合条件的字符串
                 MatchStrN = System.Text.RegularExpressions.Regex.Matches(input, pattern)(0).Value
-                If NumberStr > 1 Then
-                    For iii = 1 To NumberStr - 1
+                If matchCount > 1 Then
+                    For iii = 1 To matchCount - 1
                         MatchStrN = MatchStrN & vbNewLine & System.Text.RegularExpressions.Regex.Matches(input, pattern)(iii).Value
                     Next
                 End If
 
-                If MatchNumber > NumberStr Then Exit Try
+                If MatchNumber > matchCount Then Exit Try
                 If MatchNumber > 0 Then
                     MatchStrN = System.Text.RegularExpressions.Regex.Matches(input, pattern)(MatchNumber - 1).Value
                 End If
@@ -397,11 +397,9 @@ Module PublicVariables
         ' file may be open under that number during the call.
         Try
             If Dir(filename) = "" Then
-                Dim fsx1 As System.IO.FileStream = System.IO.File.Create(filename)
-                fsx1.Close()
+                System.IO.File.Create(filename).Close()
             End If
-            Dim sizeData2 As Integer = UBound(data, 2)
-            Dim s(sizeData2) As String
+            Dim s(UBound(data, 2)) As String
             FileOpen(1, filename, OpenMode.Append)
             For iii As Integer = 0 To UBound(data, 1)
                 For ii As Integer = 0 To UBound(data, 2)
@@ -423,8 +421,7 @@ Module PublicVariables
         ' Same as WriteCSVfileRow but one line per second index, so the data is written
         ' transposed. Append mode creates the file when it is missing.
         Try
-            Dim sizeData As Integer = UBound(data, 1)
-            Dim s(sizeData) As String
+            Dim s(UBound(data, 1)) As String
             FileOpen(1, filename, OpenMode.Append)
             For iii As Integer = 0 To UBound(data, 2)
                 For ii As Integer = 0 To UBound(data, 1)
@@ -560,9 +557,8 @@ Module PublicVariables
         sqlStr = Replace(sqlStr, ",N'", ",'")
         sqlStr = Replace(sqlStr, " N'", " '")
         sqlStr = Replace(sqlStr, "rowid Int Identity(1,1) Primary Key Not Null,", " ")
-        Dim strConnString1 As String = "Data Source=" & dbFile
         '''''sqlite数据库默认后缀  .sks  需在System.Data.SQLite.dll.config 中添加<add name="SQLite Data Provider" invariant="System.Data.SQLite" description="../.NET Framework Data Provider for SQLite" type="System.Data.SQLite.SQLiteFactory, System.Data.SQLite" />
-        Dim sqlLiteConn As New SQLite.SQLiteConnection(strConnString1)
+        Dim sqlLiteConn As New SQLite.SQLiteConnection("Data Source=" & dbFile)
         If pass = "" Then pass = G_Password       '''不起作用     但不输入密码无法打开数据库
         sqlLiteConn.SetPassword(pass)
         Dim tb As New DataTable
@@ -591,7 +587,7 @@ Module PublicVariables
         ' Returns the affected row count, which is 0 both on error and when nothing matched.
         ' sqlFile is found as in QuerySQLite (a bare name sits beside the program); the password
         ' is always G_Password.
-        Dim datat As Integer = 0
+        Dim rowCount As Integer = 0
         Dim dbFile As String = Application.StartupPath & "\" & G_Config
         If sqlFile <> "" Then dbFile = sqlFile
         If InStr(dbFile, "\") = 0 Then dbFile = Application.StartupPath & "\" & sqlFile
@@ -601,21 +597,20 @@ Module PublicVariables
         sqlStr = Replace(sqlStr, ",N'", ",'")
         sqlStr = Replace(sqlStr, " N'", " '")
         sqlStr = Replace(sqlStr, "rowid Int Identity(1,1) Primary Key Not Null,", " ")
-        Dim strConnString1 As String = "Data Source=" & dbFile
-        Dim sqlLiteConn As New SQLite.SQLiteConnection(strConnString1)
+        Dim sqlLiteConn As New SQLite.SQLiteConnection("Data Source=" & dbFile)
         sqlLiteConn.SetPassword(G_Password)
         Try
             sqlLiteConn.Open()
             Dim sql_cmd As SQLite.SQLiteCommand
             sql_cmd = New SQLite.SQLiteCommand(sqlLiteConn)
             sql_cmd.CommandText = sqlStr
-            datat = sql_cmd.ExecuteNonQuery()
+            rowCount = sql_cmd.ExecuteNonQuery()
             sqlLiteConn.Close()
         Catch ex As SQLite.SQLiteException
-            datat = 0
+            rowCount = 0
             sqlLiteConn.Close()
         End Try
-        Return datat
+        Return rowCount
     End Function
 
     Public Function Execute_SQL(ByVal connectionString As String,
@@ -627,11 +622,11 @@ Module PublicVariables
             myData = QuerySQLite(sqlStr)
             Return myData
         End If
-        Dim connetionStr As String = "Persist Security Info=False;Data Source=" & G_serverName &
+        Dim connectionStr As String = "Persist Security Info=False;Data Source=" & G_serverName &
                 ";Initial Catalog=" & G_dbName & ";User ID=" & G_dbUser & ";Password=" & G_dbPassword
-        If connectionString <> "" Then connetionStr = connectionString
+        If connectionString <> "" Then connectionStr = connectionString
 
-        Dim conn As New SqlClient.SqlConnection(connetionStr)
+        Dim conn As New SqlClient.SqlConnection(connectionStr)
         Dim da As New SqlClient.SqlDataAdapter()
         conn.Open()
 
@@ -665,11 +660,11 @@ Module PublicVariables
             End If
             Exit Sub
         End If
-        Dim connetionStr As String = "Persist Security Info=False;Data Source=" & G_serverName &
+        Dim connectionStr As String = "Persist Security Info=False;Data Source=" & G_serverName &
                 ";Initial Catalog=" & G_dbName & ";User ID=" & G_dbUser & ";Password=" & G_dbPassword
-        If connectionString <> "" Then connetionStr = connectionString
+        If connectionString <> "" Then connectionStr = connectionString
 
-        Dim conn As New SqlClient.SqlConnection(connetionStr)
+        Dim conn As New SqlClient.SqlConnection(connectionStr)
         Dim da As New SqlClient.SqlDataAdapter()
         conn.Open()
 
