@@ -33,17 +33,17 @@ Partial Public Class AdvBOMToolsForSW
                 iLastCol = g_BOM_Col_Stop - 1
             End If
 
-            Dim g_BOM_New_Convert(,) As String
+            Dim BOM_New_Convert(,) As String
             ' Row 0 of g_BOM_New holds the column keys, so the copy drops it and shifts the data
             ' rows up by one.
-            ReDim g_BOM_New_Convert(UBound(g_BOM_New, 1) - 1, iLastCol)
+            ReDim BOM_New_Convert(UBound(g_BOM_New, 1) - 1, iLastCol)
             For i = 0 To iLastCol '在当前表格中循环列
                 For j = 0 To UBound(g_BOM_New, 2)
                     ' Columns are matched on key, so a list column whose key is absent from
                     ' g_BOM_New stays Nothing.
                     If g_BOM_Col_List(2, i) = g_BOM_New(0, j) Then
-                        For k = 0 To UBound(g_BOM_New_Convert, 1)
-                            g_BOM_New_Convert(k, i) = g_BOM_New(k + 1, j)
+                        For k = 0 To UBound(BOM_New_Convert, 1)
+                            BOM_New_Convert(k, i) = g_BOM_New(k + 1, j)
                         Next
                     End If
                 Next
@@ -73,7 +73,7 @@ Partial Public Class AdvBOMToolsForSW
             GetBOMTypeOption_Table("", TMName) '默认表格类型
             '数据库中读取到表头栏目信息
             Err = 3
-            Dim g_BOM_Col_Table(,) As String
+            Dim BOM_Col_Table(,) As String
             Dim Col_Item As String = ""
             For Ic As Integer = 0 To UBound(g_BOM_Col_List_Basic, 2)
                 If g_BOM_Col_List_Basic(3, Ic) <> "" Then
@@ -88,17 +88,17 @@ Partial Public Class AdvBOMToolsForSW
             Dim dt As System.Data.DataTable = QuerySQLite(sqlTMName, G_MatDb, "") '获取物料类型
             If dt IsNot Nothing Then
                 If dt.Rows.Count <> 0 Then
-                    ReDim g_BOM_Col_Table(dt.Rows.Count - 1, dt.Columns.Count - 1)
-                    For i = 0 To UBound(g_BOM_Col_Table, 1)
-                        For j = 0 To UBound(g_BOM_Col_Table, 2)
+                    ReDim BOM_Col_Table(dt.Rows.Count - 1, dt.Columns.Count - 1)
+                    For i = 0 To UBound(BOM_Col_Table, 1)
+                        For j = 0 To UBound(BOM_Col_Table, 2)
                             ' A NULL cell cannot be converted to String and throws into the Catch.
-                            g_BOM_Col_Table(i, j) = dt.Rows(i)(j)
+                            BOM_Col_Table(i, j) = dt.Rows(i)(j)
                         Next
                     Next
                 End If
             End If
             ' This is also Nothing when the query returned no table or no rows.
-            If g_BOM_Col_Table Is Nothing Then
+            If BOM_Col_Table Is Nothing Then
                 MsgBox("转换规则信息未查到。")
                 Exit Sub
             End If
@@ -118,111 +118,111 @@ Partial Public Class AdvBOMToolsForSW
             Err = 4
             ' The Diam and Unit lists are the "/"-separated text between the braces of the
             ' pattern. A later row of the same type replaces an earlier one.
-            For Irex As Integer = 0 To UBound(g_BOM_Col_Table, 1)
-                If g_BOM_Col_Table(Irex, 1) = "Diam" Then
-                    TMBOMOutRex = GetStrIn2Sign(g_BOM_Col_Table(Irex, 2), "{", "}")
+            For Irex As Integer = 0 To UBound(BOM_Col_Table, 1)
+                If BOM_Col_Table(Irex, 1) = "Diam" Then
+                    TMBOMOutRex = GetStrIn2Sign(BOM_Col_Table(Irex, 2), "{", "}")
                     TMBOMDiam = Split(TMBOMOutRex, "/")
                 End If
-                If g_BOM_Col_Table(Irex, 1) = "Unit" Then
-                    TMBOMOutRex = GetStrIn2Sign(g_BOM_Col_Table(Irex, 2), "{", "}")
+                If BOM_Col_Table(Irex, 1) = "Unit" Then
+                    TMBOMOutRex = GetStrIn2Sign(BOM_Col_Table(Irex, 2), "{", "}")
                     TMBOMUnit = Split(TMBOMOutRex, "/")
                 End If
             Next
             Err = 5
             '按转换类型循环
-            For Irex As Integer = 0 To UBound(g_BOM_Col_Table, 1) '先Ra
+            For Irex As Integer = 0 To UBound(BOM_Col_Table, 1) '先Ra
                 Err = "Ra"
-                If g_BOM_Col_Table(Irex, 1) = "Ra" Then
-                    For iRow = 0 To UBound(g_BOM_New_Convert, 1)
-                        If g_BOM_New_Convert(iRow, iConvert) <> "" AndAlso g_BOM_New_Convert(iRow, iConvertOut) = "" And g_BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
-                            matchCount = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2)).Count
+                If BOM_Col_Table(Irex, 1) = "Ra" Then
+                    For iRow = 0 To UBound(BOM_New_Convert, 1)
+                        If BOM_New_Convert(iRow, iConvert) <> "" AndAlso BOM_New_Convert(iRow, iConvertOut) = "" And BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
+                            matchCount = Regex.Matches(BOM_New_Convert(iRow, iConvert), BOM_Col_Table(Irex, 2)).Count
                             '匹配<
                             If matchCount <> 0 Then
                                 TMBOMOutRex = ""
-                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
+                                TMBOMStr1 = Regex.Matches(BOM_New_Convert(iRow, iConvert), BOM_Col_Table(Irex, 2))(0).Value
                                 ' Only "<" is stripped, so a match of "<1.6" becomes "Max1.6". The
                                 ' Min setting is used as written when it holds no "[" or "{";
                                 ' otherwise "Min" is written.
                                 TMBOMOut = "Max" & Replace(TMBOMStr1, "<", "")
-                                If g_BOM_Col_Table(Irex, 4) <> "" Then
-                                    If Regex.Matches(g_BOM_Col_Table(Irex, 4), "[\[{]").Count = 0 Then
-                                        TMBOMOutMin = g_BOM_Col_Table(Irex, 4)
+                                If BOM_Col_Table(Irex, 4) <> "" Then
+                                    If Regex.Matches(BOM_Col_Table(Irex, 4), "[\[{]").Count = 0 Then
+                                        TMBOMOutMin = BOM_Col_Table(Irex, 4)
                                     Else
                                         TMBOMOutMin = "Min"
                                     End If
                                 Else
                                     TMBOMOutMin = "Min"
                                 End If
-                                g_BOM_New_Convert(iRow, iConvertOut) = TMBOMOut
-                                g_BOM_New_Convert(iRow, iConvertOut_Min) = TMBOMOutMin
+                                BOM_New_Convert(iRow, iConvertOut) = TMBOMOut
+                                BOM_New_Convert(iRow, iConvertOut_Min) = TMBOMOutMin
                             End If
                         End If
                     Next
                 End If
                 Err = "<"
-                If g_BOM_Col_Table(Irex, 1) = "<" Then
-                    For iRow = 0 To UBound(g_BOM_New_Convert, 1)
-                        If g_BOM_New_Convert(iRow, iConvert) <> "" AndAlso g_BOM_New_Convert(iRow, iConvertOut) = "" And g_BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
-                            matchCount = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2)).Count
+                If BOM_Col_Table(Irex, 1) = "<" Then
+                    For iRow = 0 To UBound(BOM_New_Convert, 1)
+                        If BOM_New_Convert(iRow, iConvert) <> "" AndAlso BOM_New_Convert(iRow, iConvertOut) = "" And BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
+                            matchCount = Regex.Matches(BOM_New_Convert(iRow, iConvert), BOM_Col_Table(Irex, 2)).Count
                             '匹配<
                             If matchCount <> 0 Then
                                 TMBOMOutRex = ""
-                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
-                                GetConvertUnit(g_BOM_New_Convert(iRow, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
+                                TMBOMStr1 = Regex.Matches(BOM_New_Convert(iRow, iConvert), BOM_Col_Table(Irex, 2))(0).Value
+                                GetConvertUnit(BOM_New_Convert(iRow, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
                                 If TMBOMOutUnit2 <> "" Then
                                     ' Dropping the literal text \S* from the pattern makes the
                                     ' second match stop before the trailing unit, which is then
                                     ' appended once from TMBOMOutUnit2.
-                                    TMBOMOutRex = Replace(g_BOM_Col_Table(Irex, 2), "\S*", "")
-                                    TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), TMBOMOutRex)(0).Value
+                                    TMBOMOutRex = Replace(BOM_Col_Table(Irex, 2), "\S*", "")
+                                    TMBOMStr1 = Regex.Matches(BOM_New_Convert(iRow, iConvert), TMBOMOutRex)(0).Value
                                 End If
-                                If g_BOM_Col_Table(Irex, 3) = "[Rex]" Then
+                                If BOM_Col_Table(Irex, 3) = "[Rex]" Then
                                     TMBOMOut = "Max" & TMBOMStr1 & TMBOMOutUnit2
                                 Else
                                     TMBOMOut = "" '开比
                                 End If
-                                If g_BOM_Col_Table(Irex, 4) <> "" Then
-                                    If Regex.Matches(g_BOM_Col_Table(Irex, 4), "[\[{]").Count = 0 Then
-                                        TMBOMOutMin = g_BOM_Col_Table(Irex, 4) & TMBOMOutUnit2
+                                If BOM_Col_Table(Irex, 4) <> "" Then
+                                    If Regex.Matches(BOM_Col_Table(Irex, 4), "[\[{]").Count = 0 Then
+                                        TMBOMOutMin = BOM_Col_Table(Irex, 4) & TMBOMOutUnit2
                                     Else
                                         TMBOMOutMin = ""
                                     End If
                                 Else
                                     TMBOMOutMin = ""
                                 End If
-                                g_BOM_New_Convert(iRow, iConvertOut) = TMBOMOut
-                                g_BOM_New_Convert(iRow, iConvertOut_Min) = TMBOMOutMin
+                                BOM_New_Convert(iRow, iConvertOut) = TMBOMOut
+                                BOM_New_Convert(iRow, iConvertOut_Min) = TMBOMOutMin
                             End If
                         End If
                     Next
                 End If
                 '大于
                 Err = ">"
-                If g_BOM_Col_Table(Irex, 1) = ">" Then
-                    For iRow = 0 To UBound(g_BOM_New_Convert, 1)
-                        If g_BOM_New_Convert(iRow, iConvert) <> "" AndAlso g_BOM_New_Convert(iRow, iConvertOut) = "" And g_BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
-                            matchCount = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2)).Count
+                If BOM_Col_Table(Irex, 1) = ">" Then
+                    For iRow = 0 To UBound(BOM_New_Convert, 1)
+                        If BOM_New_Convert(iRow, iConvert) <> "" AndAlso BOM_New_Convert(iRow, iConvertOut) = "" And BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
+                            matchCount = Regex.Matches(BOM_New_Convert(iRow, iConvert), BOM_Col_Table(Irex, 2)).Count
                             '匹配>
                             If matchCount <> 0 Then
                                 TMBOMOutRex = ""
-                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
-                                GetConvertUnit(g_BOM_New_Convert(iRow, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
+                                TMBOMStr1 = Regex.Matches(BOM_New_Convert(iRow, iConvert), BOM_Col_Table(Irex, 2))(0).Value
+                                GetConvertUnit(BOM_New_Convert(iRow, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
                                 If TMBOMOutUnit2 <> "" Then
-                                    TMBOMOutRex = Replace(g_BOM_Col_Table(Irex, 2), "\S*", "")
-                                    TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), TMBOMOutRex)(0).Value
+                                    TMBOMOutRex = Replace(BOM_Col_Table(Irex, 2), "\S*", "")
+                                    TMBOMStr1 = Regex.Matches(BOM_New_Convert(iRow, iConvert), TMBOMOutRex)(0).Value
                                 End If
-                                If g_BOM_Col_Table(Irex, 3) = "[Rex]" Then
+                                If BOM_Col_Table(Irex, 3) = "[Rex]" Then
                                     TMBOMOut = "Max" & TMBOMStr1 & TMBOMOutUnit2
                                 Else
                                     TMBOMOut = "" '开比
                                 End If
 
-                                If g_BOM_Col_Table(Irex, 4) = "[Rex]" Then
+                                If BOM_Col_Table(Irex, 4) = "[Rex]" Then
                                     TMBOMOutMin = "Min" & TMBOMStr1 & TMBOMOutUnit2
                                 Else
-                                    If g_BOM_Col_Table(Irex, 4) <> "" Then
-                                        If Regex.Matches(g_BOM_Col_Table(Irex, 4), "[\[{]").Count = 0 Then
-                                            TMBOMOutMin = g_BOM_Col_Table(Irex, 4) & TMBOMOutUnit2
+                                    If BOM_Col_Table(Irex, 4) <> "" Then
+                                        If Regex.Matches(BOM_Col_Table(Irex, 4), "[\[{]").Count = 0 Then
+                                            TMBOMOutMin = BOM_Col_Table(Irex, 4) & TMBOMOutUnit2
                                         Else
                                             TMBOMOutMin = ""
                                         End If
@@ -230,44 +230,44 @@ Partial Public Class AdvBOMToolsForSW
                                         TMBOMOutMin = ""
                                     End If
                                 End If
-                                g_BOM_New_Convert(iRow, iConvertOut) = TMBOMOut
-                                g_BOM_New_Convert(iRow, iConvertOut_Min) = TMBOMOutMin
+                                BOM_New_Convert(iRow, iConvertOut) = TMBOMOut
+                                BOM_New_Convert(iRow, iConvertOut_Min) = TMBOMOutMin
                             End If
                         End If
                     Next
                 End If
                 '大于
                 Err = "Max"
-                If g_BOM_Col_Table(Irex, 1) = "Max" Then
-                    For iRow = 0 To UBound(g_BOM_New_Convert, 1)
-                        If g_BOM_New_Convert(iRow, iConvert) <> "" AndAlso g_BOM_New_Convert(iRow, iConvertOut) = "" And g_BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
-                            matchCount = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2)).Count
+                If BOM_Col_Table(Irex, 1) = "Max" Then
+                    For iRow = 0 To UBound(BOM_New_Convert, 1)
+                        If BOM_New_Convert(iRow, iConvert) <> "" AndAlso BOM_New_Convert(iRow, iConvertOut) = "" And BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
+                            matchCount = Regex.Matches(BOM_New_Convert(iRow, iConvert), BOM_Col_Table(Irex, 2)).Count
                             If matchCount <> 0 Then
                                 TMBOMOutRex = ""
-                                GetConvertUnit(g_BOM_New_Convert(iRow, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
-                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
-                                If g_BOM_Col_Table(Irex, 3) = "[Rex]" Then
+                                GetConvertUnit(BOM_New_Convert(iRow, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
+                                TMBOMStr1 = Regex.Matches(BOM_New_Convert(iRow, iConvert), BOM_Col_Table(Irex, 2))(0).Value
+                                If BOM_Col_Table(Irex, 3) = "[Rex]" Then
                                     TMBOMOut = "Max" & TMBOMStr1 & TMBOMOutUnit2
                                 Else
                                     ' "[Copy]" copies the whole source note into Max unchanged.
-                                    If g_BOM_Col_Table(Irex, 3) = "[Copy]" Then
-                                        TMBOMOut = g_BOM_New_Convert(iRow, iConvert)
+                                    If BOM_Col_Table(Irex, 3) = "[Copy]" Then
+                                        TMBOMOut = BOM_New_Convert(iRow, iConvert)
                                     Else
                                         TMBOMOut = "" '开比
                                     End If
                                 End If
 
-                                If g_BOM_Col_Table(Irex, 4) = "[Rex]" Then
+                                If BOM_Col_Table(Irex, 4) = "[Rex]" Then
                                     TMBOMOutMin = "Min" & TMBOMStr1 & TMBOMOutUnit2
                                 Else
                                     ' A "{Rep:" setting keeps the whole source note and only swaps
                                     ' the matched text for "Min0".
-                                    If Strings.Left(g_BOM_Col_Table(Irex, 4), 5) = "{Rep:" Then
-                                        TMBOMOutMin = Replace(g_BOM_New_Convert(iRow, iConvert), TMBOMStr1, "Min0")
+                                    If Strings.Left(BOM_Col_Table(Irex, 4), 5) = "{Rep:" Then
+                                        TMBOMOutMin = Replace(BOM_New_Convert(iRow, iConvert), TMBOMStr1, "Min0")
                                     Else
-                                        If g_BOM_Col_Table(Irex, 4) <> "" Then
-                                            If Regex.Matches(g_BOM_Col_Table(Irex, 4), "[\[{]").Count = 0 Then
-                                                TMBOMOutMin = g_BOM_Col_Table(Irex, 4) & TMBOMOutUnit2
+                                        If BOM_Col_Table(Irex, 4) <> "" Then
+                                            If Regex.Matches(BOM_Col_Table(Irex, 4), "[\[{]").Count = 0 Then
+                                                TMBOMOutMin = BOM_Col_Table(Irex, 4) & TMBOMOutUnit2
                                             Else
                                                 TMBOMOutMin = ""
                                             End If
@@ -276,28 +276,28 @@ Partial Public Class AdvBOMToolsForSW
                                         End If
                                     End If
                                 End If
-                                g_BOM_New_Convert(iRow, iConvertOut) = TMBOMOut
-                                g_BOM_New_Convert(iRow, iConvertOut_Min) = TMBOMOutMin
+                                BOM_New_Convert(iRow, iConvertOut) = TMBOMOut
+                                BOM_New_Convert(iRow, iConvertOut_Min) = TMBOMOutMin
                             End If
                         End If
                     Next
                 End If
 
                 Err = "±"
-                If g_BOM_Col_Table(Irex, 1) = "±" Then
-                    For iRow = 0 To UBound(g_BOM_New_Convert, 1)
-                        If g_BOM_New_Convert(iRow, iConvert) <> "" AndAlso g_BOM_New_Convert(iRow, iConvertOut) = "" And g_BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
+                If BOM_Col_Table(Irex, 1) = "±" Then
+                    For iRow = 0 To UBound(BOM_New_Convert, 1)
+                        If BOM_New_Convert(iRow, iConvert) <> "" AndAlso BOM_New_Convert(iRow, iConvertOut) = "" And BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
                             ' The text without whitespace is written back before the match test,
                             ' so every unclaimed cell that reaches a ± row loses its spaces even
                             ' if the pattern then fails.
-                            g_BOM_New_Convert(iRow, iConvert) = Regex.Replace(g_BOM_New_Convert(iRow, iConvert), "\s", "")
-                            matchCount = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2)).Count
+                            BOM_New_Convert(iRow, iConvert) = Regex.Replace(BOM_New_Convert(iRow, iConvert), "\s", "")
+                            matchCount = Regex.Matches(BOM_New_Convert(iRow, iConvert), BOM_Col_Table(Irex, 2)).Count
                             '匹配±
                             If matchCount <> 0 Then
                                 TMBOMOutRex = ""
-                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
-                                GetConvertUnit(g_BOM_New_Convert(iRow, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
-                                TMBOMOutRex = Regex.Replace(g_BOM_New_Convert(iRow, iConvert), "[^0-9\.±]", "")
+                                TMBOMStr1 = Regex.Matches(BOM_New_Convert(iRow, iConvert), BOM_Col_Table(Irex, 2))(0).Value
+                                GetConvertUnit(BOM_New_Convert(iRow, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
+                                TMBOMOutRex = Regex.Replace(BOM_New_Convert(iRow, iConvert), "[^0-9\.±]", "")
                                 Col1_MatVal = CDbl(GetLeftStr(TMBOMOutRex, "±", True))
                                 Col2_MatVal = CDbl(GetRightStr(TMBOMOutRex, "±", True))
                                 ' With Col1_MatVal 10 and Col2_MatVal 0.2 this gives Max 10.2 and
@@ -306,31 +306,31 @@ Partial Public Class AdvBOMToolsForSW
                                 TMBOMOutMin = Col1_MatVal - Col2_MatVal
                                 ' The diameter symbol goes before "Max" here, while the +- rule
                                 ' puts "Max" first.
-                                g_BOM_New_Convert(iRow, iConvertOut) = TMBOMOutUnit & "Max" & TMBOMOut & TMBOMOutUnit2
-                                g_BOM_New_Convert(iRow, iConvertOut_Min) = TMBOMOutUnit & "Min" & TMBOMOutMin & TMBOMOutUnit2
+                                BOM_New_Convert(iRow, iConvertOut) = TMBOMOutUnit & "Max" & TMBOMOut & TMBOMOutUnit2
+                                BOM_New_Convert(iRow, iConvertOut_Min) = TMBOMOutUnit & "Min" & TMBOMOutMin & TMBOMOutUnit2
                             End If
                         End If
                     Next
                 End If
 
                 Err = "+-"
-                If g_BOM_Col_Table(Irex, 1) = "+-" Then
-                    For iRow = 0 To UBound(g_BOM_New_Convert, 1)
-                        If g_BOM_New_Convert(iRow, iConvert) <> "" AndAlso g_BOM_New_Convert(iRow, iConvertOut) = "" And g_BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
-                            matchCount = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2)).Count
+                If BOM_Col_Table(Irex, 1) = "+-" Then
+                    For iRow = 0 To UBound(BOM_New_Convert, 1)
+                        If BOM_New_Convert(iRow, iConvert) <> "" AndAlso BOM_New_Convert(iRow, iConvertOut) = "" And BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
+                            matchCount = Regex.Matches(BOM_New_Convert(iRow, iConvert), BOM_Col_Table(Irex, 2)).Count
                             '匹配+(0.27/+0.3)
                             If matchCount <> 0 Then
                                 TMBOMOutRex = ""
-                                TMBOMStr1 = Regex.Matches(g_BOM_New_Convert(iRow, iConvert), g_BOM_Col_Table(Irex, 2))(0).Value
-                                TMBOMStr1 = g_BOM_New_Convert(iRow, iConvert)
-                                GetConvertUnit(g_BOM_New_Convert(iRow, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
-                                TMBOMOutRex = Regex.Replace(g_BOM_New_Convert(iRow, iConvert), "[^0-9\.+-/]", "")
+                                TMBOMStr1 = Regex.Matches(BOM_New_Convert(iRow, iConvert), BOM_Col_Table(Irex, 2))(0).Value
+                                TMBOMStr1 = BOM_New_Convert(iRow, iConvert)
+                                GetConvertUnit(BOM_New_Convert(iRow, iConvert), TMBOMDiam, TMBOMUnit, TMBOMOutUnit, TMBOMOutUnit2) '获取两个单位
+                                TMBOMOutRex = Regex.Replace(BOM_New_Convert(iRow, iConvert), "[^0-9\.+-/]", "")
                                 ' The pattern's second character is the sign of the upper
                                 ' deviation and its last character the sign of the lower one. "-"
                                 ' makes a deviation negative, and any other character counts as
                                 ' "+".
-                                Dim f1 As String = Mid(g_BOM_Col_Table(Irex, 2), 2, 1)
-                                Dim f2 As String = Strings.Right(g_BOM_Col_Table(Irex, 2), 1)
+                                Dim f1 As String = Mid(BOM_Col_Table(Irex, 2), 2, 1)
+                                Dim f2 As String = Strings.Right(BOM_Col_Table(Irex, 2), 1)
                                 Dim f_01 As Integer = 1
                                 Dim f_02 As Integer = 1
                                 If f1 = "-" Then f_01 = -1
@@ -342,8 +342,8 @@ Partial Public Class AdvBOMToolsForSW
                                 ' under "-", the outputs are Max20.1 and Min19.8.
                                 TMBOMOut = Val(TMBOMOutRex) + Col1_MatVal * f_01
                                 TMBOMOutMin = Val(TMBOMOutRex) + Col2_MatVal * f_02
-                                g_BOM_New_Convert(iRow, iConvertOut) = "Max" & TMBOMOutUnit & TMBOMOut & TMBOMOutUnit2
-                                g_BOM_New_Convert(iRow, iConvertOut_Min) = "Min" & TMBOMOutUnit & TMBOMOutMin & TMBOMOutUnit2
+                                BOM_New_Convert(iRow, iConvertOut) = "Max" & TMBOMOutUnit & TMBOMOut & TMBOMOutUnit2
+                                BOM_New_Convert(iRow, iConvertOut_Min) = "Min" & TMBOMOutUnit & TMBOMOutMin & TMBOMOutUnit2
                             End If
                         End If
                     Next
@@ -351,18 +351,18 @@ Partial Public Class AdvBOMToolsForSW
 
                 '将开头写0的属性保留
                 Err = "Text"
-                If g_BOM_Col_Table(Irex, 1) = "Text" Then
-                    For iRow = 0 To UBound(g_BOM_New_Convert, 1)
+                If BOM_Col_Table(Irex, 1) = "Text" Then
+                    For iRow = 0 To UBound(BOM_New_Convert, 1)
                         ' Cells marked "[数据错误]" are left unconverted.
-                        If g_BOM_New_Convert(iRow, iConvert) <> "" AndAlso
-                            InStr(g_BOM_New_Convert(iRow, iConvert), "[数据错误]") = 0 And
-                            g_BOM_New_Convert(iRow, iConvertOut) = "" And
-                            g_BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
-                            If g_BOM_Col_Table(Irex, 3) = "[Copy]" Then
-                                g_BOM_New_Convert(iRow, iConvertOut) = g_BOM_New_Convert(iRow, iConvert)
+                        If BOM_New_Convert(iRow, iConvert) <> "" AndAlso
+                            InStr(BOM_New_Convert(iRow, iConvert), "[数据错误]") = 0 And
+                            BOM_New_Convert(iRow, iConvertOut) = "" And
+                            BOM_New_Convert(iRow, iConvertOut_Min) = "" Then '输出为空，则进行判断
+                            If BOM_Col_Table(Irex, 3) = "[Copy]" Then
+                                BOM_New_Convert(iRow, iConvertOut) = BOM_New_Convert(iRow, iConvert)
                             End If
-                            If g_BOM_Col_Table(Irex, 4) = "[Copy]" Then
-                                g_BOM_New_Convert(iRow, iConvertOut_Min) = g_BOM_New_Convert(iRow, iConvert)
+                            If BOM_Col_Table(Irex, 4) = "[Copy]" Then
+                                BOM_New_Convert(iRow, iConvertOut_Min) = BOM_New_Convert(iRow, iConvert)
                             End If
                         End If
                     Next
@@ -372,7 +372,7 @@ Partial Public Class AdvBOMToolsForSW
 
             ' The result has no header row, and its columns follow g_BOM_Col_List up to iLastCol, so
             ' callers must index g_BOM_New by that list from here on.
-            g_BOM_New = g_BOM_New_Convert
+            g_BOM_New = BOM_New_Convert
 
         Catch ex As Exception
             ' Clearing g_BOM_New makes later calls return at once through the guard at the top.
