@@ -147,12 +147,12 @@ Partial Public Class AdvBOMToolsForSW
             docChk = True
 
             Dim p_prtCusValNames As Object = Nothing
-            Dim p_prtCusValValues As Object = Nothing
             Dim p_prtCusValTypes As Object = Nothing
+            Dim p_prtCusValLinks As Object = Nothing
             Dim p_prtCusValResolves As Object = Nothing
             Dim c_prtCusValNames As Object = Nothing
-            Dim c_prtCusValValues As Object = Nothing
             Dim c_prtCusValTypes As Object = Nothing
+            Dim c_prtCusValLinks As Object = Nothing
             Dim c_prtCusValResolves As Object = Nothing
 
             ActualName = ""
@@ -356,8 +356,8 @@ Partial Public Class AdvBOMToolsForSW
                             SwCfg = SwCfgMgr.GetConfigurationByName(allRefs_Cfg)
 
                             '获取属性.
-                            SwCfg.GetAllCustomPropertyNamesAndValues(p_prtCusValNames, p_prtCusValValues, p_prtCusValResolves, p_prtCusValTypes)
-                            DrwDoc.GetAllCustomPropertyNamesAndValues(c_prtCusValNames, c_prtCusValValues, c_prtCusValTypes, c_prtCusValResolves)
+                            SwCfg.GetAllCustomPropertyNamesAndValues(p_prtCusValNames, p_prtCusValTypes, p_prtCusValResolves, p_prtCusValLinks)
+                            DrwDoc.GetAllCustomPropertyNamesAndValues(c_prtCusValNames, c_prtCusValTypes, c_prtCusValLinks, c_prtCusValResolves)
                             If Strings.Right(ActualName, 7).ToUpper <> ".SLDASM" Then DrwDoc.CloseDoc() '装配体在递归读取其配置之后关闭
                         End If
                         'Array = (0Path,1FileName,2Config,3Qty,4Count,5Level,6parentPath,7ParentCode,8ParentCfg,9Zip,10Sta,11code)

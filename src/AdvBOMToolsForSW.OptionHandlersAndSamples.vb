@@ -369,14 +369,14 @@ Partial Public Class AdvBOMToolsForSW
         Dim dmConfiguration As SwDMConfiguration14
         Dim eError As SwDmDocumentOpenError
         Dim vConfig As Object                       'config Name
-        Dim varCustomPropertyNames As Object
-        Dim varCustomPropertyValues As Object
-        Dim varCustomPropertyTypes As Object
-        Dim varResolvedValues As Object
-        Dim varConfigCustomName As Object
-        Dim varConfigCustomValues As Object
-        Dim varConfigResolvedValues As Object
-        Dim varConfigCustomTypes As Object
+        Dim cfgNameList As Object
+        Dim cfgTypeList As Object
+        Dim cfgLinkedList As Object
+        Dim cfgValueList As Object
+        Dim docNameList As Object
+        Dim docTypeList As Object
+        Dim docLinkedList As Object
+        Dim docValueList As Object
         Dim lCount As Integer                        'the number in array
         Dim varRefPaths As Object
         Dim varConfigNames As Object
@@ -425,14 +425,14 @@ Partial Public Class AdvBOMToolsForSW
             ' vConfig is the referenced configuration name for component i. The lookup depends on
             ' varConfigNames lining up index by index with varResult.
             dmConfiguration = dmConfigMgr.GetConfigurationByName(vConfig)
-            dmConfiguration.GetAllCustomPropertyNamesAndValues(varCustomPropertyNames,
-            varCustomPropertyValues, varResolvedValues,
-            varCustomPropertyTypes)
+            dmConfiguration.GetAllCustomPropertyNamesAndValues(cfgNameList,
+            cfgTypeList, cfgValueList,
+            cfgLinkedList)
 
             '--- document properties
             dmDoc.GetAllCustomPropertyNamesAndValues(
-            varConfigCustomName, varConfigCustomValues, varConfigResolvedValues,
-            varConfigCustomTypes)
+            docNameList, docTypeList, docLinkedList,
+            docValueList)
 
             ' ReDim Preserve can only resize the last dimension, so each component is a new record
             ' along dimension 2 and the fields stay on dimension 1. g_AllList_t must already be
@@ -440,19 +440,19 @@ Partial Public Class AdvBOMToolsForSW
             ReDim Preserve g_AllList_t(UBound(g_AllList_t, 1), UBound(g_AllList_t, 2) + 1)
             g_AllList_t(0, UBound(g_AllList_t, 2)) = sPath    '第零行，影响后期判断
             '取得配置属性，没有就算了，因为遍历时已经包含自身了。
-            If varCustomPropertyNames IsNot Nothing Then
+            If cfgNameList IsNot Nothing Then
                 ' The drawing number is stored in field g_BOM_SYSCol + 1, the first field after
                 ' the system's own preset columns. For example, with g_BOM_SYSCol = 5 it goes to
                 ' field 6 of the new record.
-                g_AllList_t(g_BOM_SYSCol + 1, UBound(g_AllList_t, 2)) = GetPropValueFromPropName("图号", CType(varCustomPropertyNames, String()), CType(varResolvedValues, String())).Trim
+                g_AllList_t(g_BOM_SYSCol + 1, UBound(g_AllList_t, 2)) = GetPropValueFromPropName("图号", CType(cfgNameList, String()), CType(cfgValueList, String())).Trim
                 '取得属性，另外添加图号字段，很重要.
-                If varConfigCustomName IsNot Nothing Then
+                If docNameList IsNot Nothing Then
                     ' The configuration value wins. The file-level property is looked up only when
                     ' the configuration gave an empty drawing number, and only when the
                     ' configuration had property names at all.
                     If g_AllList_t(g_BOM_SYSCol + 1, UBound(g_AllList_t, 2)) = "" Then
                         '没有配置信息，取文件属性
-                        g_AllList_t(g_BOM_SYSCol + 1, UBound(g_AllList_t, 2)) = GetPropValueFromPropName("图号", CType(varConfigCustomName, String()), CType(varConfigCustomTypes, String())).Trim
+                        g_AllList_t(g_BOM_SYSCol + 1, UBound(g_AllList_t, 2)) = GetPropValueFromPropName("图号", CType(docNameList, String()), CType(docValueList, String())).Trim
                     End If
                 End If
             End If
